@@ -1,0 +1,3 @@
+Public Class PurchaseInvoiceLineRecord
+    Inherits SalesInvoiceLineRecord
+End Class

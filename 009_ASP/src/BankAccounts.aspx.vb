@@ -1,0 +1,4 @@
+Public Partial Class MenuSetup_BankAccounts
+    Inherits MasterDataHostPageBase
+
+End Class

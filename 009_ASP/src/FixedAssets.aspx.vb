@@ -1,0 +1,3 @@
+Partial Class MenuSetup_FixedAssets
+    Inherits MasterDataHostPageBase
+End Class

@@ -1,0 +1,4 @@
+Public Partial Class MenuSetup_PLAccounts
+    Inherits MasterDataHostPageBase
+
+End Class
