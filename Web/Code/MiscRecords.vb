@@ -92,23 +92,6 @@ Public Class StaffPerformanceRecord
     Public Property RankNo As Integer
 End Class
 
-Public Class DamageItemLineRecord
-    Public Property ProductId As Integer
-    Public Property ProductName As String
-    Public Property Barcode As String
-    Public Property Qty As Decimal
-    Public Property Rate As Decimal
-    ''' <summary>
-    ''' Computed on every read from Qty and Rate and never stored. Math.Round uses banker's rounding
-    ''' by default, so 3 × 1.235 = 3.705 gives 3.70, not 3.71.
-    ''' </summary>
-    Public ReadOnly Property Amount As Decimal
-        Get
-            Return Math.Round(Qty * Rate, 2)
-        End Get
-    End Property
-End Class
-
 ''' <summary>
 ''' Inherits every CustomerRecord property and adds the employee-only fields below.
 ''' </summary>

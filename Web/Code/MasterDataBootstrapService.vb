@@ -27,7 +27,7 @@ Public Class MasterDataBootstrapService
             ' Each statement runs on its own, with no transaction around them. If one fails, it
             ' throws and the earlier ones stay applied. Because of the existence checks, running
             ' again picks up where it stopped.
-            For Each sql In commands
+            For Each sql As String In commands
                 Using command As New SqlCommand(sql, connection)
                     command.ExecuteNonQuery()
                 End Using

@@ -507,7 +507,7 @@ Public Class SecurityRepository
         End Select
     End Function
 
-    Private Function GetDefaultPermissionKeys(roleNames As IEnumerable(Of String)) As List(Of String)
+    Friend Function GetDefaultPermissionKeys(roleNames As IEnumerable(Of String)) As List(Of String)
         Dim permissionKeys As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
 
         For Each roleName As String In If(roleNames, Enumerable.Empty(Of String)())

@@ -1,13 +1,5 @@
 Imports System.Data.SqlClient
 
-''' <summary>
-''' Pairs an enterprise with one of its branches. A login's branch access is a list of these.
-''' </summary>
-Public Class BranchAccessRecord
-    Public Property EnterpriseId As Integer
-    Public Property BranchId As Integer
-End Class
-
 Public Class LoginAccessHeader
     Public Property LoginId As Integer
     Public Property LoginName As String

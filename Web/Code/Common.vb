@@ -102,27 +102,6 @@ Public Class SystemErrorLogRecord
 End Class
 #End Region
 
-#Region " InventoryTransferLineRecord "
-Public Class InventoryTransferLineRecord
-    Public Property ProductId As Integer
-    Public Property ProductName As String
-    Public Property Barcode As String
-    Public Property BatchNo As String
-    Public Property ExpiryDate As Date?
-    Public Property Qty As Decimal
-    Public Property Rate As Decimal
-    Public Property QtyOnHand As Decimal
-    ''' <summary>
-    ''' Computed on every read from Qty and Rate, never stored. Math.Round on a Decimal rounds
-    ''' midpoints to even, so Qty 3 at Rate 0.835 (2.505) gives 2.50, not 2.51.
-    ''' </summary>
-    Public ReadOnly Property Amount As Decimal
-        Get
-            Return Math.Round(Qty * Rate, 2)
-        End Get
-    End Property
-End Class
-#End Region
 
 #Region " AccountCategoryService "
 ''' <summary>

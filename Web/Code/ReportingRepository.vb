@@ -1855,4 +1855,74 @@ Public Class ReportingRepository
         Return items.OrderBy(Function(x) x.StockStatus).ThenByDescending(Function(x) x.StockValue).ThenBy(Function(x) x.ProductName).ToList()
     End Function
 
+    ''' <summary>
+    ''' Stocked products whose sales in the range are at or below slowQtyThreshold: DeadStock with no
+    ''' sale in the range, otherwise SlowMoving. On-hand is all-time for the branch, as in
+    ''' GetSlowMovingStockReport; the days idle run from the last sale to the range end.
+    ''' </summary>
+    Public Function GetSlowMovingStock(ByVal currentUser As UserIdentity, ByVal fromDate As Date?, ByVal toDate As Date?, ByVal groupId As Integer?, ByVal keyword As String, ByVal slowQtyThreshold As Decimal, ByVal deadOnly As Boolean) As List(Of SlowMovingStockReportRecord)
+        Dim lineSum As String = "ISNULL((SELECT SUM(l.Qty) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType={0} AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0{1}), 0)"
+        Dim inRange As String = " AND CAST(i.[Date] AS date) >= @FromDate AND CAST(i.[Date] AS date) <= @ToDate"
+        Dim sql As String =
+            "SELECT * FROM (SELECT p.Id AS ProductId, p.Name AS ProductName, ISNULL(p.Barcode, '') AS Barcode, ISNULL(p.UnitOfMeasure, 'Unit') AS UnitOfMeasure, ISNULL(pg.Name, '') AS GroupName, ISNULL(p.PurchasePrice, 0) AS PurchasePrice, " &
+            "(" & String.Format(lineSum, 2, "") & " + " & String.Format(lineSum, 5, "") &
+            " + ISNULL((SELECT SUM(t.Qty) FROM InventoryTransferLines t INNER JOIN InventoryTransferHeaders h ON h.EnterpriseId=t.EnterpriseId AND h.FromBranchId=t.FromBranchId AND h.Id=t.TransferId WHERE t.ProductId=p.Id AND h.ToBranchId=@BranchId AND ISNULL(h.Deleted,0)=0), 0)" &
+            " - " & String.Format(lineSum, 3, "") & " - " & String.Format(lineSum, 4, "") & " - " & String.Format(lineSum, 6, "") &
+            " - ISNULL((SELECT SUM(d.Qty) FROM DamageItemLines d INNER JOIN DamageItemHeaders h ON h.EnterpriseId=d.EnterpriseId AND h.BranchId=d.BranchId AND h.Id=d.DamageId WHERE d.ProductId=p.Id AND h.BranchId=@BranchId AND ISNULL(h.Deleted,0)=0), 0)" &
+            " - ISNULL((SELECT SUM(t.Qty) FROM InventoryTransferLines t INNER JOIN InventoryTransferHeaders h ON h.EnterpriseId=t.EnterpriseId AND h.FromBranchId=t.FromBranchId AND h.Id=t.TransferId WHERE t.ProductId=p.Id AND h.FromBranchId=@BranchId AND ISNULL(h.Deleted,0)=0), 0)) AS OnHandQty, " &
+            String.Format(lineSum, 4, inRange) & " AS SoldQty, " & String.Format(lineSum, 2, inRange) & " AS PurchaseQty, " &
+            "(SELECT MAX(i.[Date]) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0 AND CAST(i.[Date] AS date) <= @ToDate) AS LastSoldDate " &
+            "FROM Products p LEFT JOIN ProductGroups pg ON pg.EnterpriseId = p.EnterpriseId AND pg.Id = p.GroupId " &
+            "WHERE p.EnterpriseId = @EnterpriseId AND ISNULL(p.Deleted, 0) = 0 AND ISNULL(p.TrackInventory, CASE WHEN ISNULL(p.IsServiceItem, 0)=1 THEN 0 ELSE 1 END) = 1"
+        If groupId.HasValue Then
+            sql &= " AND p.GroupId = @GroupId"
+        End If
+        Dim effectiveKeyword = If(keyword, String.Empty).Trim()
+        If effectiveKeyword.Length > 0 Then
+            sql &= " AND (p.Name LIKE @Search OR ISNULL(p.Barcode, '') LIKE @Search OR ISNULL(p.ProductCode, '') LIKE @Search)"
+        End If
+        sql &= ") stock WHERE stock.OnHandQty > 0 AND stock.SoldQty <= @Threshold" & If(deadOnly, " AND stock.SoldQty = 0", String.Empty)
+
+        Dim rangeEnd As Date = If(toDate, DateTime.Today).Date
+        Dim items As New List(Of SlowMovingStockReportRecord)()
+        Using sqlConnection = DatabaseFactory.CreateConnection()
+            Using command As New SqlCommand(sql, sqlConnection)
+                command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
+                command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
+                command.Parameters.AddWithValue("@FromDate", If(fromDate, New Date(1900, 1, 1)).Date)
+                command.Parameters.AddWithValue("@ToDate", rangeEnd)
+                command.Parameters.AddWithValue("@Threshold", slowQtyThreshold)
+                If groupId.HasValue Then
+                    command.Parameters.AddWithValue("@GroupId", groupId.Value)
+                End If
+                If effectiveKeyword.Length > 0 Then
+                    command.Parameters.AddWithValue("@Search", "%" & effectiveKeyword & "%")
+                End If
+                sqlConnection.Open()
+                Using reader = command.ExecuteReader()
+                    While reader.Read()
+                        Dim onHandQty = Convert.ToDecimal(reader("OnHandQty"))
+                        Dim soldQty = Convert.ToDecimal(reader("SoldQty"))
+                        Dim lastSoldDate As Date? = If(reader("LastSoldDate") Is DBNull.Value, CType(Nothing, Date?), Convert.ToDateTime(reader("LastSoldDate")))
+                        items.Add(New SlowMovingStockReportRecord() With {
+                            .ProductId = Convert.ToInt32(reader("ProductId")),
+                            .ProductName = Convert.ToString(reader("ProductName")),
+                            .Barcode = Convert.ToString(reader("Barcode")),
+                            .UnitOfMeasure = Convert.ToString(reader("UnitOfMeasure")),
+                            .GroupName = Convert.ToString(reader("GroupName")),
+                            .OnHandQty = onHandQty,
+                            .SoldQty = soldQty,
+                            .PurchaseQty = Convert.ToDecimal(reader("PurchaseQty")),
+                            .LastSoldDate = lastSoldDate,
+                            .DaysSinceLastSale = If(lastSoldDate.HasValue, CInt((rangeEnd - lastSoldDate.Value.Date).TotalDays), 0),
+                            .StockValue = onHandQty * Convert.ToDecimal(reader("PurchasePrice")),
+                            .StockStatus = If(soldQty = 0D, "DeadStock", "SlowMoving")
+                        })
+                    End While
+                End Using
+            End Using
+        End Using
+        Return items.OrderBy(Function(x) x.StockStatus).ThenByDescending(Function(x) x.StockValue).ThenBy(Function(x) x.ProductName).ToList()
+    End Function
+
 End Class

@@ -15,4 +15,11 @@ Public Class SlowMovingStockReportRecord
     Public Property DaysSinceLastSale As Integer
     Public Property StockValue As Decimal
     Public Property StockStatus As String
+    Public Property ProductCode As String
+    Public Property CompanyName As String
+    Public Property TotalSoldQty As Decimal
+    Public Property RecentSoldQty As Decimal
+    Public Property TotalSalesAmount As Decimal
+    Public Property PurchasePrice As Decimal
+    Public Property SalePrice As Decimal
 End Class

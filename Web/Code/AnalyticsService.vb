@@ -439,8 +439,8 @@ Public Class AnalyticsService
         pageRecord.Description = "Pinpoint stock that is not converting, quantify risk value, and see where attention is needed."
         pageRecord.Eyebrow = "Analytics"
         pageRecord.Metrics.Add(Metric("Slow Items", CountText(slowItems.Count), "Items flagged as slow or dead.", "accent-blue"))
-        ' "Dead" is matched case-insensitively against the status text the service returns.
-        pageRecord.Metrics.Add(Metric("Dead Stock", CountText(slowItems.Where(Function(item) String.Equals(item.StockStatus, "Dead", StringComparison.OrdinalIgnoreCase)).Count()), "Items with no recent sales signal.", "accent-gold"))
+        ' "DeadStock" is matched case-insensitively against the status text the service returns.
+        pageRecord.Metrics.Add(Metric("Dead Stock", CountText(slowItems.Where(Function(item) String.Equals(item.StockStatus, "DeadStock", StringComparison.OrdinalIgnoreCase)).Count()), "Items with no recent sales signal.", "accent-gold"))
         pageRecord.Metrics.Add(Metric("Stock Value At Risk", Money(slowItems.Sum(Function(item) item.StockValue)), "Value tied up in slow stock.", "accent-green"))
         ' With no slow items this shows "0.0", which avoids Average throwing on an empty sequence.
         pageRecord.Metrics.Add(Metric("Average Idle Days", If(slowItems.Count = 0, "0.0", slowItems.Average(Function(item) CDec(item.DaysSinceLastSale)).ToString("N1", CultureInfo.InvariantCulture)), "Average days since last sale.", "accent-teal"))
