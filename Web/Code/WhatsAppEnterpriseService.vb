@@ -104,7 +104,7 @@ Public Class WhatsAppEnterpriseService
     ''' code. For example, "0 7700 900123" with "+44" becomes "447700900123". A number that already
     ''' starts with the code, or has no leading 0, is returned unchanged.
     ''' </summary>
-    Private Shared Function NormalizeMobile(value As String, defaultCountryCode As String) As String
+    Friend Shared Function NormalizeMobile(value As String, defaultCountryCode As String) As String
         Dim digitsOnly As String = New String((If(value, String.Empty)).Where(Function(ch) Char.IsDigit(ch)).ToArray())
         If String.IsNullOrWhiteSpace(digitsOnly) Then
             Return String.Empty
@@ -139,7 +139,7 @@ Public Class WhatsAppEnterpriseService
     ''' Returns the error response body to append to the failure message. It returns empty when
     ''' there is no response or reading it fails.
     ''' </summary>
-    Private Shared Function ReadWebException(ex As WebException) As String
+    Friend Shared Function ReadWebException(ex As WebException) As String
         If ex Is Nothing OrElse ex.Response Is Nothing Then
             Return String.Empty
         End If
