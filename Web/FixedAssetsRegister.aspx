@@ -1,4 +1,4 @@
-<%@ Page Title="Fixed Assets" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="FixedAssetsRegister.aspx.vb" Inherits="FixedAssetsRegisterPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Fixed Assets" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="FixedAssetsRegister.aspx.vb" Inherits="FixedAssetsRegisterPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="FixedAssetsTitle" ContentPlaceHolderID="TitleContent" runat="server">Fixed Assets</asp:Content>
 <asp:Content ID="FixedAssetsMain" ContentPlaceHolderID="MainContent" runat="server">

@@ -1,4 +1,4 @@
-<%@ Page Title="Menu Configuration" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="MenuConfiguration.aspx.vb" Inherits="Security_MenuConfiguration" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Menu Configuration" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="MenuConfiguration.aspx.vb" Inherits="Security_MenuConfiguration" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="Content1" ContentPlaceHolderID="TitleContent" runat="server">Menu Configuration</asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="MainContent" runat="server">

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeFile="ProductsIndex.aspx.vb" Inherits="Products_Index" %>
+<%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="Index.aspx.vb" Inherits="Products_Index" %>
 
 <asp:Content ID="Content1" ContentPlaceHolderID="TitleContent" runat="Server">
     Products

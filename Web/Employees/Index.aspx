@@ -1,4 +1,4 @@
-<%@ Page Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" Inherits="Employees_Index" CodeFile="Index.aspx.vb" %>
+<%@ Page Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" Inherits="Employees_Index" CodeBehind="Index.aspx.vb" %>
 
 <asp:Content ID="TitleContent" ContentPlaceHolderID="TitleContent" runat="server">
     Employees

@@ -1,4 +1,4 @@
-<%@ Page Title="User Security" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" Inherits="Security_Users" MaintainScrollPositionOnPostBack="true" CodeFile="Users.aspx.vb" %>
+<%@ Page Title="User Security" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" Inherits="Security_Users" MaintainScrollPositionOnPostBack="true" CodeBehind="Users.aspx.vb" %>
 
 <asp:Content ID="Content1" ContentPlaceHolderID="TitleContent" runat="server">User Security</asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="MainContent" runat="server">

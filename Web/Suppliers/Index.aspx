@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeFile="Index.aspx.vb" Inherits="Suppliers_Index" %>
+<%@ Page Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="Index.aspx.vb" Inherits="Suppliers_Index" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="TitleContent" runat="server">
     Suppliers
 </asp:Content>
