@@ -11,7 +11,7 @@ if [ -f scripts/start.sh ] && [ "${TEST_NO_SITE:-}" != 1 ]; then
   trap 'bash scripts/start.sh stop >/dev/null 2>&1' EXIT
 fi
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-mono "$runner" tests/bin/Tests.dll -noappdomain -parallel none -xml tests/bin/results.xml ${TEST_FILTER:-}
+mono "$runner" tests/bin/Tests.dll -parallel none -xml tests/bin/results.xml ${TEST_FILTER:-}
 rc=$?
 python3 - tests/bin/results.xml <<'PY'
 import sys, xml.etree.ElementTree as ET
