@@ -59,7 +59,17 @@ Public Class InventoryTransferLineRecord
     Public Property ExpiryDate As DateTime?
     Public Property Qty As Decimal
     Public Property Rate As Decimal
+    ''' <summary>
+    ''' Always Qty times Rate, rounded to 2 places (midpoints to even); a value set, such as the one
+    ''' read back from the database or a draft, is not kept.
+    ''' </summary>
     Public Property Amount As Decimal
+        Get
+            Return Math.Round(Qty * Rate, 2)
+        End Get
+        Set(value As Decimal)
+        End Set
+    End Property
     ''' <summary>
     ''' Filled when lines are loaded. Saving never writes it.
     ''' </summary>

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" MaintainScrollPositionOnPostBack="true" AutoEventWireup="false" EnableViewState="true" ViewStateMode="Enabled" CodeFile="InventoryTransferEntry.aspx.vb" Inherits="InventoryTransferEntry" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" MaintainScrollPositionOnPostBack="true" AutoEventWireup="false" EnableViewState="true" ViewStateMode="Enabled" CodeBehind="InventoryTransferEntry.aspx.vb" Inherits="InventoryTransferEntry" %>
 
 <asp:Content ID="TitleContent" ContentPlaceHolderID="TitleContent" runat="server">Inventory Transfer</asp:Content>
 

@@ -7,6 +7,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class purchasereturns_aspx
         Inherits Global.PurchaseReturnsPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
 

@@ -1,4 +1,4 @@
-<%@ Page Title="" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="PurchaseReturns.aspx.vb" Inherits="PurchaseReturnsPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="PurchaseReturnsPage.aspx.vb" Inherits="PurchaseReturnsPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="Content1" ContentPlaceHolderID="TitleContent" runat="server">Purchase Returns</asp:Content>
 

@@ -1,4 +1,4 @@
-<%@ Page Title="Damage Item Entry" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="DamageItemEntry.aspx.vb" Inherits="DamageItemEntryPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Damage Item Entry" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="DamageItemEntry.aspx.vb" Inherits="DamageItemEntryPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="DamageEntryTitleContent" ContentPlaceHolderID="TitleContent" runat="server">Damage Item Entry</asp:Content>
 <asp:Content ID="DamageEntryMainContent" ContentPlaceHolderID="MainContent" runat="server">

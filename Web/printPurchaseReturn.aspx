@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="printPurchaseReturn.aspx.vb" Inherits="printPurchaseReturn" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="printPurchaseReturn.aspx.vb" Inherits="printPurchaseReturn" %>
 
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">

@@ -10,7 +10,6 @@ Namespace ASP
         Inherits Global.PurchaseReturnEntry
 
         Private Shared __initialized As Boolean
-        Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
         Private Shared __PageInspector_SetTraceDataMethod As MethodInfo = __PageInspector_LoadHelper("SetTraceData")
 
@@ -18,7 +17,6 @@ Namespace ASP
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/PurchaseReturnEntry.aspx"
             If Not __initialized Then
-                __stringResource = Me.ReadStringResource()
                 Dim dependencies As String() = New String() {
                     "~/PurchaseReturnEntry.aspx",
                     "~/MasterPages/Site.master",
@@ -1255,7 +1253,6 @@ Namespace ASP
         <DebuggerNonUserCode>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(__stringResource, 0)
             Me.__BuildControlTree(Me)
             Me.AddWrappedFileDependencies(__fileDependencies)
             Me.Request.ValidateInput()

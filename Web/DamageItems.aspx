@@ -1,4 +1,4 @@
-<%@ Page Title="Damage Items" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="DamageItems.aspx.vb" Inherits="DamageItemsPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Damage Items" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="DamageItemsPage.aspx.vb" Inherits="DamageItemsPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="DamageTitleContent" ContentPlaceHolderID="TitleContent" runat="server">Damage Items</asp:Content>
 <asp:Content ID="DamageMainContent" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

@@ -10,16 +10,15 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope>
 Public Class printinventorytransfer_aspx
     Inherits Global.printInventoryTransfer
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared initialized As Boolean
-    Private Shared stringResource As Object
     Private Shared fileDependencies As Object
 
     <DebuggerNonUserCode>
     Public Sub New()
         Me.AppRelativeVirtualPath = "~/printInventoryTransfer.aspx"
         If Not initialized Then
-            stringResource = Me.ReadStringResource()
             Dim dependencies(1) As String
             dependencies(0) = "~/printInventoryTransfer.aspx"
             dependencies(1) = "~/printInventoryTransfer.aspx.vb"
@@ -93,7 +92,8 @@ Public Class printinventorytransfer_aspx
         parameterContainer.Controls(1).RenderControl(writer)
         writer.Write(vbLf & "    <link rel=""icon"" type=""image/x-icon"" href=""")
         writer.Write(Me.ResolveClientUrl("~/Content/fav.ico"))
-        Me.WriteUTF8ResourceString(writer, 5472, 1641, True)
+        ' The resource's head style block is not written; only the link tag is closed.
+        writer.Write(""" />" & vbLf)
     End Sub
 
     <DebuggerNonUserCode>
@@ -405,7 +405,6 @@ Public Class printinventorytransfer_aspx
     <DebuggerNonUserCode>
     Protected Overrides Sub FrameworkInitialize()
         MyBase.FrameworkInitialize()
-        Me.SetStringResourcePointer(stringResource, 0)
         BuildControlTree(Me)
         Me.AddWrappedFileDependencies(fileDependencies)
         Me.Request.ValidateInput()

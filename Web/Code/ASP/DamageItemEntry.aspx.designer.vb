@@ -6,9 +6,9 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope>
     Public Class damageitementry_aspx
         Inherits Global.DamageItemEntryPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
-        Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
         Private Shared __PageInspector_SetTraceDataMethod As System.Reflection.MethodInfo = __PageInspector_LoadHelper("SetTraceData")
 
@@ -16,7 +16,6 @@ Namespace ASP
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/DamageItemEntry.aspx"
             If Not __initialized Then
-                __stringResource = Me.ReadStringResource()
                 Dim dependencies As String() = New String(3) {}
                 dependencies(0) = "~/DamageItemEntry.aspx"
                 dependencies(1) = "~/MasterPages/Site.master"
@@ -957,7 +956,6 @@ Namespace ASP
         <DebuggerNonUserCode>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(__stringResource, 0)
             __BuildControlTree(Me)
             Me.AddWrappedFileDependencies(__fileDependencies)
             Me.Request.ValidateInput()

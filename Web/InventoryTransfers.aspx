@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="InventoryTransfers.aspx.vb" Inherits="InventoryTransfersPage" ValidateRequest="true" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="InventoryTransfers.aspx.vb" Inherits="InventoryTransfersPage" ValidateRequest="true" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="TitleContent" ContentPlaceHolderID="TitleContent" runat="server">Inventory Transfers</asp:Content>
 <asp:Content ID="MainContent" ContentPlaceHolderID="MainContent" runat="server">

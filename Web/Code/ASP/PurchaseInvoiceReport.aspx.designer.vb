@@ -8,9 +8,9 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope>
     Public Class purchaseinvoicereport_aspx
         Inherits Global.PurchaseInvoiceReport
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
-        Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
         Private Shared __PageInspector_SetTraceDataMethod As MethodInfo = __PageInspector_LoadHelper("SetTraceData")
 
@@ -19,7 +19,6 @@ Namespace ASP
             MyBase.New()
             Me.AppRelativeVirtualPath = "~/PurchaseInvoiceReport.aspx"
             If Not __initialized Then
-                __stringResource = Me.ReadStringResource()
                 Dim dependencies(3) As String
                 dependencies(0) = "~/PurchaseInvoiceReport.aspx"
                 dependencies(1) = "~/MasterPages/Site.master"
@@ -455,7 +454,6 @@ Namespace ASP
         <DebuggerNonUserCode>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(__stringResource, 0)
             Me.__BuildControlTree(Me)
             Me.AddWrappedFileDependencies(__fileDependencies)
             Me.Request.ValidateInput()

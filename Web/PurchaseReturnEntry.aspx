@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="PurchaseReturnEntry.aspx.vb" Inherits="PurchaseReturnEntry" EnableViewState="true" ViewStateMode="Enabled" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="PurchaseReturnEntry.aspx.vb" Inherits="PurchaseReturnEntry" EnableViewState="true" ViewStateMode="Enabled" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="Content1" ContentPlaceHolderID="TitleContent" runat="server">Purchase Return</asp:Content>
 

@@ -7,6 +7,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope>
     Public Class printpurchasereturn_aspx
         Inherits Global.printPurchaseReturn
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' This text starts with the quote and tag close for the href that RenderHead leaves open.

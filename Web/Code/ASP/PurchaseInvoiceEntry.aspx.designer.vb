@@ -9,9 +9,9 @@ Namespace ASP
     <CompilerGlobalScope>
     Public Class purchaseinvoiceentry_aspx
         Inherits Global.PurchaseInvoiceEntry
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
-        Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
         Private Shared __PageInspector_SetTraceDataMethod As MethodInfo = __PageInspector_LoadHelper("SetTraceData")
 
@@ -19,7 +19,6 @@ Namespace ASP
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/PurchaseInvoiceEntry.aspx"
             If Not __initialized Then
-                __stringResource = Me.ReadStringResource()
                 Dim dependencies As String() = New String(3) {}
                 dependencies(0) = "~/PurchaseInvoiceEntry.aspx"
                 dependencies(1) = "~/MasterPages/Site.master"
@@ -1367,7 +1366,6 @@ Namespace ASP
         <DebuggerNonUserCode>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(__stringResource, 0)
             __BuildControlTree(Me)
             Me.AddWrappedFileDependencies(__fileDependencies)
             Me.Request.ValidateInput()
