@@ -1,4 +1,4 @@
-<%@ Page Title="Search" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="Search.aspx.vb" Inherits="SearchPage" %>
+<%@ Page Title="Search" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="Search.aspx.vb" Inherits="SearchPage" %>
 
 <asp:Content ID="SearchTitle" ContentPlaceHolderID="TitleContent" runat="server">Search</asp:Content>
 <asp:Content ID="SearchMain" ContentPlaceHolderID="MainContent" runat="server">

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeFile="Index.aspx.vb" Inherits="Help_IndexPage" Title="Help & Guide" %>
+<%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="Index.aspx.vb" Inherits="Help_IndexPage" Title="Help & Guide" %>
 
 <asp:Content ContentPlaceHolderID="TitleContent" runat="server">Help &amp; Guide</asp:Content>
 

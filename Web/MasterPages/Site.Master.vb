@@ -263,12 +263,12 @@ Public Class SiteMaster
         ' Values are written with the invariant culture so Integer.TryParse in the change handler
         ' reads them back unchanged.
         For Each branchAccess In currentUser.AccessibleBranches.OrderBy(Function(item) item.BranchName)
-            ddlBranchSwitcher.Items.Add(New ListItem(branchAccess.BranchName, branchAccess.BranchId.ToString(Globalization.CultureInfo.InvariantCulture)))
+            ddlBranchSwitcher.Items.Add(New ListItem(branchAccess.BranchName, branchAccess.BranchId.ToString(System.Globalization.CultureInfo.InvariantCulture)))
         Next
 
         ' If the user's current BranchId is not in the accessible list, nothing is selected here
         ' and the list shows its first item.
-        Dim selectedItem = ddlBranchSwitcher.Items.FindByValue(currentUser.BranchId.ToString(Globalization.CultureInfo.InvariantCulture))
+        Dim selectedItem = ddlBranchSwitcher.Items.FindByValue(currentUser.BranchId.ToString(System.Globalization.CultureInfo.InvariantCulture))
         If selectedItem IsNot Nothing Then
             ddlBranchSwitcher.ClearSelection()
             selectedItem.Selected = True
@@ -671,7 +671,7 @@ Public Class SiteMaster
         End If
 
         Dim currentRequestPath = ResolveAppRelativeRequestUrl(Request.RawUrl)
-        Dim storedCurrentUrl = Convert.ToString(Context.Session(BreadcrumbCurrentUrlKey), Globalization.CultureInfo.InvariantCulture)
+        Dim storedCurrentUrl = Convert.ToString(Context.Session(BreadcrumbCurrentUrlKey), System.Globalization.CultureInfo.InvariantCulture)
 
         If String.IsNullOrWhiteSpace(currentRequestPath) Then
             Return
@@ -691,7 +691,7 @@ Public Class SiteMaster
             Return String.Empty
         End If
 
-        Dim previousPageUrl = Convert.ToString(Context.Session(BreadcrumbPreviousUrlKey), Globalization.CultureInfo.InvariantCulture)
+        Dim previousPageUrl = Convert.ToString(Context.Session(BreadcrumbPreviousUrlKey), System.Globalization.CultureInfo.InvariantCulture)
         Dim currentRequestPath = ResolveAppRelativeRequestUrl(Request.RawUrl)
         ' A remembered page equal to the current one is ignored, so the back link never points at
         ' the page the user is already on.

@@ -19,7 +19,6 @@ Public Class default_aspx
         Me.AppRelativeVirtualPath = "~/Default.aspx"
         ' Edits to the listed files trigger recompilation of the page.
         If Not initialized Then
-            stringResource = Me.ReadStringResource()
             Dim dependencies(1) As String
             dependencies(0) = "~/Default.aspx"
             dependencies(1) = "~/Default.aspx.vb"
@@ -88,7 +87,6 @@ Public Class default_aspx
 
     Protected Overrides Sub FrameworkInitialize()
         MyBase.FrameworkInitialize()
-        Me.SetStringResourcePointer(stringResource, 0)
         BuildControlTree(Me)
         Me.AddWrappedFileDependencies(fileDependencies)
         ' Turns on request validation for later reads of request collections.

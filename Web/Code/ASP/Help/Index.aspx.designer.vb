@@ -108,8 +108,8 @@ Namespace ASP
         Public Sub __DataBind__control5(ByVal sender As Object, ByVal e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Dim container As RepeaterItem = CType(literal.BindingContainer, RepeaterItem)
-            literal.SetDataBoundString(0, Convert.ToString(Me.Eval("Title"), Globalization.CultureInfo.CurrentCulture))
-            literal.SetDataBoundString(1, Convert.ToString(Me.Eval("Description"), Globalization.CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, Convert.ToString(Me.Eval("Title"), System.Globalization.CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(1, Convert.ToString(Me.Eval("Description"), System.Globalization.CultureInfo.CurrentCulture))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -150,8 +150,8 @@ Namespace ASP
         Public Sub __DataBind__control10(ByVal sender As Object, ByVal e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Dim container As RepeaterItem = CType(literal.BindingContainer, RepeaterItem)
-            literal.SetDataBoundString(0, Convert.ToString(Me.Eval("Title"), Globalization.CultureInfo.CurrentCulture))
-            literal.SetDataBoundString(1, Convert.ToString(Me.Eval("Summary"), Globalization.CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, Convert.ToString(Me.Eval("Title"), System.Globalization.CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(1, Convert.ToString(Me.Eval("Summary"), System.Globalization.CultureInfo.CurrentCulture))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -183,7 +183,7 @@ Namespace ASP
         Public Sub __DataBind__control15(ByVal sender As Object, ByVal e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Dim container As RepeaterItem = CType(literal.BindingContainer, RepeaterItem)
-            literal.SetDataBoundString(0, Convert.ToString(container.DataItem, Globalization.CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, Convert.ToString(container.DataItem, System.Globalization.CultureInfo.CurrentCulture))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -274,7 +274,7 @@ Namespace ASP
         Public Sub __DataBind__control23(ByVal sender As Object, ByVal e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Dim container As RepeaterItem = CType(literal.BindingContainer, RepeaterItem)
-            literal.SetDataBoundString(0, Convert.ToString(container.DataItem, Globalization.CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, Convert.ToString(container.DataItem, System.Globalization.CultureInfo.CurrentCulture))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -365,7 +365,7 @@ Namespace ASP
         Public Sub __DataBind__control31(ByVal sender As Object, ByVal e As EventArgs)
             Dim literal As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Dim container As RepeaterItem = CType(literal.BindingContainer, RepeaterItem)
-            literal.SetDataBoundString(0, Convert.ToString(container.DataItem, Globalization.CultureInfo.CurrentCulture))
+            literal.SetDataBoundString(0, Convert.ToString(container.DataItem, System.Globalization.CultureInfo.CurrentCulture))
         End Sub
 
         <DebuggerNonUserCode()>

@@ -1,0 +1,25 @@
+Imports System.Web.Security
+
+''' <summary>
+''' Sign-in page. The user name and password go to AuthService.SignIn; a signed-in user goes on to
+''' the ReturnUrl, or to the forms defaultUrl (~/Dashboard/Home.aspx) when none is given.
+''' </summary>
+Partial Class Account_Login
+    Inherits BasePage
+
+    Private ReadOnly _authService As New AuthService()
+
+    Protected Sub btnLogin_Click(sender As Object, e As EventArgs) Handles btnLogin.Click
+        If Not Page.IsValid Then
+            Return
+        End If
+
+        If Not _authService.SignIn(txtUserName.Text.Trim(), txtPassword.Text, chkRememberMe.Checked) Then
+            lblMessage.Text = "Invalid username or password."
+            Return
+        End If
+
+        Response.Redirect(FormsAuthentication.GetRedirectUrl(txtUserName.Text.Trim(), chkRememberMe.Checked), False)
+        Context.ApplicationInstance.CompleteRequest()
+    End Sub
+End Class
