@@ -1,8 +1,6 @@
-Imports System.Web.Security
-
 ''' <summary>
 ''' Sign-in page. The user name and password go to AuthService.SignIn; a signed-in user goes on to
-''' the ReturnUrl, or to the forms defaultUrl (~/Dashboard/Home.aspx) when none is given.
+''' the ReturnUrl, or to ~/Dashboard/Home.aspx when none is given.
 ''' </summary>
 Partial Class Account_Login
     Inherits BasePage
@@ -19,7 +17,13 @@ Partial Class Account_Login
             Return
         End If
 
-        Response.Redirect(FormsAuthentication.GetRedirectUrl(txtUserName.Text.Trim(), chkRememberMe.Checked), False)
+        ' Only a path on this site is followed; anything else goes to the dashboard.
+        Dim returnUrl As String = Request.QueryString("ReturnUrl")
+        If String.IsNullOrWhiteSpace(returnUrl) OrElse Not returnUrl.StartsWith("/", StringComparison.Ordinal) OrElse returnUrl.StartsWith("//", StringComparison.Ordinal) Then
+            returnUrl = "~/Dashboard/Home.aspx"
+        End If
+
+        Response.Redirect(returnUrl, False)
         Context.ApplicationInstance.CompleteRequest()
     End Sub
 End Class
