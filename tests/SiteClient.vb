@@ -75,14 +75,19 @@ Public Class SiteClient
         Return fields(FieldName(fields.Keys, nameEnd))
     End Function
 
-    Private Function Send(target As String, body As String) As String
+    ''' <summary>Posts a JSON body to a path (the AI help endpoints).</summary>
+    Public Function PostJson(path As String, json As String) As String
+        Return Send(BaseUrl & path, json, "application/json")
+    End Function
+
+    Private Function Send(target As String, body As String, Optional contentType As String = "application/x-www-form-urlencoded") As String
         Dim request = CType(WebRequest.Create(target), HttpWebRequest)
         request.CookieContainer = _cookies
         request.AllowAutoRedirect = True
         request.Timeout = 120000
         If body IsNot Nothing Then
             request.Method = "POST"
-            request.ContentType = "application/x-www-form-urlencoded"
+            request.ContentType = contentType
             Dim bytes = Encoding.UTF8.GetBytes(body)
             Using stream = request.GetRequestStream()
                 stream.Write(bytes, 0, bytes.Length)
