@@ -116,6 +116,7 @@ case "${1:-start}" in
         fi
         start_site
         echo "$URL"
+        echo "first sign-in: admin / admin123 (README: Start)"
         ;;
     stop)
         stop_all
