@@ -320,8 +320,10 @@ Public Class LegacyModeFixture
         WaitForSignIn("admin", "admin123")
     End Sub
 
-    ' The site restarts when web.config changes; wait until the given sign-in works there.
+    ' The site restarts when web.config changes (a request that comes while it unloads can hang, hence
+    ' the pause); wait until the given sign-in works there.
     Private Shared Sub WaitForSignIn(userName As String, password As String)
+        Thread.Sleep(3000)
         For attempt = 1 To 120
             Try
                 SiteClient.SignedIn(userName, password)
