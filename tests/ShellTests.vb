@@ -203,8 +203,8 @@ Public Class ShellTests
     Private Shared Sub AddInvoice(invoiceType As Integer, total As Decimal, customerName As String)
         Using connection = DatabaseFactory.CreateConnection()
             connection.Open()
-            Using command As New SqlCommand("INSERT INTO Invoice01 (EnterpriseId, BranchId, Id, SerialId, [Date], InvoiceType, CustomerName, GrossAmountTotal, Total, NetAmount, LoginId, EntryTime, Deleted) " &
-                                            "SELECT 0, 0, ISNULL(MAX(Id), 0) + 1, ISNULL(MAX(Id), 0) + 1, @Date, @InvoiceType, @CustomerName, @Total, @Total, @Total, 1, @Date, 0 FROM Invoice01 WHERE EnterpriseId = 0", connection)
+            Using command As New SqlCommand("INSERT INTO Invoice01 (EnterpriseId, BranchId, Id, SerialId, [Date], InvoiceType, CustomerName, GrossAmountTotal, ProductWiseDiscountTotal, Discount, Total, NetAmount, CashReceived, Payment, Balance, LoginId, EntryTime, Deleted) " &
+                                            "SELECT 0, 0, ISNULL(MAX(Id), 0) + 1, ISNULL(MAX(Id), 0) + 1, @Date, @InvoiceType, @CustomerName, @Total, 0, 0, @Total, @Total, @Total, @Total, 0, 1, @Date, 0 FROM Invoice01 WHERE EnterpriseId = 0", connection)
                 command.Parameters.AddWithValue("@Date", DateTime.Now)
                 command.Parameters.AddWithValue("@InvoiceType", invoiceType)
                 command.Parameters.AddWithValue("@CustomerName", customerName)
