@@ -33,7 +33,6 @@ Public Class printsalesinvoice_aspx
         ' later instance. The block takes no lock, so concurrent first requests may each run it
         ' before the flag is set.
         If Not __initialized Then
-            __stringResource = Me.ReadStringResource()
             ' VB sizes arrays by upper bound, so dependencies(1) holds two paths, at indexes 0 and
             ' 1.
             Dim dependencies(1) As String
@@ -159,9 +158,7 @@ Public Class printsalesinvoice_aspx
     End Function
 
     ''' <summary>
-    ''' Writes the head in a fixed order: meta, title, a favicon link, then 4171 bytes of static
-    ''' markup taken from the page's string resource at offset 0. The resource pointer is set in
-    ''' FrameworkInitialize, so rendering before that has nothing to read from.
+    ''' Writes the head in a fixed order: meta, title, then a favicon link.
     ''' </summary>
     Private Sub __Render__control3(ByVal __w As HtmlTextWriter, ByVal parameterContainer As Control)
         Me.__PageInspector_EndRenderTracing(New Object() {__w})
@@ -176,7 +173,6 @@ Public Class printsalesinvoice_aspx
         __w.Write(Me.ResolveClientUrl("~/Content/fav.ico"))
         Me.__PageInspector_EndRenderTracing(New Object() {__w})
         Me.__PageInspector_BeginRenderTracing(New Object() {__w, "/printSalesInvoice.aspx", 358, 4171, True})
-        Me.WriteUTF8ResourceString(__w, 0, 4171, True)
         Me.__PageInspector_EndRenderTracing(New Object() {__w})
         Me.__PageInspector_BeginRenderTracing(New Object() {__w, "/printSalesInvoice.aspx", 4529, 7, False})
     End Sub
@@ -1150,15 +1146,12 @@ Public Class printsalesinvoice_aspx
     End Sub
 
     ''' <summary>
-    ''' Order matters here: base setup, then the resource pointer, then the control tree, then file
+    ''' Order matters here: base setup, then the control tree, then file
     ''' dependencies, then input validation.
     ''' </summary>
     <DebuggerNonUserCode()>
     Protected Overrides Sub FrameworkInitialize()
         MyBase.FrameworkInitialize()
-        ' The shared string resource must be attached before the tree is built and rendered,
-        ' because WriteUTF8ResourceString in the head renderer reads from this pointer.
-        Me.SetStringResourcePointer(__stringResource, 0)
         Me.__BuildControlTree(Me)
         ' Ties the page to the .aspx and .vb files listed in the constructor, so a change to
         ' either file causes the page to be rebuilt.

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="CustomerFollowUps.aspx.vb" Inherits="CustomerFollowUpsPage" Title="Customer Follow Up" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="CustomerFollowUps.aspx.vb" Inherits="CustomerFollowUpsPage" Title="Customer Follow Up" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="FollowUpTitleContent" ContentPlaceHolderID="TitleContent" runat="server">Customer Follow Up</asp:Content>
 

@@ -1,4 +1,4 @@
-<%@ Page Title="Loyalty Balance Inquiry" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="LoyaltyBalanceInquiry.aspx.vb" Inherits="LoyaltyBalanceInquiryPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Loyalty Balance Inquiry" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="LoyaltyBalanceInquiry.aspx.vb" Inherits="LoyaltyBalanceInquiryPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="LoyaltyBalanceTitle" ContentPlaceHolderID="TitleContent" runat="server">Loyalty Balance Inquiry</asp:Content>
 <asp:Content ID="LoyaltyBalanceMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="CustomerFollowUpEntry.aspx.vb" Inherits="CustomerFollowUpEntryPage" Title="Customer Follow Up Entry" MaintainScrollPositionOnPostBack="True" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="CustomerFollowUpEntry.aspx.vb" Inherits="CustomerFollowUpEntryPage" Title="Customer Follow Up Entry" MaintainScrollPositionOnPostBack="True" %>
 
 <asp:Content ID="FollowUpEntryTitleContent" ContentPlaceHolderID="TitleContent" runat="server">Customer Follow Up Entry</asp:Content>
 <asp:Content ID="FollowUpEntryMainContent" ContentPlaceHolderID="MainContent" runat="server">

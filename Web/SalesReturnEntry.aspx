@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="SalesReturnEntry.aspx.vb" Inherits="SalesReturnEntry" MaintainScrollPositionOnPostBack="true" EnableViewState="true" ViewStateMode="Enabled" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="SalesReturnEntry.aspx.vb" Inherits="SalesReturnEntry" MaintainScrollPositionOnPostBack="true" EnableViewState="true" ViewStateMode="Enabled" %>
 
 <asp:Content ID="Content3" ContentPlaceHolderID="TitleContent" runat="server">
     Sales Return

@@ -20,11 +20,10 @@ Namespace ASP
         Public Sub New()
             MyBase.New()
             Me.AppRelativeVirtualPath = "~/Transactions.aspx"
-            ' Runs once per type. The string resource and the dependency list live in Shared
-            ' fields and are reused by every request's instance. Because the master page and both
+            ' Runs once per type. The dependency list lives in a Shared
+            ' field and is reused by every request's instance. Because the master page and both
             ' code files are listed, editing any of them recompiles this page.
             If Not transactions_aspx.__initialized Then
-                transactions_aspx.__stringResource = Me.ReadStringResource()
                 Dim dependencies(3) As String
                 dependencies(0) = "~/Transactions.aspx"
                 dependencies(1) = "~/MasterPages/Site.master"
@@ -758,7 +757,6 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(transactions_aspx.__stringResource, 0)
             ' The control tree is built here, before Init, so every control exists when view state
             ' and posted values are loaded.
             Me.__BuildControlTree(Me)

@@ -18,7 +18,6 @@ Namespace ASP
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/SalesReturns.aspx"
             If Not __initialized Then
-                __stringResource = Me.ReadStringResource()
                 Dim dependencies(3) As String
                 dependencies(0) = "~/SalesReturns.aspx"
                 dependencies(1) = "~/MasterPages/Site.master"
@@ -452,7 +451,6 @@ Namespace ASP
         <DebuggerNonUserCode>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(__stringResource, 0)
             __BuildControlTree(Me)
             Me.AddWrappedFileDependencies(__fileDependencies)
             Me.Request.ValidateInput()
