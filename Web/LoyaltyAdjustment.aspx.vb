@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.Web.UI.WebControls
 
-Partial Class LoyaltyAdjustmentPage
+Public Class LoyaltyAdjustmentPage
     Inherits AuthenticatedPage
 
     Protected WithEvents lblMessage As Label

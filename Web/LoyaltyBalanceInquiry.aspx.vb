@@ -1,7 +1,7 @@
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 
-Partial Class LoyaltyBalanceInquiryPage
+Partial Public Class LoyaltyBalanceInquiryPage
     Inherits AuthenticatedPage
 
     Protected WithEvents txtKeyword As TextBox

@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.Web.UI.WebControls
 
-Partial Class LoyaltyLedgerPage
+Public Class LoyaltyLedgerPage
     Inherits AuthenticatedPage
 
     Protected WithEvents txtFromDate As TextBox

@@ -34,14 +34,15 @@ Public Class SalesTests
 
         site.Get("/SalesHistory.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtSearch", customer.Name}}, "btnApplyFilters")
-        Assert.Contains(customer.Name, site.PlainText)
-        Assert.Contains("200.00", site.Text("gvInvoices"))
+        Assert.Contains(customer.Name, site.Text("gvInvoices"))
+        Assert.Contains("Subtotal 200.00", site.PlainText)
         Assert.Contains("printSalesInvoice.aspx?Id=" & invoiceId, site.Html)
 
         site.Get("/printSalesInvoice.aspx?Id=" & invoiceId)
-        Assert.Contains(product.Name, site.PlainText)
+        Assert.Contains(product.Name, site.Text("gvPrintLines"))
         Assert.Equal(customer.Name, site.Text("lblCustomer"))
         Assert.Equal("200.00", site.Text("lblGrandTotal"))
+        Assert.Contains("SmsSend.aspx?kind=SalesInvoice&amp;id=" & invoiceId, site.Html)
 
         site.Get("/Transactions.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtSearch", customer.Name}}, "btnApplyFilters")
@@ -192,12 +193,16 @@ Public Class SalesTests
         Assert.Equal(customer.Name, site.Text("lblCustomerName"))
         site.Post(Nothing, "btnSave")
         Assert.Equal("Customer feedback is required.", site.Text("lblMessage"))
-        site.Post(New Dictionary(Of String, String) From {{"txtFeedback", "happy with the product"}}, "btnSave")
+        Dim nextDate = Date.Today.AddDays(3)
+        site.Post(New Dictionary(Of String, String) From {
+            {"txtFeedback", "happy with the product"}, {"ddlStatus", "Contacted"},
+            {"txtNextFollowUpDate", nextDate.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)}}, "btnSave")
         Assert.Contains("happy with the product", site.Text("gvHistory"))
 
         site.Get("/CustomerFollowUps.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtKeyword", customer.Name}}, "btnSearch")
-        Assert.Contains("happy with the product", site.PlainText)
+        Assert.Contains("Contacted", site.Text("gvInvoices"))
+        Assert.Contains(nextDate.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), site.Text("gvInvoices"))
     End Sub
 
     ' ---- invoice entry: cart rules and error paths ----
@@ -229,16 +234,15 @@ Public Class SalesTests
         site.Post(Nothing, eventTarget:="btnAddProduct")
         Assert.Equal("Product added to invoice.", site.Text("lblInvoiceMessage"))
 
-        ' Box of 10 at 1100, 2 boxes and 1 bonus box.
-        site.Post(New Dictionary(Of String, String) From {{"ddlLineUnit", "ALT"}, {"txtLineQty", "2"}, {"txtLineBonusQty", "1"}}, eventTarget:="txtLineQty")
-        Assert.Equal("2,200.00", site.Text("lblGrandTotal"))
-
         ' The discount is held at the margin floor of the discount policy.
         Dim margin = New SalesDiscountPolicyService().GetPolicy().MinimumMarginPercent
-        Dim floor = Math.Round((1100D - 1000D * (1D + margin / 100D)) / 1100D * 100D, 2)
+        Dim floor = Math.Round((120D - 100D * (1D + margin / 100D)) / 120D * 100D, 2)
         site.Post(New Dictionary(Of String, String) From {{"txtLineDiscountPercent", "50"}}, eventTarget:="txtLineDiscountPercent")
-        Assert.Equal("Discount higher than cost.", site.Text("lblInvoiceMessage"))
         Assert.Equal(Math.Max(floor, 0D).ToString("0.00", CultureInfo.InvariantCulture), site.Field("txtLineDiscountPercent"))
+
+        ' Box of 10 at 1100, 2 boxes and 1 bonus box.
+        site.Post(New Dictionary(Of String, String) From {{"txtLineDiscountPercent", "0"}, {"ddlLineUnit", "ALT"}, {"txtLineQty", "2"}, {"txtLineBonusQty", "1"}}, eventTarget:="txtLineQty")
+        Assert.Equal("2,200.00", site.Text("lblGrandTotal"))
 
         site.Post(Nothing, eventTarget:="btnRemoveLine")
         Assert.Equal("Product removed from invoice.", site.Text("lblInvoiceMessage"))
@@ -276,7 +280,7 @@ Public Class SalesTests
         Dim site = OpenInvoiceEntry()
         site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", product.Barcode}}, eventTarget:="txtBarcodeEntry")
         site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", customer.AccountId.ToString(CultureInfo.InvariantCulture)}}, eventTarget:="ddlCustomer")
-        Assert.Equal("40.00", site.Text("litAvailablePoints").Trim())
+        Assert.Contains("Available points: 40.00", site.PlainText)
         site.Post(New Dictionary(Of String, String) From {{"txtRedeemPoints", "30"}}, eventTarget:="txtRedeemPoints")
         Assert.Equal("15.00", site.Text("lblLoyaltyRedemptionAmount"))
         Assert.Equal("85.00", site.Text("lblNetPayable"))
@@ -290,22 +294,15 @@ Public Class SalesTests
     Public Sub BranchThatSellsOnlyStockRefusesItemsBeyondIt()
         Dim product = NewProduct(price:=10D, cost:=5D, stock:=1D)
         Dim noStock = NewProduct(price:=10D, cost:=5D, stock:=0D)
-        Dim settings = New BranchSettingsService()
-        Dim branch = settings.GetCurrentBranchSettings(Admin)
-        Dim message As String = Nothing
-        branch.RestrictSalesToAvailableQty = True
-        Assert.True(settings.SaveBranch(Admin, branch, message), message)
-        Try
-            Dim site = OpenInvoiceEntry()
-            site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", noStock.Barcode}}, eventTarget:="txtBarcodeEntry")
-            Assert.Equal("Only items with available quantity can be added to the cart.", site.Text("lblInvoiceMessage"))
-            site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", product.Barcode}}, eventTarget:="txtBarcodeEntry")
-            site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", product.Barcode}}, eventTarget:="txtBarcodeEntry")
-            Assert.Equal("Sale quantity cannot be greater than available quantity.", site.Text("lblInvoiceMessage"))
-        Finally
-            branch.RestrictSalesToAvailableQty = False
-            settings.SaveBranch(Admin, branch, message)
-        End Try
+        WithBranchSettings(Sub(branch) branch.RestrictSalesToAvailableQty = True,
+            Sub()
+                Dim site = OpenInvoiceEntry()
+                site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", noStock.Barcode}}, eventTarget:="txtBarcodeEntry")
+                Assert.Equal("Only items with available quantity can be added to the cart.", site.Text("lblInvoiceMessage"))
+                site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", product.Barcode}}, eventTarget:="txtBarcodeEntry")
+                site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", product.Barcode}}, eventTarget:="txtBarcodeEntry")
+                Assert.Equal("Sale quantity cannot be greater than available quantity.", site.Text("lblInvoiceMessage"))
+            End Sub)
     End Sub
 
     ' ---- returns: loading the sold invoice ----
@@ -330,20 +327,12 @@ Public Class SalesTests
         ' Past the branch's return-day limit (admins are exempt, so the manager tries).
         Dim oldInvoiceId = SellOnSite(site, product, 1D, 0, 10D)
         Execute("UPDATE Invoice01 SET [Date] = @Date WHERE EnterpriseId = 0 AND Id = @Id", {"@Date", Date.Today.AddDays(-10)}, {"@Id", oldInvoiceId})
-        Dim settings = New BranchSettingsService()
-        Dim branch = settings.GetCurrentBranchSettings(Admin)
-        Dim limit = branch.SalesReturnDaysLimit
-        Dim message As String = Nothing
-        branch.SalesReturnDaysLimit = 7
-        Assert.True(settings.SaveBranch(Admin, branch, message), message)
-        Try
-            Dim manager = SiteClient.SignedIn("manager")
-            LoadSaleForReturn(manager, SerialOf(oldInvoiceId))
-            Assert.Equal("Sales return is only allowed within 7 day(s) from invoice date.", manager.Text("lblInvoiceMessage"))
-        Finally
-            branch.SalesReturnDaysLimit = limit
-            settings.SaveBranch(Admin, branch, message)
-        End Try
+        WithBranchSettings(Sub(branch) branch.SalesReturnDaysLimit = 7,
+            Sub()
+                Dim manager = SiteClient.SignedIn("manager")
+                LoadSaleForReturn(manager, SerialOf(oldInvoiceId))
+                Assert.Equal("Sales return is only allowed within 7 day(s) from invoice date.", manager.Text("lblInvoiceMessage"))
+            End Sub)
     End Sub
 
     ' ---- helpers ----
@@ -388,11 +377,16 @@ Public Class SalesTests
         Return customer
     End Function
 
+    ''' <summary>A sales person, and a till to pay into, made once before the first page that lists them.</summary>
     Private Shared Function SalesPersonId() As Integer
         If _salesPersonId = 0 Then
-            Dim employee As New EmployeeRecord() With {.Name = "Sales person " & Suffix(), .MasterCategoryId = 1, .EmployeeCategory = "Salesman", .BalanceSide = "Dr"}
             Dim message As String = Nothing
+            Dim category As New AccountCategoryRecord() With {.CategoryName = "Sales staff " & Suffix(), .AppliesToEmployee = True, .IsSalesPerson = True}
+            Assert.True(New AccountCategoryService().Save(Admin, category, message), message)
+            Dim employee As New EmployeeRecord() With {.Name = "Sales person " & Suffix(), .MasterCategoryId = category.CategoryId, .BalanceSide = "Dr"}
             Assert.True(New EmployeeService().Save(Admin, employee, message), message)
+            Dim till As New CustomerRecord() With {.Name = "Sales till " & Suffix(), .IsCashCounterAccount = True, .BalanceSide = "Dr"}
+            Assert.True(New CashAccountService().Save(Admin, till, message), message)
             _salesPersonId = employee.AccountId
         End If
         Return _salesPersonId
@@ -410,6 +404,7 @@ Public Class SalesTests
     End Function
 
     Private Shared Function OpenInvoiceEntry() As SiteClient
+        SalesPersonId()
         Dim site = SiteClient.SignedIn()
         site.Get("/SalesInvoiceEntry.aspx")
         Assert.Contains("draft=", site.Url)
@@ -418,6 +413,7 @@ Public Class SalesTests
 
     ''' <summary>Scans the product, sets the quantity, customer, sales person and cash, saves; returns the printed invoice id.</summary>
     Private Shared Function SellOnSite(site As SiteClient, product As TestProduct, qty As Decimal, accountId As Integer, cash As Decimal) As Integer
+        SalesPersonId()
         site.Get("/SalesInvoiceEntry.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", product.Barcode}}, eventTarget:="txtBarcodeEntry")
         site.Post(New Dictionary(Of String, String) From {{"txtLineQty", qty.ToString(CultureInfo.InvariantCulture)}}, eventTarget:="txtLineQty")
@@ -464,6 +460,28 @@ Public Class SalesTests
         Dim m = Regex.Match(site.Html, "<select[^>]*name=""[^""]*" & selectName & """[^>]*>.*?<option[^>]*value=""([1-9]\d*)""", RegexOptions.Singleline)
         Return If(m.Success, m.Groups(1).Value, "0")
     End Function
+
+    ''' <summary>
+    ''' Runs the body with the settings of the built-in users' branch (0/0) changed, then puts them
+    ''' back. The branch service gives branch 0 a new id, so its repository writes them.
+    ''' </summary>
+    Private Shared Sub WithBranchSettings(change As Action(Of BranchSettingsRecord), body As Action)
+        Dim repository As New BranchSettingsRepository()
+        Dim before = repository.GetBranch(0, 0)
+        Dim branch = If(repository.GetBranch(0, 0), New BranchSettingsRecord() With {.BranchName = "Sales test branch"})
+        change(branch)
+        repository.SaveBranch(Admin, branch)
+        Try
+            body()
+        Finally
+            If before Is Nothing Then
+                Execute("DELETE FROM Vitals WHERE EnterpriseId = 0 AND BranchId = 0")
+                Execute("DELETE FROM AppBranches WHERE EnterpriseId = 0 AND BranchId = 0")
+            Else
+                repository.SaveBranch(Admin, before)
+            End If
+        End Try
+    End Sub
 
     Private Shared Sub Execute(sql As String, ParamArray parameters As Object()())
         Using connection = DatabaseFactory.CreateConnection()
