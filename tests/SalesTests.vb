@@ -113,6 +113,13 @@ Public Class SalesTests
         Dim invoiceId = SellOnSite(site, product, 1D, 0, 20D)
         Dim serial = SerialOf(invoiceId).ToString(CultureInfo.InvariantCulture)
 
+        ' Deleting needs SALES_VOID, which the manager lacks.
+        Dim manager = SiteClient.SignedIn("manager")
+        manager.Get("/SalesHistory.aspx")
+        manager.Post(New Dictionary(Of String, String) From {{"txtSearch", serial}}, "btnApplyFilters")
+        Assert.Contains("printSalesInvoice.aspx?Id=", manager.Html)
+        Assert.DoesNotContain("btnDeleteInvoice", manager.Html)
+
         site.Get("/SalesHistory.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtSearch", serial}}, "btnApplyFilters")
         site.Post(Nothing, eventTarget:="btnDeleteInvoice")
@@ -233,6 +240,9 @@ Public Class SalesTests
         site.Post(New Dictionary(Of String, String) From {{"txtProductSearch", product.Name}}, "btnSearchProducts")
         site.Post(Nothing, eventTarget:="btnAddProduct")
         Assert.Equal("Product added to invoice.", site.Text("lblInvoiceMessage"))
+        ' The cart is the draft named in the address, so reopening it shows the line again.
+        site.Get(site.Url)
+        Assert.Contains(product.Name, site.Text("gvInvoiceLines"))
 
         ' The discount is held at the margin floor of the discount policy.
         Dim margin = New SalesDiscountPolicyService().GetPolicy().MinimumMarginPercent
