@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.Text.RegularExpressions
@@ -12,16 +11,6 @@ Public Class SalesTests
     Private Shared ReadOnly Admin As UserIdentity = New UserRepository().FindByUserName("admin", False)
     Private Shared ReadOnly Random As New Random()
     Private Shared _salesPersonId As Integer
-
-    Shared Sub New()
-        ' The runner runs in its own process config (-noappdomain), so the App.config's
-        ' SysConnection is added for the services these tests call.
-        If ConfigurationManager.ConnectionStrings("SysConnection") Is Nothing Then
-            Dim config = ConfigurationManager.OpenExeConfiguration(GetType(SalesTests).Assembly.Location)
-            Dim setting = config.ConnectionStrings.ConnectionStrings("SysConnection")
-            ConfigurationManager.ConnectionStrings.Add(New ConnectionStringSettings(setting.Name, setting.ConnectionString, setting.ProviderName))
-        End If
-    End Sub
 
     ' ---- jobs through the site ----
 
