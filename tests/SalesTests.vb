@@ -423,6 +423,8 @@ Public Class SalesTests
         Dim printId = Regex.Match(site.Url, "printId=(\d+)")
         Assert.True(printId.Success, site.Text("lblInvoiceMessage"))
         Assert.Equal("Invoice saved successfully.", site.Text("lblInvoiceMessage"))
+        ' The saved page opens the print.
+        Assert.Contains("window.open('/printSalesInvoice.aspx?Id=" & printId.Groups(1).Value & "&", site.Html)
         Return Integer.Parse(printId.Groups(1).Value, CultureInfo.InvariantCulture)
     End Function
 
