@@ -52,7 +52,7 @@ Public Class SiteClient
         End If
         Dim action = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value)
         Dim target = New Uri(New Uri(Url), If(action = String.Empty, Url, action)).ToString()
-        Dim body = String.Join("&", fields.Select(Function(f) Uri.EscapeDataString(f.Key) & "=" & Uri.EscapeDataString(If(f.Value, String.Empty))))
+        Dim body = String.Join("&", fields.Select(Function(f) WebUtility.UrlEncode(f.Key) & "=" & WebUtility.UrlEncode(If(f.Value, String.Empty))))
         Return Send(target, body)
     End Function
 
@@ -75,14 +75,19 @@ Public Class SiteClient
         Return fields(FieldName(fields.Keys, nameEnd))
     End Function
 
-    Private Function Send(target As String, body As String) As String
+    ''' <summary>Posts a JSON body to a path (the AI help endpoints).</summary>
+    Public Function PostJson(path As String, json As String) As String
+        Return Send(BaseUrl & path, json, "application/json")
+    End Function
+
+    Private Function Send(target As String, body As String, Optional contentType As String = "application/x-www-form-urlencoded") As String
         Dim request = CType(WebRequest.Create(target), HttpWebRequest)
         request.CookieContainer = _cookies
         request.AllowAutoRedirect = True
         request.Timeout = 120000
         If body IsNot Nothing Then
             request.Method = "POST"
-            request.ContentType = "application/x-www-form-urlencoded"
+            request.ContentType = contentType
             Dim bytes = Encoding.UTF8.GetBytes(body)
             Using stream = request.GetRequestStream()
                 stream.Write(bytes, 0, bytes.Length)
