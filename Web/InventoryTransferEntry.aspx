@@ -71,7 +71,7 @@
                                 </asp:TemplateField>
                                 <asp:TemplateField HeaderStyle-CssClass="grid-col-action" ItemStyle-CssClass="grid-col-action" HeaderText="">
                                     <ItemTemplate>
-                                        <asp:LinkButton ID="btnAddProduct" runat="server" OnClientClick='<%# String.Concat("document.getElementById(""", hidSelectedToBranch.ClientID, """).value=document.getElementById(""", ddlToBranch.ClientID, """).value; if(window.event){window.event.cancelBubble=true;} if(event&&event.stopPropagation){event.stopPropagation();}") %>' CommandName="AddProduct" CommandArgument="<%# Container.RowIndex %>" CssClass="icon-action icon-action-add" ToolTip="Add product" CausesValidation="false">
+                                        <asp:LinkButton ID="btnAddProduct" runat="server" OnClientClick='<%# String.Concat("document.getElementById(""", hidSelectedToBranch.ClientID, """).value=document.getElementById(""", ddlToBranch.ClientID, """).value; if(window.event){window.event.cancelBubble=true;} if(event&&event.stopPropagation){event.stopPropagation();}") %>' CommandName="AddProduct" CommandArgument="<%# CType(Container, GridViewRow).RowIndex %>" CssClass="icon-action icon-action-add" ToolTip="Add product" CausesValidation="false">
                                             <svg viewBox="0 0 24 24" focusable="false" aria-hidden="true"><path d="M19 11H13V5h-2v6H5v2h6v6h2v-6h6z"></path></svg>
                                         </asp:LinkButton>
                                     </ItemTemplate>

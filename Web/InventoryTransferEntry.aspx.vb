@@ -145,7 +145,7 @@ Public Class InventoryTransferEntry
         UpdateTotals(draftLines)
         RestoreSelectedBranchSelection()
         PersistedSelectedToBranch = ResolveSelectedBranchValue()
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "inventoryTransferRestoreBranch", "restoreTransferBranchSelection();", True)
+        ClientScript.RegisterStartupScript(Me.GetType(), "inventoryTransferRestoreBranch", "restoreTransferBranchSelection();", True)
 
         MyBase.OnPreRender(e)
     End Sub

@@ -465,7 +465,7 @@ Partial Public Class PurchaseInvoiceEntry
         End If
 
         ShowMessage("Purchase invoice saved successfully. Invoice #" & invoiceId.ToString(CultureInfo.InvariantCulture), False)
-        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "purchase-print", "window.open('" & ResolveClientUrl("~/printPurchaseInvoice.aspx?Id=" & invoiceId.ToString(CultureInfo.InvariantCulture)) & "', '_blank');", True)
+        ClientScript.RegisterStartupScript(Me.GetType(), "purchase-print", "window.open('" & ResolveClientUrl("~/printPurchaseInvoice.aspx?Id=" & invoiceId.ToString(CultureInfo.InvariantCulture)) & "', '_blank');", True)
     End Sub
 
     Private Function GetDraftId() As String

@@ -218,7 +218,7 @@ Public Class PurchaseTests
         c.Get("/DamageItems.aspx")
         Assert.Contains("DamageItemEntry.aspx?Id=" & damageId & """", c.Html)
         c.Get("/DamageItemEntry.aspx?Id=" & damageId)
-        Assert.Equal("2.00", c.Field("txtQty"))
+        Assert.Equal("2", c.Field("txtQty"))
         c.Post(Fields("txtDeleteReason", " "), button:="btnDelete")
         Assert.Equal("Delete reason is required.", c.Text("lblMessage"))
         c.Post(Fields("txtDeleteReason", "Counted twice"), button:="btnDelete")
@@ -236,7 +236,7 @@ Public Class PurchaseTests
         c.Post(Fields("txtProductSearch", product.Tag), button:="btnSearchProducts")
         c.Post(Nothing, eventTarget:="btnAddProduct")
         c.Post(Fields("txtQty", "0"), eventTarget:="txtQty")
-        Assert.Equal("1.00", c.Field("txtQty"))
+        Assert.Equal("1", c.Field("txtQty"))
         Dim message As String = Nothing
         Dim line As New DamageItemLineRecord With {.ProductId = product.Id, .Qty = 0D, .Rate = 10D}
         Assert.False(New DamageItemService().SaveDamage(Admin, 0, Date.Today, "", New List(Of DamageItemLineRecord) From {line}, 0, message))

@@ -74,6 +74,10 @@ Public Class InventoryTransferLineRecord
     ''' Filled when lines are loaded. Saving never writes it.
     ''' </summary>
     Public Property QtyOnHand As Decimal
+    ''' <summary>
+    ''' Set from the product when the line is added; the entry grid labels the line by it.
+    ''' </summary>
+    Public Property IsServiceItem As Boolean
 
     Public Sub New()
         Me.ProductName = String.Empty

@@ -69,7 +69,8 @@ Public Class InventoryTransferService
             .ExpiryDate = product.ExpiryDate,
             .Qty = 1D,
             .Rate = product.PurchasePrice,
-            .QtyOnHand = product.QtyOnHand
+            .QtyOnHand = product.QtyOnHand,
+            .IsServiceItem = product.IsServiceItem
         })
     End Sub
 
