@@ -16,7 +16,9 @@ Public Class PurchaseTests
         c.Get("/PurchaseInvoiceEntry.aspx")
         c.Post(Fields("txtBarcodeEntry", product.Barcode), eventTarget:="txtBarcodeEntry")
         Assert.Equal("Product added to purchase invoice.", c.Text("lblInvoiceMessage"))
-        c.Post(Fields("txtLineQty", "5", "txtLineRate", "12.50", "ddlSupplier", c.OptionValue("ddlSupplier", Data.Value.SupplierName)), button:="btnSaveInvoice")
+        Dim invoiceDate = Date.Today.AddDays(-1)
+        c.Post(Fields("txtLineQty", "5", "txtLineRate", "12.50", "txtLineDiscount", "0.50", "ddlSupplier", c.OptionValue("ddlSupplier", Data.Value.SupplierName),
+                      "txtInvoiceDate", invoiceDate.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), "txtPaymentBottom", "20"), button:="btnSaveInvoice")
 
         Dim invoiceId = Regex.Match(c.Url, "printId=(\d+)").Groups(1).Value
         Assert.Equal("Purchase invoice saved successfully. Invoice #" & invoiceId, c.Text("lblInvoiceMessage"))
@@ -25,7 +27,11 @@ Public Class PurchaseTests
 
         c.Get("/printPurchaseInvoice.aspx?Id=" & invoiceId)
         Assert.Equal(Data.Value.SupplierName, c.Text("lblCustomer"))
-        Assert.Equal("62.50", c.Text("lblGrandTotal"))
+        Assert.Equal(invoiceDate.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture), c.Text("lblInvoiceDate"))
+        Assert.Equal("2.50", c.Text("lblDiscountTotal"))
+        Assert.Equal("60.00", c.Text("lblGrandTotal"))
+        Assert.Equal("20.00", c.Text("lblPayment"))
+        Assert.Equal("40.00", c.Text("lblBalance"))
         Assert.Contains(product.Name, c.PlainText)
     End Sub
 
@@ -193,7 +199,9 @@ Public Class PurchaseTests
         PurchaseByService(product, 2D, 10D)
         Dim c = SiteClient.SignedIn()
         c.Get("/InventoryTransferEntry.aspx")
-        c.Post(Fields("txtBarcodeEntry", product.Barcode), eventTarget:="txtBarcodeEntry")
+        c.Post(Fields("txtProductSearch", product.Tag), button:="btnSearchProducts")
+        Assert.Contains("On hand: 2.00", c.PlainText)
+        c.Post(Nothing, eventTarget:="btnAddProduct")
         c.Post(Nothing, button:="btnSaveTransfer")
         Assert.Equal("Select a valid destination branch.", c.Text("lblMessage"))
         c.Post(Fields("txtLineQty", "3", "ddlToBranch", Data.Value.BranchId.ToString(CultureInfo.InvariantCulture)), button:="btnSaveTransfer")
@@ -241,6 +249,16 @@ Public Class PurchaseTests
         Dim line As New DamageItemLineRecord With {.ProductId = product.Id, .Qty = 0D, .Rate = 10D}
         Assert.False(New DamageItemService().SaveDamage(Admin, 0, Date.Today, "", New List(Of DamageItemLineRecord) From {line}, 0, message))
         Assert.Equal("Damage quantity must be greater than zero.", message)
+    End Sub
+
+    <Fact>
+    Public Sub PrintsAnswerNotFoundForAnUnknownDocument()
+        Dim c = SiteClient.SignedIn()
+        For Each page In {"/printPurchaseInvoice.aspx?Id=", "/printPurchaseReturn.aspx?Id=", "/printInventoryTransfer.aspx?Id="}
+            c.Get(page & "987654")
+            Assert.Equal(404, c.Status)
+            Assert.Contains("not found", c.Html)
+        Next
     End Sub
 
     <Fact>
