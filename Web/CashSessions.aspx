@@ -1,5 +1,5 @@
 <%@ Page Title="Cash Sessions" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false"
-    CodeFile="CashSessions.aspx.vb" Inherits="CashSessionsPage" MaintainScrollPositionOnPostBack="true" %>
+    CodeBehind="CashSessions.aspx.vb" Inherits="CashSessionsPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="CashSessionsTitleContent" ContentPlaceHolderID="TitleContent" runat="server">
     Cash Sessions

@@ -1,4 +1,4 @@
-<%@ Page Title="Customer Investments" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="CustomerInvestments.aspx.vb" Inherits="CustomerInvestmentsPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Customer Investments" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="customer_investments.aspx.vb" Inherits="CustomerInvestmentsPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="CustomerInvestmentsTitle" ContentPlaceHolderID="TitleContent" runat="server">Customer Investments</asp:Content>
 

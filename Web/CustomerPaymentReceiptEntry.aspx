@@ -1,4 +1,4 @@
-<%@ Page Title="Customer Payment Receipt" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="CustomerPaymentReceiptEntry.aspx.vb" Inherits="CustomerPaymentReceiptEntryPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Customer Payment Receipt" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="CustomerPaymentReceiptEntry.aspx.vb" Inherits="CustomerPaymentReceiptEntryPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="ReceiptEntryTitleContent" ContentPlaceHolderID="TitleContent" runat="server">Customer Payment Receipt</asp:Content>
 <asp:Content ID="ReceiptEntryMainContent" ContentPlaceHolderID="MainContent" runat="server">
     <section class="security-page voucher-entry-screen">

@@ -1,4 +1,4 @@
-<%@ Page Title="Payment Voucher" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" MaintainScrollPositionOnPostBack="true" CodeFile="PaymentVoucherEntry.aspx.vb" Inherits="PaymentVoucherEntryPage" %>
+<%@ Page Title="Payment Voucher" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" MaintainScrollPositionOnPostBack="true" CodeBehind="PaymentVoucherEntry.aspx.vb" Inherits="PaymentVoucherEntryPage" %>
 <asp:Content ID="Content1" ContentPlaceHolderID="TitleContent" runat="server">Payment Voucher</asp:Content>
 <asp:Content ID="Content2" ContentPlaceHolderID="MainContent" runat="server">
     <section class="security-page voucher-entry-screen">

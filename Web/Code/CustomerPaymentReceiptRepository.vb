@@ -27,7 +27,7 @@ Public Class CustomerPaymentReceiptRepository
     Public Function GetReceiptAccountOptions(currentUser As UserIdentity, categoryKey As String) As List(Of LookupItemRecord)
         Select Case categoryKey
             Case "CashAccounts"
-                Return GetTableOptions("CashAccounts", currentUser.EnterpriseId, currentUser.BranchId)
+                Return New PaymentVoucherRepository().GetPaidFromOptions(currentUser, categoryKey)
             Case "BankAccounts"
                 Return GetTableOptions("BankAccounts", currentUser.EnterpriseId, currentUser.BranchId)
             Case Else

@@ -111,7 +111,7 @@ Public Class PaymentVoucherRepository
     End Function
 
     Private Function GetVoucherByIdInternal(ByVal currentUser As UserIdentity, ByVal voucherId As Integer, ByVal includeLoginFilter As Boolean) As PaymentVoucherRecord
-        Dim historyFilter As String = "v.EnterpriseId = @EnterpriseId AND v.BranchId = @BranchId AND v.Id = @Id AND ISNULL(v.Deleted, 0) = 0 AND v.VoucherType IN (@VoucherType, @LegacyVoucherType) AND (ISNULL(v.DrAccountCategory, '') IN ('Supplier','Employee','Investor','Expenses','MiscellaneousCategories','FixedAssets','BankAccounts') OR (ISNULL(v.DrAccountCategory, '') = '' AND (ISNULL(drAccount.Category, 0) IN (2,3,4,5) OR drExpense.Id IS NOT NULL OR drMisc.Id IS NOT NULL OR drFixed.Id IS NOT NULL OR drBank.Id IS NOT NULL)))"
+        Dim historyFilter As String = "v.EnterpriseId = @EnterpriseId AND v.BranchId = @BranchId AND v.Id = @Id AND ISNULL(v.Deleted, 0) = 0 AND v.VoucherType IN (@VoucherType, @LegacyVoucherType) AND (ISNULL(v.DrAccountCategory, '') IN ('Customer','Supplier','Employee','Investor','Expenses','MiscellaneousCategories','FixedAssets','BankAccounts') OR (ISNULL(v.DrAccountCategory, '') = '' AND (ISNULL(drAccount.Category, 0) IN (2,3,4,5) OR drExpense.Id IS NOT NULL OR drMisc.Id IS NOT NULL OR drFixed.Id IS NOT NULL OR drBank.Id IS NOT NULL)))"
         Dim sql As String = "SELECT TOP 1 v.Id, v.SerialId, v.Date, " & _
             "CASE " & _
             " WHEN ISNULL(v.DrAccountCategory, '') <> '' THEN v.DrAccountCategory " & _
@@ -227,7 +227,7 @@ Public Class PaymentVoucherRepository
     Private Function GetVoucherHistoryInternal(ByVal currentUser As UserIdentity, ByVal fromDate As DateTime, ByVal toDate As DateTime, ByVal keyword As String, ByVal includeLoginFilter As Boolean) As List(Of PaymentVoucherHistoryRecord)
         Dim items As New List(Of PaymentVoucherHistoryRecord)()
         Dim searchText As String = If(keyword, String.Empty).Trim()
-        Dim historyFilter As String = "v.EnterpriseId = @EnterpriseId AND v.BranchId = @BranchId AND ISNULL(v.Deleted, 0) = 0 AND v.VoucherType IN (@VoucherType, @LegacyVoucherType) AND (ISNULL(v.DrAccountCategory, '') IN ('Supplier','Employee','Investor','Expenses','MiscellaneousCategories','FixedAssets','BankAccounts') OR (ISNULL(v.DrAccountCategory, '') = '' AND (ISNULL(drAccount.Category, 0) IN (2,3,4,5) OR drExpense.Id IS NOT NULL OR drMisc.Id IS NOT NULL OR drFixed.Id IS NOT NULL OR drBank.Id IS NOT NULL)))"
+        Dim historyFilter As String = "v.EnterpriseId = @EnterpriseId AND v.BranchId = @BranchId AND ISNULL(v.Deleted, 0) = 0 AND v.VoucherType IN (@VoucherType, @LegacyVoucherType) AND (ISNULL(v.DrAccountCategory, '') IN ('Customer','Supplier','Employee','Investor','Expenses','MiscellaneousCategories','FixedAssets','BankAccounts') OR (ISNULL(v.DrAccountCategory, '') = '' AND (ISNULL(drAccount.Category, 0) IN (2,3,4,5) OR drExpense.Id IS NOT NULL OR drMisc.Id IS NOT NULL OR drFixed.Id IS NOT NULL OR drBank.Id IS NOT NULL)))"
         Dim sql As String = "SELECT v.Id, v.SerialId, v.Date, v.Amount, v.Remarks, v.LoginId, ISNULL(l.LoginName, '') AS CreatedBy, " & _
                 "CASE " & _
                 " WHEN ISNULL(v.DrAccountCategory, '') <> '' THEN v.DrAccountCategory " & _

@@ -2,10 +2,10 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScopeAttribute()>  _
 Public Class bonuscalculation_aspx
     Inherits Global.BonusCalculationPage
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
 
-    Private Shared __stringResource As System.Object
 
     Private Shared __fileDependencies As System.Object
 
@@ -14,7 +14,6 @@ Public Class bonuscalculation_aspx
         MyBase.New
         Me.AppRelativeVirtualPath = "~/BonusCalculation.aspx"
         If (Not (__initialized)) Then
-            __stringResource = Me.ReadStringResource
             __fileDependencies = Me.GetWrappedFileDependencies(New String() {"~/BonusCalculation.aspx", "~/MasterPages/Site.master", "~/MasterPages/Site.master.vb", "~/BonusCalculation.aspx.vb"})
             __initialized = true
         End If
@@ -1027,7 +1026,6 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Protected Overrides Sub FrameworkInitialize()
         MyBase.FrameworkInitialize
-        Me.SetStringResourcePointer(__stringResource, 0)
         Me.__BuildControlTree(Me)
         Me.AddWrappedFileDependencies(__fileDependencies)
         Me.Request.ValidateInput

@@ -7,7 +7,6 @@ Namespace ASP
         Inherits Global.BonusVoucherPage
 
         Private Shared __initialized As Boolean
-        Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
         ''' <summary>
         ''' Type.GetType is called with throwOnError False, so it returns Nothing when the tracing
@@ -19,10 +18,9 @@ Namespace ASP
         Public Sub New()
             MyBase.New()
             Me.AppRelativeVirtualPath = "~/BonusVoucher.aspx"
-            ' The string resource and dependency list are read once and stored in shared fields,
+            ' The dependency list is read once and stored in shared fields,
             ' then reused by every later instance in the same application domain.
             If (bonusvoucher_aspx.__initialized = False) Then
-                bonusvoucher_aspx.__stringResource = Me.ReadStringResource()
                 ' VB array bounds are inclusive, so (3) holds four entries, indexes 0 to 3.
                 Dim dependencies(3) As String
                 dependencies(0) = "~/BonusVoucher.aspx"
@@ -783,9 +781,6 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            ' The string resource pointer must be set before the tree is built, because literal
-            ' text may be served from that resource.
-            Me.SetStringResourcePointer(bonusvoucher_aspx.__stringResource, 0)
             Me.__BuildControlTree(Me)
             ' Edits to the files listed in the constructor invalidate this page, so the next
             ' request picks up changes to the master page or code-behind.

@@ -11,80 +11,16 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope>
 Public Class customerpaymentreceipts_aspx
     Inherits Global.CustomerPaymentReceiptsPage
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
-    Private Shared __stringResource As Object
     Private Shared __fileDependencies As Object
     Private Shared __PageInspector_SetTraceDataMethod As MethodInfo = __PageInspector_LoadHelper("SetTraceData")
-
-    '''<summary>
-    '''Control lnkNewReceipt.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents lnkNewReceipt As Global.System.Web.UI.WebControls.HyperLink
-
-    '''<summary>
-    '''Control txtFromDate.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents txtFromDate As Global.System.Web.UI.WebControls.TextBox
-
-    '''<summary>
-    '''Control txtToDate.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents txtToDate As Global.System.Web.UI.WebControls.TextBox
-
-    '''<summary>
-    '''Control txtKeyword.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents txtKeyword As Global.System.Web.UI.WebControls.TextBox
-
-    '''<summary>
-    '''Control btnSearch.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents btnSearch As Global.System.Web.UI.WebControls.Button
-
-    '''<summary>
-    '''Control lblReceiptHistoryMessage.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents lblReceiptHistoryMessage As Global.System.Web.UI.WebControls.Label
-
-    '''<summary>
-    '''Control gvCustomerReceipts.
-    '''</summary>
-    '''<remarks>
-    '''Auto-generated field.
-    '''To modify move field declaration from designer file to code-behind file.
-    '''</remarks>
-    Protected WithEvents gvCustomerReceipts As Global.System.Web.UI.WebControls.GridView
 
     <DebuggerNonUserCode>
     Public Sub New()
         Me.AppRelativeVirtualPath = "~/CustomerPaymentReceipts.aspx"
         If Not __initialized Then
-            __stringResource = Me.ReadStringResource()
             Dim dependencies(3) As String
             dependencies(0) = "~/CustomerPaymentReceipts.aspx"
             dependencies(1) = "~/MasterPages/Site.master"
@@ -794,7 +730,6 @@ Public Class customerpaymentreceipts_aspx
     <DebuggerNonUserCode>
     Protected Overrides Sub FrameworkInitialize()
         MyBase.FrameworkInitialize()
-        Me.SetStringResourcePointer(__stringResource, 0)
         __BuildControlTree(Me)
         Me.AddWrappedFileDependencies(__fileDependencies)
         Me.Request.ValidateInput()

@@ -8,6 +8,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope()>  _
 Public Class cashsessionentry_aspx
 Inherits CashSessionEntryPage
+Implements System.Web.SessionState.IRequiresSessionState
 
 
     
@@ -1875,14 +1876,13 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 10075, 35, true)
     End Sub
     
     ''' <summary>
-    ''' Base initialization runs first. After that, the string resource and control tree are set up,
+    ''' Base initialization runs first. After that, the control tree is set up,
     ''' file dependencies are registered, and finally input validation is switched on.
     ''' </summary>
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Protected Overrides Sub FrameworkInitialize()
         MyBase.FrameworkInitialize()
         
-        Me.SetStringResourcePointer(__stringResource, 0)
         Me.__BuildControlTree(Me)
         ' This registers, on this instance, the dependency list that the first instance built in
         ' the constructor.
@@ -1917,7 +1917,6 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 10075, 35, true)
     
     Private Shared __initialized As Boolean
     
-    Private Shared __stringResource As Object
     
     Private Shared __fileDependencies As Object
     
@@ -1928,9 +1927,8 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 10075, 35, true)
         ' same path.
         Me.AppRelativeVirtualPath = "~/CashSessionEntry.aspx"
         ' The shared fields are filled by the first instance only. Later instances reuse the same
-        ' string resource and dependency list for the life of the app domain.
+        ' dependency list for the life of the app domain.
         If Global.ASP.cashsessionentry_aspx.__initialized = false Then
-            Global.ASP.cashsessionentry_aspx.__stringResource = Me.ReadStringResource()
             ' The page, its master and both code files are watched. Editing any of them causes the
             ' page to be rebuilt on its next request.
             Global.ASP.cashsessionentry_aspx.__fileDependencies = Me.GetWrappedFileDependencies(New String() {"~/CashSessionEntry.aspx", "~/MasterPages/Site.master", "~/MasterPages/Site.master.vb", "~/CashSessionEntry.aspx.vb"})

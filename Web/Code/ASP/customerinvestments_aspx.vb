@@ -10,9 +10,9 @@ Namespace ASP
     <CompilerGlobalScope>
     Partial Public Class customerinvestments_aspx
         Inherits Global.CustomerInvestmentsPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
-        Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
         ''' <summary>
         ''' Resolved once per type through reflection when the class is first used. Nothing means
@@ -23,11 +23,10 @@ Namespace ASP
         <DebuggerNonUserCode>
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/CustomerInvestments.aspx"
-            ' The string resource and dependency list are shared by all instances. Only the first
+            ' The dependency list is shared by all instances. Only the first
             ' instance to reach this point fills them, and later instances reuse the cached
             ' values.
             If Not __initialized Then
-                __stringResource = Me.ReadStringResource()
                 ' VB array bounds are inclusive, so dependencies(3) holds four entries, indexes 0
                 ' to 3. Adding a dependency means raising the bound.
                 Dim dependencies(3) As String
@@ -1039,11 +1038,10 @@ Namespace ASP
 
         <DebuggerNonUserCode>
         Protected Overrides Sub FrameworkInitialize()
-            ' Base initialization runs first, then the string resource pointer is set, then the
+            ' Base initialization runs first, then the
             ' tree is built. Dependencies are attached and input validation is enabled only after
             ' the tree exists.
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(__stringResource, 0)
             Me.__BuildControlTree(Me)
             Me.AddWrappedFileDependencies(__fileDependencies)
             ' Turns on request validation for the form, query string and cookies. Under the

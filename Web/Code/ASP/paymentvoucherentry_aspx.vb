@@ -14,13 +14,13 @@ Namespace ASP
     <CompilerGlobalScope>
     Public Class paymentvoucherentry_aspx
         Inherits Global.PaymentVoucherEntryPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
-        ''' Shared across every instance and request. The first constructor call fills the string
-        ''' resource and the dependency list, and later instances reuse them.
+        ''' Shared across every instance and request. The first constructor call fills the
+        ''' dependency list, and later instances reuse them.
         ''' </summary>
         Private Shared __initialized As Boolean
-        Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
         ''' <summary>
         ''' Looked up once per AppDomain. It stays Nothing when the BrowserLink tracing assembly
@@ -34,7 +34,6 @@ Namespace ASP
             ' against this page.
             Me.AppRelativeVirtualPath = "~/PaymentVoucherEntry.aspx"
             If Not __initialized Then
-                __stringResource = Me.ReadStringResource()
                 ' VB array bounds are inclusive, so dependencies(3) holds four entries, indexes 0
                 ' to 3.
                 Dim dependencies(3) As String
@@ -943,10 +942,7 @@ Namespace ASP
 
         <DebuggerNonUserCode>
         Protected Overrides Sub FrameworkInitialize()
-            ' The base initialization runs first. The string resource pointer must be set before
-            ' the tree is built so the page can use it.
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(__stringResource, 0)
             Me.__BuildControlTree(Me)
             ' Registers the shared dependency list, which was computed once in the constructor.
             Me.AddWrappedFileDependencies(__fileDependencies)

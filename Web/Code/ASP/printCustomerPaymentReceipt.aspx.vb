@@ -9,6 +9,7 @@ Namespace ASP
     ''' </summary>
     Public Class printcustomerpaymentreceipt_aspx
         Inherits Global.printCustomerPaymentReceipt
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/printCustomerPaymentReceipt.aspx"
