@@ -82,8 +82,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblMessage() As Global.System.Web.UI.WebControls.Label
         Dim __ctrl As Global.System.Web.UI.WebControls.Label
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Label)),Global.System.Web.UI.WebControls.Label)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Label)),Global.System.Web.UI.WebControls.Label)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Label
         End If
@@ -111,8 +111,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitCalculationId() As Global.System.Web.UI.WebControls.Literal
         Dim __ctrl As Global.System.Web.UI.WebControls.Literal
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Literal
         End If
@@ -136,8 +136,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitCalculationMeta() As Global.System.Web.UI.WebControls.Literal
         Dim __ctrl As Global.System.Web.UI.WebControls.Literal
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Literal
         End If
@@ -162,8 +162,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitSalesmanCount() As Global.System.Web.UI.WebControls.Literal
         Dim __ctrl As Global.System.Web.UI.WebControls.Literal
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Literal
         End If
@@ -190,8 +190,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitNetBonusTotal() As Global.System.Web.UI.WebControls.Literal
         Dim __ctrl As Global.System.Web.UI.WebControls.Literal
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Literal
         End If
@@ -218,8 +218,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlddlPeriodType() As Global.System.Web.UI.WebControls.DropDownList
         Dim __ctrl As Global.System.Web.UI.WebControls.DropDownList
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.DropDownList)),Global.System.Web.UI.WebControls.DropDownList)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.DropDownList)),Global.System.Web.UI.WebControls.DropDownList)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.DropDownList
         End If
@@ -245,8 +245,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtFromDate() As Global.System.Web.UI.WebControls.TextBox
         Dim __ctrl As Global.System.Web.UI.WebControls.TextBox
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.TextBox
         End If
@@ -273,8 +273,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtToDate() As Global.System.Web.UI.WebControls.TextBox
         Dim __ctrl As Global.System.Web.UI.WebControls.TextBox
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.TextBox
         End If
@@ -302,8 +302,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlddlSalesPerson() As Global.System.Web.UI.WebControls.DropDownList
         Dim __ctrl As Global.System.Web.UI.WebControls.DropDownList
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.DropDownList)),Global.System.Web.UI.WebControls.DropDownList)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.DropDownList)),Global.System.Web.UI.WebControls.DropDownList)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.DropDownList
         End If
@@ -329,8 +329,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtRemarks() As Global.System.Web.UI.WebControls.TextBox
         Dim __ctrl As Global.System.Web.UI.WebControls.TextBox
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.TextBox
         End If
@@ -357,8 +357,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlbtnRun() As Global.System.Web.UI.WebControls.Button
         Dim __ctrl As Global.System.Web.UI.WebControls.Button
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Button)),Global.System.Web.UI.WebControls.Button)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Button)),Global.System.Web.UI.WebControls.Button)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Button
         End If
@@ -385,8 +385,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlbtnLoad() As Global.System.Web.UI.WebControls.Button
         Dim __ctrl As Global.System.Web.UI.WebControls.Button
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Button)),Global.System.Web.UI.WebControls.Button)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Button)),Global.System.Web.UI.WebControls.Button)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Button
         End If
@@ -585,8 +585,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlgvSummary() As Global.System.Web.UI.WebControls.GridView
         Dim __ctrl As Global.System.Web.UI.WebControls.GridView
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.GridView
         End If
@@ -734,8 +734,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlgvDetails() As Global.System.Web.UI.WebControls.GridView
         Dim __ctrl As Global.System.Web.UI.WebControls.GridView
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.GridView
         End If
@@ -881,8 +881,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlgvHistory() As Global.System.Web.UI.WebControls.GridView
         Dim __ctrl As Global.System.Web.UI.WebControls.GridView
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.GridView
         End If

@@ -92,8 +92,8 @@ Namespace ASP
             ' If an object activator is registered, each control comes from it; otherwise it is
             ' created directly. The activator must return an instance of the requested type,
             ' because the result is cast and used straight away.
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Label)), Label)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Label)), Label)
             Else
                 ctrl = New Label()
             End If
@@ -121,8 +121,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlddlPeriodType() As DropDownList
             Dim ctrl As DropDownList
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
             Else
                 ctrl = New DropDownList()
             End If
@@ -146,8 +146,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControltxtFromDate() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -175,8 +175,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControltxtToDate() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -201,8 +201,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlddlSalesPerson() As DropDownList
             Dim ctrl As DropDownList
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
             Else
                 ctrl = New DropDownList()
             End If
@@ -226,8 +226,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControltxtPaymentDate() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -252,8 +252,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlddlPaidFromCategory() As DropDownList
             Dim ctrl As DropDownList
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
             Else
                 ctrl = New DropDownList()
             End If
@@ -281,8 +281,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlddlPaidFromAccount() As DropDownList
             Dim ctrl As DropDownList
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
             Else
                 ctrl = New DropDownList()
             End If
@@ -306,8 +306,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControltxtRemarks() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -331,8 +331,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlbtnLoad() As Button
             Dim ctrl As Button
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Button)), Button)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Button)), Button)
             Else
                 ctrl = New Button()
             End If
@@ -361,8 +361,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlbtnPostSelected() As Button
             Dim ctrl As Button
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Button)), Button)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Button)), Button)
             Else
                 ctrl = New Button()
             End If
@@ -387,8 +387,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControl__control18() As CheckBox
             Dim ctrl As CheckBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(CheckBox)), CheckBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(CheckBox)), CheckBox)
             Else
                 ctrl = New CheckBox()
             End If
@@ -484,8 +484,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControl__control28() As HiddenField
             Dim ctrl As HiddenField
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(HiddenField)), HiddenField)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(HiddenField)), HiddenField)
             Else
                 ctrl = New HiddenField()
             End If
@@ -518,8 +518,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControl__control30() As HiddenField
             Dim ctrl As HiddenField
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(HiddenField)), HiddenField)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(HiddenField)), HiddenField)
             Else
                 ctrl = New HiddenField()
             End If
@@ -549,8 +549,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControl__control32() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -643,8 +643,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlgvBonusVoucher() As GridView
             Dim ctrl As GridView
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(GridView)), GridView)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(GridView)), GridView)
             Else
                 ctrl = New GridView()
             End If

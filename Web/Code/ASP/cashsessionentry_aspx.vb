@@ -75,10 +75,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 433, 100, true)
         Dim __ctrl As System.Web.UI.WebControls.HiddenField
         ' When an object activator is registered, controls come from it instead of New. If it
         ' returns Nothing for this type, the next assignment throws NullReferenceException.
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.HiddenField()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.HiddenField)),System.Web.UI.WebControls.HiddenField)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.HiddenField)),System.Web.UI.WebControls.HiddenField)
         End If
         ' The base page field is assigned before any property is set, so the field and the tree
         ' hold the same instance.
@@ -106,10 +106,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 585, 89, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitHeading() As System.Web.UI.WebControls.Literal
         Dim __ctrl As System.Web.UI.WebControls.Literal
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Literal()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)),System.Web.UI.WebControls.Literal)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)),System.Web.UI.WebControls.Literal)
         End If
         Me.litHeading = __ctrl
         __ctrl.TemplateControl = Me
@@ -137,10 +137,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 744, 29, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitSubheading() As System.Web.UI.WebControls.Literal
         Dim __ctrl As System.Web.UI.WebControls.Literal
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Literal()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)),System.Web.UI.WebControls.Literal)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)),System.Web.UI.WebControls.Literal)
         End If
         Me.litSubheading = __ctrl
         __ctrl.TemplateControl = Me
@@ -175,10 +175,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 1073, 21, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllnkBackToList() As System.Web.UI.WebControls.HyperLink
         Dim __ctrl As System.Web.UI.WebControls.HyperLink
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.HyperLink()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.HyperLink)),System.Web.UI.WebControls.HyperLink)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.HyperLink)),System.Web.UI.WebControls.HyperLink)
         End If
         Me.lnkBackToList = __ctrl
         __ctrl.TemplateControl = Me
@@ -217,10 +217,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 1110, 33, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblMessage() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblMessage = __ctrl
         __ctrl.TemplateControl = Me
@@ -258,10 +258,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 1314, 94, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblAssignedUserAudit() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblAssignedUserAudit = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -286,10 +286,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 1493, 53, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblOpenedAudit() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblOpenedAudit = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -314,10 +314,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 1625, 59, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblModifiedAudit() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblModifiedAudit = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -342,10 +342,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 1765, 53, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblClosedAudit() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblClosedAudit = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -370,10 +370,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 1897, 53, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSessionStatus() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSessionStatus = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -401,10 +401,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 2031, 42, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlpnlAudit() As System.Web.UI.WebControls.Panel
         Dim __ctrl As System.Web.UI.WebControls.Panel
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Panel()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Panel)),System.Web.UI.WebControls.Panel)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Panel)),System.Web.UI.WebControls.Panel)
         End If
         Me.pnlAudit = __ctrl
         __ctrl.TemplateControl = Me
@@ -483,10 +483,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 2085, 183, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtSessionDate() As System.Web.UI.WebControls.TextBox
         Dim __ctrl As System.Web.UI.WebControls.TextBox
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.TextBox()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
         End If
         Me.txtSessionDate = __ctrl
         __ctrl.TemplateControl = Me
@@ -517,10 +517,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 2356, 135, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlddlCashAccount() As System.Web.UI.WebControls.DropDownList
         Dim __ctrl As System.Web.UI.WebControls.DropDownList
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.DropDownList()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)),System.Web.UI.WebControls.DropDownList)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)),System.Web.UI.WebControls.DropDownList)
         End If
         Me.ddlCashAccount = __ctrl
         __ctrl.TemplateControl = Me
@@ -547,10 +547,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 2568, 128, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlddlAssignedUser() As System.Web.UI.WebControls.DropDownList
         Dim __ctrl As System.Web.UI.WebControls.DropDownList
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.DropDownList()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)),System.Web.UI.WebControls.DropDownList)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)),System.Web.UI.WebControls.DropDownList)
         End If
         Me.ddlAssignedUser = __ctrl
         __ctrl.TemplateControl = Me
@@ -577,10 +577,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 2774, 225, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtOpeningAmount() As System.Web.UI.WebControls.TextBox
         Dim __ctrl As System.Web.UI.WebControls.TextBox
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.TextBox()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
         End If
         Me.txtOpeningAmount = __ctrl
         __ctrl.TemplateControl = Me
@@ -611,10 +611,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 3085, 206, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtOpeningRemarks() As System.Web.UI.WebControls.TextBox
         Dim __ctrl As System.Web.UI.WebControls.TextBox
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.TextBox()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
         End If
         Me.txtOpeningRemarks = __ctrl
         __ctrl.TemplateControl = Me
@@ -647,10 +647,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 3412, 103, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlbtnSaveSession() As System.Web.UI.WebControls.Button
         Dim __ctrl As System.Web.UI.WebControls.Button
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Button()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)),System.Web.UI.WebControls.Button)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)),System.Web.UI.WebControls.Button)
         End If
         Me.btnSaveSession = __ctrl
         __ctrl.TemplateControl = Me
@@ -679,10 +679,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 3622, 17, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlbtnClear() As System.Web.UI.WebControls.Button
         Dim __ctrl As System.Web.UI.WebControls.Button
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Button()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)),System.Web.UI.WebControls.Button)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)),System.Web.UI.WebControls.Button)
         End If
         Me.btnClear = __ctrl
         __ctrl.TemplateControl = Me
@@ -724,10 +724,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 3846, 408, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSummaryOpening() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSummaryOpening = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -751,10 +751,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 4305, 95, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSummarySales() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSummarySales = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -778,10 +778,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 4449, 98, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSummaryReceipts() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSummaryReceipts = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -805,10 +805,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 4599, 98, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSummaryPayments() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSummaryPayments = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -832,10 +832,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 4749, 98, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSummaryDeposits() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSummaryDeposits = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -859,10 +859,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 4899, 106, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSummaryExpected() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSummaryExpected = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -886,10 +886,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 5057, 104, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSummaryActual() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSummaryActual = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -913,10 +913,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 5211, 100, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblSummaryDifference() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblSummaryDifference = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -944,10 +944,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 5365, 51, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlpnlSummary() As System.Web.UI.WebControls.Panel
         Dim __ctrl As System.Web.UI.WebControls.Panel
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Panel()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Panel)),System.Web.UI.WebControls.Panel)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Panel)),System.Web.UI.WebControls.Panel)
         End If
         Me.pnlSummary = __ctrl
         __ctrl.TemplateControl = Me
@@ -1057,10 +1057,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 5501, 468, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtDepositDate() As System.Web.UI.WebControls.TextBox
         Dim __ctrl As System.Web.UI.WebControls.TextBox
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.TextBox()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
         End If
         Me.txtDepositDate = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1089,10 +1089,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 6057, 164, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlddlDepositToCategory() As System.Web.UI.WebControls.DropDownList
         Dim __ctrl As System.Web.UI.WebControls.DropDownList
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.DropDownList()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)),System.Web.UI.WebControls.DropDownList)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)),System.Web.UI.WebControls.DropDownList)
         End If
         Me.ddlDepositToCategory = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1121,10 +1121,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 6324, 162, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlddlDepositToAccount() As System.Web.UI.WebControls.DropDownList
         Dim __ctrl As System.Web.UI.WebControls.DropDownList
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.DropDownList()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)),System.Web.UI.WebControls.DropDownList)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)),System.Web.UI.WebControls.DropDownList)
         End If
         Me.ddlDepositToAccount = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1149,10 +1149,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 6568, 155, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtDepositAmount() As System.Web.UI.WebControls.TextBox
         Dim __ctrl As System.Web.UI.WebControls.TextBox
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.TextBox()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
         End If
         Me.txtDepositAmount = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1181,10 +1181,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 6809, 229, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtDepositRemarks() As System.Web.UI.WebControls.TextBox
         Dim __ctrl As System.Web.UI.WebControls.TextBox
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.TextBox()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
         End If
         Me.txtDepositRemarks = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1215,10 +1215,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 7159, 118, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlbtnAddDeposit() As System.Web.UI.WebControls.Button
         Dim __ctrl As System.Web.UI.WebControls.Button
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Button()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)),System.Web.UI.WebControls.Button)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)),System.Web.UI.WebControls.Button)
         End If
         Me.btnAddDeposit = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1372,10 +1372,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 7379, 93, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlgvDeposits() As System.Web.UI.WebControls.GridView
         Dim __ctrl As System.Web.UI.WebControls.GridView
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.GridView()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.GridView)),System.Web.UI.WebControls.GridView)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.GridView)),System.Web.UI.WebControls.GridView)
         End If
         Me.gvDeposits = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1418,10 +1418,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 8487, 36, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlpnlDeposits() As System.Web.UI.WebControls.Panel
         Dim __ctrl As System.Web.UI.WebControls.Panel
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Panel()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Panel)),System.Web.UI.WebControls.Panel)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Panel)),System.Web.UI.WebControls.Panel)
         End If
         Me.pnlDeposits = __ctrl
         __ctrl.TemplateControl = Me
@@ -1523,10 +1523,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 8607, 424, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblExpectedClosingDisplay() As System.Web.UI.WebControls.Label
         Dim __ctrl As System.Web.UI.WebControls.Label
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Label()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)),System.Web.UI.WebControls.Label)
         End If
         Me.lblExpectedClosingDisplay = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1553,10 +1553,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 9132, 166, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtActualClosingAmount() As System.Web.UI.WebControls.TextBox
         Dim __ctrl As System.Web.UI.WebControls.TextBox
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.TextBox()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
         End If
         Me.txtActualClosingAmount = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1585,10 +1585,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 9390, 229, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtClosingRemarks() As System.Web.UI.WebControls.TextBox
         Dim __ctrl As System.Web.UI.WebControls.TextBox
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.TextBox()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)),System.Web.UI.WebControls.TextBox)
         End If
         Me.txtClosingRemarks = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1619,10 +1619,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 9740, 118, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlbtnCloseSession() As System.Web.UI.WebControls.Button
         Dim __ctrl As System.Web.UI.WebControls.Button
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Button()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)),System.Web.UI.WebControls.Button)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)),System.Web.UI.WebControls.Button)
         End If
         Me.btnCloseSession = __ctrl
         __ctrl.ApplyStyleSheetSkin(Me)
@@ -1657,10 +1657,10 @@ Me.__PageInspector_SetTraceData(__ctrl, Nothing, 10027, 36, true)
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlpnlClosing() As System.Web.UI.WebControls.Panel
         Dim __ctrl As System.Web.UI.WebControls.Panel
-        If (System.Web.HttpRuntime.WebObjectActivator Is Nothing) Then
+        If (HttpRuntime.WebObjectActivator Is Nothing) Then
             __ctrl = New System.Web.UI.WebControls.Panel()
         Else
-            __ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Panel)),System.Web.UI.WebControls.Panel)
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Panel)),System.Web.UI.WebControls.Panel)
         End If
         Me.pnlClosing = __ctrl
         __ctrl.TemplateControl = Me
