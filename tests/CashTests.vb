@@ -2,8 +2,9 @@ Imports System.Globalization
 Imports System.Text.RegularExpressions
 Imports Xunit
 
-' Payment vouchers, customer receipts, bonus and customer investments through the running site as the
-' built-in admin (enterprise 0, branch 0), then the rules those jobs rest on, through the services.
+' Cash sessions, payment vouchers, customer receipts, bonus and customer investments through the running
+' site as the built-in admin (enterprise 0, branch 0), then the rules those jobs rest on, through the
+' services (the session and bonus rules in a branch id of their own, where no other test's data is).
 Public Class CashTests
     Private Shared ReadOnly Admin As UserIdentity = New UserRepository().FindByUserName("admin", False)
     Private Shared ReadOnly Random As New Random()
@@ -118,7 +119,9 @@ Public Class CashTests
     Public Sub ManagerOpensAUsersCashSessionWhoseSummaryCountsTheirVoucherReceiptAndDeposit()
         Dim d = Data()
         ' The session's user is a login of the admin's branch; the built-in users have no Logins row,
-        ' so that user's voucher and receipt are posted here through the services as that login.
+        ' so that user's voucher and receipt are posted here through the services as that login. The
+        ' till is the session's own: a new login may get LoginId 1, the built-in admin's id.
+        Dim till = NewTill(Admin, "Session till " & Suffix())
         Dim loginName = "till" & Suffix()
         Dim message As String = Nothing
         Dim security As New SecurityService()
@@ -131,13 +134,13 @@ Public Class CashTests
         site.Get("/CashSessions.aspx")
         Assert.Contains("New Opening Cash", site.PlainText)
         site.Get("/CashSessionEntry.aspx")
-        site.Post(Fields("ddlCashAccount", Id(d.Till.AccountId), "ddlAssignedUser", site.OptionValue("ddlAssignedUser", loginName), "txtOpeningAmount", "1000"), "btnSaveSession")
+        site.Post(Fields("ddlCashAccount", Id(till.AccountId), "ddlAssignedUser", site.OptionValue("ddlAssignedUser", loginName), "txtOpeningAmount", "1000"), "btnSaveSession")
         Assert.Equal("Opening cash saved successfully.", site.Text("lblMessage"))
         Dim sessionUrl = site.Url
 
         Dim ignored As Integer
-        Assert.True(New PaymentVoucherService().Save(cashier, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToCategoryKey = "Supplier", .PaidToAccountId = d.Supplier.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.Till.AccountId, .Amount = 200D}, ignored, message), message)
-        Assert.True(New CustomerPaymentReceiptService().Save(cashier, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToAccountId = d.Customer.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.Till.AccountId, .Amount = 300D}, ignored, message), message)
+        Assert.True(New PaymentVoucherService().Save(cashier, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToCategoryKey = "Supplier", .PaidToAccountId = d.Supplier.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = till.AccountId, .Amount = 200D}, ignored, message), message)
+        Assert.True(New CustomerPaymentReceiptService().Save(cashier, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToAccountId = d.Customer.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = till.AccountId, .Amount = 300D}, ignored, message), message)
         site.Get(sessionUrl)
         Assert.Equal({"1,000.00", "300.00", "200.00", "1,100.00"}, {site.Text("lblSummaryOpening"), site.Text("lblSummaryReceipts"), site.Text("lblSummaryPayments"), site.Text("lblSummaryExpected")})
 
@@ -153,7 +156,7 @@ Public Class CashTests
         Assert.Equal("Cash session closed successfully.", site.Text("lblMessage"))
         Assert.Equal({"990.00", "-10.00", "Closed"}, {site.Text("lblSummaryActual"), site.Text("lblSummaryDifference"), site.Text("lblSessionStatus")})
         site.Get("/CashSessions.aspx")
-        Assert.Contains(d.Till.Name & " " & loginName & " 1,000.00 0.00 300.00 200.00 100.00 1,000.00 990.00", site.PlainText)
+        Assert.Contains(till.Name & " " & loginName & " 1,000.00 0.00 300.00 200.00 100.00 1,000.00 990.00", site.PlainText)
         Assert.Contains("CashSessionEntry.aspx?Id=" & Regex.Match(sessionUrl, "Id=(\d+)").Groups(1).Value & """", site.Html)
     End Sub
 
@@ -311,7 +314,7 @@ Public Class CashTests
         Assert.Null(bonus.RunCalculation(manager, "Daily", Date.Today, Date.Today, Nothing, "", message))
         Assert.Equal("No salesman-linked sales activity was found for the selected period.", message)
 
-        Dim saleId = Sell(manager, d, salesman, 4D, 0D)
+        Sell(manager, d, salesman, 4D, 0D)
         Dim rule = New BonusRuleRecord() With {.RuleName = "Ten", .RuleType = "Flat", .PeriodType = "Daily", .BonusPercent = 10D, .SalesPersonId = salesman.Id, .IsActive = True}
         Dim ruleId As Integer
         Assert.True(bonus.SaveBonusRule(manager, rule, ruleId, message), message)
@@ -448,8 +451,8 @@ Public Class CashTests
         Return New LookupItemRecord() With {.Id = employee.AccountId, .Name = name}
     End Function
 
-    ''' <summary>Sells qty of a 100.00 service item to the customer, paid into the till; returns the invoice id.</summary>
-    Private Shared Function Sell(user As UserIdentity, d As Accounts, salesman As LookupItemRecord, qty As Decimal, cash As Decimal) As Integer
+    ''' <summary>Sells qty of a 100.00 service item to the customer by the salesman, with the cash paid into the till.</summary>
+    Private Shared Sub Sell(user As UserIdentity, d As Accounts, salesman As LookupItemRecord, qty As Decimal, cash As Decimal)
         Dim message As String = Nothing
         Dim s = Suffix()
         Dim masters As New MasterDataService()
@@ -473,8 +476,7 @@ Public Class CashTests
         lines(0).DisplayQty = qty
         Dim saleId As Integer
         Assert.True(sales.SaveInvoice(user, d.Customer.AccountId, d.Till.AccountId, salesman.Id, "", "", cash, 0D, lines, saleId, message), message)
-        Return saleId
-    End Function
+    End Sub
 
     Private Class Accounts
         Public Customer, Supplier, Till As CustomerRecord
