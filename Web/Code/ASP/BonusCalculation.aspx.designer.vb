@@ -2,10 +2,10 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScopeAttribute()>  _
 Public Class bonuscalculation_aspx
     Inherits Global.BonusCalculationPage
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
 
-    Private Shared __stringResource As System.Object
 
     Private Shared __fileDependencies As System.Object
 
@@ -14,7 +14,6 @@ Public Class bonuscalculation_aspx
         MyBase.New
         Me.AppRelativeVirtualPath = "~/BonusCalculation.aspx"
         If (Not (__initialized)) Then
-            __stringResource = Me.ReadStringResource
             __fileDependencies = Me.GetWrappedFileDependencies(New String() {"~/BonusCalculation.aspx", "~/MasterPages/Site.master", "~/MasterPages/Site.master.vb", "~/BonusCalculation.aspx.vb"})
             __initialized = true
         End If
@@ -83,8 +82,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllblMessage() As Global.System.Web.UI.WebControls.Label
         Dim __ctrl As Global.System.Web.UI.WebControls.Label
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Label)),Global.System.Web.UI.WebControls.Label)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Label)),Global.System.Web.UI.WebControls.Label)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Label
         End If
@@ -112,8 +111,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitCalculationId() As Global.System.Web.UI.WebControls.Literal
         Dim __ctrl As Global.System.Web.UI.WebControls.Literal
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Literal
         End If
@@ -137,8 +136,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitCalculationMeta() As Global.System.Web.UI.WebControls.Literal
         Dim __ctrl As Global.System.Web.UI.WebControls.Literal
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Literal
         End If
@@ -163,8 +162,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitSalesmanCount() As Global.System.Web.UI.WebControls.Literal
         Dim __ctrl As Global.System.Web.UI.WebControls.Literal
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Literal
         End If
@@ -191,8 +190,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControllitNetBonusTotal() As Global.System.Web.UI.WebControls.Literal
         Dim __ctrl As Global.System.Web.UI.WebControls.Literal
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Literal)),Global.System.Web.UI.WebControls.Literal)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Literal
         End If
@@ -219,8 +218,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlddlPeriodType() As Global.System.Web.UI.WebControls.DropDownList
         Dim __ctrl As Global.System.Web.UI.WebControls.DropDownList
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.DropDownList)),Global.System.Web.UI.WebControls.DropDownList)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.DropDownList)),Global.System.Web.UI.WebControls.DropDownList)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.DropDownList
         End If
@@ -246,8 +245,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtFromDate() As Global.System.Web.UI.WebControls.TextBox
         Dim __ctrl As Global.System.Web.UI.WebControls.TextBox
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.TextBox
         End If
@@ -274,8 +273,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtToDate() As Global.System.Web.UI.WebControls.TextBox
         Dim __ctrl As Global.System.Web.UI.WebControls.TextBox
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.TextBox
         End If
@@ -303,8 +302,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlddlSalesPerson() As Global.System.Web.UI.WebControls.DropDownList
         Dim __ctrl As Global.System.Web.UI.WebControls.DropDownList
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.DropDownList)),Global.System.Web.UI.WebControls.DropDownList)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.DropDownList)),Global.System.Web.UI.WebControls.DropDownList)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.DropDownList
         End If
@@ -330,8 +329,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControltxtRemarks() As Global.System.Web.UI.WebControls.TextBox
         Dim __ctrl As Global.System.Web.UI.WebControls.TextBox
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.TextBox)),Global.System.Web.UI.WebControls.TextBox)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.TextBox
         End If
@@ -358,8 +357,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlbtnRun() As Global.System.Web.UI.WebControls.Button
         Dim __ctrl As Global.System.Web.UI.WebControls.Button
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Button)),Global.System.Web.UI.WebControls.Button)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Button)),Global.System.Web.UI.WebControls.Button)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Button
         End If
@@ -386,8 +385,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlbtnLoad() As Global.System.Web.UI.WebControls.Button
         Dim __ctrl As Global.System.Web.UI.WebControls.Button
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Button)),Global.System.Web.UI.WebControls.Button)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.Button)),Global.System.Web.UI.WebControls.Button)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.Button
         End If
@@ -586,8 +585,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlgvSummary() As Global.System.Web.UI.WebControls.GridView
         Dim __ctrl As Global.System.Web.UI.WebControls.GridView
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.GridView
         End If
@@ -735,8 +734,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlgvDetails() As Global.System.Web.UI.WebControls.GridView
         Dim __ctrl As Global.System.Web.UI.WebControls.GridView
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.GridView
         End If
@@ -882,8 +881,8 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Private Function __BuildControlgvHistory() As Global.System.Web.UI.WebControls.GridView
         Dim __ctrl As Global.System.Web.UI.WebControls.GridView
-        If (Not (Global.System.Web.HttpRuntime.WebObjectActivator) Is Nothing) Then
-            __ctrl = CType(Global.System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
+        If (Not (HttpRuntime.WebObjectActivator) Is Nothing) Then
+            __ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Global.System.Web.UI.WebControls.GridView)),Global.System.Web.UI.WebControls.GridView)
         Else
             __ctrl = New Global.System.Web.UI.WebControls.GridView
         End If
@@ -1027,7 +1026,6 @@ Public Class bonuscalculation_aspx
     <System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
     Protected Overrides Sub FrameworkInitialize()
         MyBase.FrameworkInitialize
-        Me.SetStringResourcePointer(__stringResource, 0)
         Me.__BuildControlTree(Me)
         Me.AddWrappedFileDependencies(__fileDependencies)
         Me.Request.ValidateInput
