@@ -173,6 +173,7 @@ Public Class printsalesinvoice_aspx
         __w.Write(Me.ResolveClientUrl("~/Content/fav.ico"))
         Me.__PageInspector_EndRenderTracing(New Object() {__w})
         Me.__PageInspector_BeginRenderTracing(New Object() {__w, "/printSalesInvoice.aspx", 358, 4171, True})
+        __w.Write(""" />")
         Me.__PageInspector_EndRenderTracing(New Object() {__w})
         Me.__PageInspector_BeginRenderTracing(New Object() {__w, "/printSalesInvoice.aspx", 4529, 7, False})
     End Sub
