@@ -1,4 +1,4 @@
-<%@ Page Title="Enterprise Information" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="EnterpriseInformation.aspx.vb" Inherits="Setup_EnterpriseInformationPage" %>
+<%@ Page Title="Enterprise Information" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="EnterpriseInformationPage.aspx.vb" Inherits="Setup_EnterpriseInformationPage" %>
 
 <asp:Content ID="EnterpriseInfoTitleContent" ContentPlaceHolderID="TitleContent" runat="server">Enterprise Information</asp:Content>
 <asp:Content ID="EnterpriseInfoMainContent" ContentPlaceHolderID="MainContent" runat="server">

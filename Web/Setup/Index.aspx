@@ -1,5 +1,5 @@
 <%@ Page Title="Setup" Language="VB" MasterPageFile="~/MasterPages/Site.master"
-    AutoEventWireup="false" CodeFile="Index.aspx.vb" Inherits="Setup_IndexPage" %>
+    AutoEventWireup="false" CodeBehind="Index.aspx.vb" Inherits="Setup_IndexPage" %>
 
 <asp:Content ID="SetupIndexTitle" ContentPlaceHolderID="TitleContent" runat="server">Setup</asp:Content>
 

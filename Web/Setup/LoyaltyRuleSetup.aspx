@@ -1,4 +1,4 @@
-<%@ Page Title="Loyalty Rule Setup" Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeFile="LoyaltyRuleSetup.aspx.vb" Inherits="Setup_LoyaltyRuleSetupPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Loyalty Rule Setup" Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="LoyaltyRuleSetupPage.aspx.vb" Inherits="Setup_LoyaltyRuleSetupPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="LoyaltyRuleTitle" ContentPlaceHolderID="TitleContent" runat="Server">Loyalty Rule Setup</asp:Content>
 <asp:Content ID="LoyaltyRuleMain" ContentPlaceHolderID="MainContent" runat="Server">

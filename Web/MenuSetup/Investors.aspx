@@ -1,4 +1,4 @@
-<%@ Page Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="Investors.aspx.vb" Inherits="MenuSetup_Investors" Trace="false" %>
+<%@ Page Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="MenuSetup_Investors.aspx.vb" Inherits="MenuSetup_Investors" Trace="false" %>
 
 <%@ MasterType VirtualPath="~/MasterPages/Site.master" %>
 

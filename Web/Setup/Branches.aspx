@@ -1,4 +1,4 @@
-<%@ Page Title="Branches" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="Branches.aspx.vb" Inherits="Setup_BranchesPage" %>
+<%@ Page Title="Branches" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="Branches.aspx.vb" Inherits="Setup_BranchesPage" %>
 <asp:Content ID="BranchesTitleContent" ContentPlaceHolderID="TitleContent" runat="server">Branches</asp:Content>
 <asp:Content ID="BranchesMainContent" ContentPlaceHolderID="MainContent" runat="server">
     <section class="module-shell">

@@ -1,4 +1,4 @@
-<%@ Page Title="Bonus Rule Setup" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="BonusRuleSetup.aspx.vb" Inherits="Setup_BonusRuleSetupPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Bonus Rule Setup" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="BonusRuleSetupPage.aspx.vb" Inherits="Setup_BonusRuleSetupPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="BonusRuleTitle" ContentPlaceHolderID="TitleContent" runat="server">Bonus Rule Setup</asp:Content>
 

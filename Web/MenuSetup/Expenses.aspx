@@ -1,4 +1,4 @@
-<%@ Page Title="Expenses" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="Expenses.aspx.vb" Inherits="MenuSetup_Expenses" %>
+<%@ Page Title="Expenses" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="Expenses.aspx.vb" Inherits="MenuSetup_Expenses" %>
 
 <asp:Content ID="TitleContent" ContentPlaceHolderID="TitleContent" runat="server">Expenses</asp:Content>
 

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="CashAccounts.aspx.vb" Inherits="MenuSetup_CashAccounts" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="CashAccounts.aspx.vb" Inherits="MenuSetup_CashAccounts" %>
 
 <asp:Content ID="CashAccountsTitle" ContentPlaceHolderID="TitleContent" runat="server">
     Cash Accounts

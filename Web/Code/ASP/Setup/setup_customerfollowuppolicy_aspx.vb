@@ -9,6 +9,7 @@ Namespace ASP
     ''' </summary>
     Public Class setup_customerfollowuppolicy_aspx
         Inherits Global.Setup_CustomerFollowUpPolicy
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' Shared: the dependency list is wrapped once and reused by every later instance.

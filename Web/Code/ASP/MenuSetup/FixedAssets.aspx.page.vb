@@ -5,6 +5,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope>
     Public Class menusetup_fixedassets_aspx
         Inherits Global.MenuSetup_FixedAssets
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared _initialized As Boolean
         Private Shared _fileDependencies As Object

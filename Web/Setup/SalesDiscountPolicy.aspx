@@ -1,4 +1,4 @@
-<%@ Page Title="Sales Discount Setup" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="SalesDiscountPolicy.aspx.vb" Inherits="Setup_SalesDiscountPolicy" %>
+<%@ Page Title="Sales Discount Setup" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="SalesDiscountPolicy.aspx.vb" Inherits="Setup_SalesDiscountPolicy" %>
 <asp:Content ID="DiscountPolicyTitle" ContentPlaceHolderID="TitleContent" runat="server">Sales Discount Setup</asp:Content>
 <asp:Content ID="DiscountPolicyMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="security-page">

@@ -1,12 +1,8 @@
-Imports OMSApp.Utility.Database_ConnOpen
 Imports System.Data.SqlClient
-Imports OMSApp_Services.Services
-Imports OMSApp_Services.Interfaces
-Imports OMSApp_ModelsClass.Classes
 Imports System.Globalization
 
 Partial Class Setup_SalesDiscountPolicy
-    Inherits OMSApp.AuthenticatedPage
+    Inherits AuthenticatedPage
 
     Private ReadOnly _service As SalesDiscountPolicyService = New SalesDiscountPolicyService()
 

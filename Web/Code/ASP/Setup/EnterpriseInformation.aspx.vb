@@ -8,6 +8,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope>
     Public Class setup_enterpriseinformation_aspx
         Inherits Global.Setup_EnterpriseInformationPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared initialized As Boolean
         Private Shared fileDependencies As Object

@@ -1,4 +1,4 @@
-Partial Class Setup_CustomerFollowUpPolicy
+Partial Public Class Setup_CustomerFollowUpPolicy
     Inherits AuthenticatedPage
 
     ''' <summary>

@@ -1,5 +1,5 @@
 <%@ Page Title="Customer Investment Benchmark" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" MaintainScrollPositionOnPostBack="true"
-    CodeFile="CustomerInvestmentBenchmark.aspx.vb" Inherits="Setup_CustomerInvestmentBenchmarkPage" %>
+    CodeBehind="CustomerInvestmentBenchmarkPage.aspx.vb" Inherits="Setup_CustomerInvestmentBenchmarkPage" %>
 
 <asp:Content ID="CustomerInvestmentBenchmarkTitle" ContentPlaceHolderID="TitleContent" runat="server">Customer Investment Benchmark</asp:Content>
 

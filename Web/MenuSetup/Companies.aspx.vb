@@ -1,31 +1,34 @@
-Partial Class MenuSetup_ExpenseCategories
+Partial Class MenuSetup_Companies
     Inherits MasterDataHostPageBase
 End Class
 
 Namespace ASP
+    ''' <summary>
+    ''' Page served for Companies.aspx. It derives from the code-behind class so the inherited
+    ''' editor field is filled in while the tree is built.
+    ''' </summary>
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
-    Public Class menusetup_expensecategories_aspx
-        Inherits Global.MenuSetup_ExpenseCategories
+    Public Class menusetup_companies_aspx
+        Inherits Global.MenuSetup_Companies
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __fileDependencies As Object
 
         <DebuggerNonUserCode()>
         Public Sub New()
-            Me.AppRelativeVirtualPath = "~/MenuSetup/ExpenseCategories.aspx"
-            ' The dependency list is shared by every instance and built once. Concurrent first
-            ' requests may each build it, but each stores an equivalent result.
+            Me.AppRelativeVirtualPath = "~/MenuSetup/Companies.aspx"
+            ' Shared state means one dependency list serves every request for this page.
             If Not __initialized Then
-                ' A bound of 5 gives six slots (0 to 5). Adding a dependency means raising the
-                ' bound.
                 Dim dependencies(5) As String
-                dependencies(0) = "~/MenuSetup/ExpenseCategories.aspx"
+                dependencies(0) = "~/MenuSetup/Companies.aspx"
                 dependencies(1) = "~/MasterPages/Site.master"
                 dependencies(2) = "~/MasterPages/Site.master.vb"
-                dependencies(3) = "~/MenuSetup/ExpenseCategories.aspx.vb"
+                dependencies(3) = "~/MenuSetup/Companies.aspx.vb"
                 dependencies(4) = "~/Controls/MasterDataEditor.ascx"
                 dependencies(5) = "~/Controls/MasterDataEditor.ascx.vb"
-                ' An edit to any listed file makes the page stale and forces it to be rebuilt.
+                ' The list covers the page, the master and the editor control, each with its code
+                ' file.
                 __fileDependencies = Me.GetWrappedFileDependencies(dependencies)
                 __initialized = True
             End If
@@ -33,8 +36,7 @@ Namespace ASP
         End Sub
 
         ''' <summary>
-        ''' False means Page_Load-style methods are not bound by name, so handlers need explicit
-        ''' Handles clauses.
+        ''' Name-based event binding is off, so handlers must be attached explicitly.
         ''' </summary>
         Protected Overrides ReadOnly Property SupportAutoEvents As Boolean
             Get
@@ -44,7 +46,7 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControl__control2() As System.Web.UI.LiteralControl
-            Dim literal As New System.Web.UI.LiteralControl("Expense Categories")
+            Dim literal As New System.Web.UI.LiteralControl("Companies")
             literal.TemplateControl = Me
             Return literal
         End Function
@@ -71,12 +73,14 @@ Namespace ASP
             Else
                 ctrl = New controls_masterdataeditor_ascx()
             End If
+            ' editor is set before the control is initialised and added, so the code-behind holds
+            ' the same instance that renders.
             Me.editor = ctrl
             ctrl.InitializeAsUserControl(Me.Page)
             ctrl.ID = "editor"
-            ' This key alone chooses which list definition the editor works on. The title strings
-            ' are set separately.
-            ctrl.DefinitionKey = "ExpenseCategories"
+            ' The key and the title are independent. Renaming the title does not change the list
+            ' that is edited.
+            ctrl.DefinitionKey = "Companies"
             Return ctrl
         End Function
 
@@ -93,7 +97,7 @@ Namespace ASP
             Dim editorControl As controls_masterdataeditor_ascx
             Dim trailing As System.Web.UI.LiteralControl
             Dim parser As System.Web.UI.IParserAccessor = __ctrl
-            ' Children render in the order they are added: indent, editor, newline.
+            ' Add order sets where the whitespace literals sit around the editor.
             parser.AddParsedSubObject(leading)
             editorControl = __BuildControleditor()
             parser.AddParsedSubObject(editorControl)
@@ -102,17 +106,17 @@ Namespace ASP
         End Sub
 
         <DebuggerNonUserCode()>
-        Private Sub __BuildControlTree(ByVal __ctrl As menusetup_expensecategories_aspx)
-            __ctrl.Title = "Expense Categories"
-            ' MasterPageFile may only be set before PreInit ends, so it is assigned here, ahead of
-            ' any page event.
+        Private Sub __BuildControlTree(ByVal __ctrl As menusetup_companies_aspx)
+            __ctrl.Title = "Companies"
+            ' Assigned during tree building, which comes before PreInit, the last point at which
+            ' the master page may change.
             __ctrl.MasterPageFile = "~/MasterPages/Site.master"
             Me.InitializeCulture()
-            ' These names must match ContentPlaceHolder IDs in Site.master, or the request fails
-            ' with an exception.
+            ' Placeholder IDs in Site.master must match these names.
             Me.AddContentTemplate("TitleContent", New System.Web.UI.CompiledTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf __BuildControlContent1)))
             Me.AddContentTemplate("MainContent", New System.Web.UI.CompiledTemplateBuilder(New System.Web.UI.BuildTemplateMethod(AddressOf __BuildControlContent2)))
             Dim parser As System.Web.UI.IParserAccessor = __ctrl
+            ' On a page with a master, only whitespace literals may sit outside Content regions.
             parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbLf))
             parser.AddParsedSubObject(New System.Web.UI.LiteralControl(vbLf))
         End Sub
@@ -122,8 +126,8 @@ Namespace ASP
             MyBase.FrameworkInitialize()
             __BuildControlTree(Me)
             Me.AddWrappedFileDependencies(__fileDependencies)
-            ' Marks form, query string and cookies for validation. A markup-like value throws when
-            ' that collection is first read.
+            ' Turns on request validation. Markup-like input throws HttpRequestValidationException
+            ' when it is read.
             Me.Request.ValidateInput()
         End Sub
 
