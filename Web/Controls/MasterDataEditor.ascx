@@ -1,4 +1,4 @@
-<%@ Control Language="VB" AutoEventWireup="false" CodeBehind="MasterDataEditor.ascx.vb" Inherits="Controls_MasterDataEditor" %>
+<%@ Control Language="VB" ClassName="MasterDataEditor" AutoEventWireup="false" CodeBehind="MasterDataEditor.ascx.vb" Inherits="Controls_MasterDataEditor" %>
 <section class="module-shell master-module-shell">
     <article class="panel-card module-list master-module-list">
         <div class="module-header">

@@ -67,8 +67,8 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Private Function __BuildControleditor() As controls_masterdataeditor_ascx
             Dim ctrl As controls_masterdataeditor_ascx
-            If System.Web.HttpRuntime.WebObjectActivator IsNot Nothing Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(controls_masterdataeditor_ascx)), controls_masterdataeditor_ascx)
+            If HttpRuntime.WebObjectActivator IsNot Nothing Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(controls_masterdataeditor_ascx)), controls_masterdataeditor_ascx)
             Else
                 ctrl = New controls_masterdataeditor_ascx()
             End If

@@ -1,6 +1,6 @@
 <%@ Page Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="MenuSetup_Investors.aspx.vb" Inherits="MenuSetup_Investors" Trace="false" %>
 
-<%@ MasterType VirtualPath="~/MasterPages/Site.master" %>
+<%@ MasterType TypeName="SiteMaster" %>
 
 <asp:Content ID="InvestorsTitle" ContentPlaceHolderID="TitleContent" runat="server">
     Investors

@@ -112,8 +112,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCode>
         Private Function __BuildControleditor() As controls_masterdataeditor_ascx
             Dim editorControl As controls_masterdataeditor_ascx
-            If System.Web.HttpRuntime.WebObjectActivator IsNot Nothing Then
-                editorControl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(controls_masterdataeditor_ascx)), controls_masterdataeditor_ascx)
+            If HttpRuntime.WebObjectActivator IsNot Nothing Then
+                editorControl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(controls_masterdataeditor_ascx)), controls_masterdataeditor_ascx)
             Else
                 editorControl = New controls_masterdataeditor_ascx()
             End If

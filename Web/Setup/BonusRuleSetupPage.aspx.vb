@@ -4,7 +4,7 @@ Imports System.Globalization
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 
-Partial Class Setup_BonusRuleSetupPage
+Partial Public Class Setup_BonusRuleSetupPage
     Inherits AuthenticatedPage
     Implements System.Web.SessionState.IRequiresSessionState
 

@@ -1,6 +1,6 @@
 Imports System.Web.UI.WebControls
 
-Partial Class Setup_IndexPage
+Partial Public Class Setup_IndexPage
     Inherits AuthenticatedPage
 
     Protected WithEvents rptGroups As Repeater

@@ -64,10 +64,10 @@ Namespace ASP
         Private Function BuildEditor() As controls_masterdataeditor_ascx
             ' When an object activator is registered, it constructs the editor. Otherwise the
             ' control is created directly.
-            Dim activator As IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As IServiceProvider = HttpRuntime.WebObjectActivator
             Dim control As controls_masterdataeditor_ascx
             If activator IsNot Nothing Then
-                control = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(controls_masterdataeditor_ascx)), controls_masterdataeditor_ascx)
+                control = CType(HttpRuntime.WebObjectActivator.GetService(GetType(controls_masterdataeditor_ascx)), controls_masterdataeditor_ascx)
             Else
                 control = New controls_masterdataeditor_ascx()
             End If
