@@ -56,6 +56,25 @@ Public Class SiteClient
         Return Send(target, body)
     End Function
 
+    ''' <summary>
+    ''' Posts the current page's form as multipart/form-data with a text file (an SVG, say) in the
+    ''' file input whose name ends with fileField, pressing the given button.
+    ''' </summary>
+    Public Function PostFile(fileField As String, fileName As String, fileText As String, button As String) As String
+        Dim fields = ReadFormFields(Html)
+        fields(FieldName(ButtonNames(Html), button)) = "x"
+        Dim fileInputs = Regex.Matches(Html, "<input[^>]*type=""file""[^>]*>", RegexOptions.IgnoreCase).Cast(Of Match)().Select(Function(m) Attribute(m.Value, "name"))
+        Dim boundary = "----SiteClient" & Guid.NewGuid().ToString("N")
+        Dim body As New StringBuilder()
+        For Each f In fields
+            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
+        Next
+        body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & FieldName(fileInputs, fileField) & """; filename=""" & fileName & """" & vbCrLf)
+        body.Append("Content-Type: application/octet-stream" & vbCrLf & vbCrLf & fileText & vbCrLf & "--" & boundary & "--" & vbCrLf)
+        Dim action = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value)
+        Return Send(New Uri(New Uri(Url), If(action = String.Empty, Url, action)).ToString(), body.ToString(), "multipart/form-data; boundary=" & boundary)
+    End Function
+
     ''' <summary>The text of the element with the given id's end, tags stripped.</summary>
     Public Function Text(idEnd As String) As String
         Dim m = Regex.Match(Html, "<(\w+)[^>]*\sid=""[^""]*" & Regex.Escape(idEnd) & """[^>]*>(.*?)</\1>", RegexOptions.Singleline)
