@@ -256,6 +256,9 @@ Public Class SetupTests
         Dim name = page & " " & Suffix()
         client.Get("/MenuSetup/" & page & ".aspx")
         Assert.Contains("value=""Save " & singular, client.Html, StringComparison.OrdinalIgnoreCase)
+        ' Other areas' tests make product families with group, sub group and company 1 that they
+        ' never save here, so a first record takes the lowest free Id before the one deleted below.
+        client.Post(Fields("txtName", name & " first"), "btnSave")
         client.Post(Fields("txtName", name), "btnSave")
         Assert.Equal(singular & " saved successfully.", client.Text("lblMessage"))
 
@@ -264,7 +267,7 @@ Public Class SetupTests
         Assert.Equal(name, client.Field("txtName"))
         client.Post(Nothing, "btnDelete")
         Assert.Equal(singular & " deleted successfully.", client.Text("lblMessage"))
-        Assert.DoesNotContain(name, client.PlainText)
+        Assert.DoesNotContain(">" & name & "<", client.Html)
     End Sub
 
     <Fact>
