@@ -22,8 +22,8 @@
             <div><label for="txtThresholdAmount">Threshold amount</label><asp:TextBox ID="txtThresholdAmount" runat="server" CssClass="text-input" Text="0"></asp:TextBox></div>
             <div><label for="txtTargetAmount">Target amount</label><asp:TextBox ID="txtTargetAmount" runat="server" CssClass="text-input" Text="0"></asp:TextBox></div>
             <div><label for="ddlSalesPerson">Salesman</label><asp:DropDownList ID="ddlSalesPerson" runat="server" CssClass="text-input"></asp:DropDownList></div>
-            <div><label for="txtStartDate">Start date</label><asp:TextBox ID="txtStartDate" runat="server" CssClass="text-input"></asp:TextBox></div>
-            <div><label for="txtEndDate">End date</label><asp:TextBox ID="txtEndDate" runat="server" CssClass="text-input"></asp:TextBox></div>
+            <div><label for="txtStartDate">Start date</label><asp:TextBox ID="txtStartDate" runat="server" TextMode="Date" CssClass="text-input"></asp:TextBox></div>
+            <div><label for="txtEndDate">End date</label><asp:TextBox ID="txtEndDate" runat="server" TextMode="Date" CssClass="text-input"></asp:TextBox></div>
             <div><label>Apply scope</label><asp:CheckBox ID="chkApplyToAll" runat="server" Text="Apply globally" /></div>
             <div><label>Status</label><asp:CheckBox ID="chkIsActive" runat="server" Checked="true" Text="Active" /></div>
             <div class="align-end filter-action-inline">

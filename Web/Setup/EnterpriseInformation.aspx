@@ -89,7 +89,7 @@
                 </div>
                 <div>
                     <label for="txtEmailSmtpPort">SMTP port</label>
-                    <asp:TextBox ID="txtEmailSmtpPort" runat="server" CssClass="text-input" MaxLength="10" />
+                    <asp:TextBox ID="txtEmailSmtpPort" runat="server" CssClass="text-input" TextMode="Number" MaxLength="10" />
                 </div>
                 <div>
                     <label for="chkEmailUseSsl">Use SSL</label>

@@ -25,8 +25,8 @@
             <div><label for="chkEnableTierBenefits">Enable tiers</label><asp:CheckBox ID="chkEnableTierBenefits" CssClass="checkbox-input" runat="server" /></div>
             <div><label for="txtSpecialBonusPoints">Special bonus points</label><asp:TextBox ID="txtSpecialBonusPoints" CssClass="text-input" runat="server" Text="0"></asp:TextBox></div>
             <div><label for="txtSpecialBonusCategory">Special category</label><asp:TextBox ID="txtSpecialBonusCategory" CssClass="text-input" MaxLength="100" runat="server"></asp:TextBox></div>
-            <div><label for="txtSpecialBonusStartDate">Special from</label><asp:TextBox ID="txtSpecialBonusStartDate" CssClass="text-input" runat="server"></asp:TextBox></div>
-            <div><label for="txtSpecialBonusEndDate">Special to</label><asp:TextBox ID="txtSpecialBonusEndDate" CssClass="text-input" runat="server"></asp:TextBox></div>
+            <div><label for="txtSpecialBonusStartDate">Special from</label><asp:TextBox ID="txtSpecialBonusStartDate" TextMode="Date" CssClass="text-input" runat="server"></asp:TextBox></div>
+            <div><label for="txtSpecialBonusEndDate">Special to</label><asp:TextBox ID="txtSpecialBonusEndDate" TextMode="Date" CssClass="text-input" runat="server"></asp:TextBox></div>
         </div>
         <div class="history-grid-shell">
             <asp:GridView ID="gvTiers" CssClass="data-grid history-grid compact-grid" runat="server" AutoGenerateColumns="False" GridLines="None">

@@ -292,6 +292,7 @@ Namespace ASP
             ctrl.TemplateControl = Me
             ctrl.ApplyStyleSheetSkin(Me)
             ctrl.ID = "txtStartDate"
+            ctrl.TextMode = TextBoxMode.Date
             ctrl.CssClass = "text-input"
             Me.__PageInspector_SetTraceData(New Object() {ctrl, Nothing, 1918, 86, False})
             Return ctrl
@@ -318,6 +319,7 @@ Namespace ASP
             ctrl.TemplateControl = Me
             ctrl.ApplyStyleSheetSkin(Me)
             ctrl.ID = "txtEndDate"
+            ctrl.TextMode = TextBoxMode.Date
             ctrl.CssClass = "text-input"
             Me.__PageInspector_SetTraceData(New Object() {ctrl, Nothing, 2068, 84, False})
             Return ctrl
