@@ -52,8 +52,27 @@ Public Class SiteClient
         End If
         Dim action = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value)
         Dim target = New Uri(New Uri(Url), If(action = String.Empty, Url, action)).ToString()
-        Dim body = String.Join("&", fields.Select(Function(f) Uri.EscapeDataString(f.Key) & "=" & Uri.EscapeDataString(If(f.Value, String.Empty))))
+        Dim body = String.Join("&", fields.Select(Function(f) WebUtility.UrlEncode(f.Key) & "=" & WebUtility.UrlEncode(If(f.Value, String.Empty))))
         Return Send(target, body)
+    End Function
+
+    ''' <summary>
+    ''' Posts the current page's form as multipart/form-data with a text file (an SVG, say) in the
+    ''' file input whose name ends with fileField, pressing the given button.
+    ''' </summary>
+    Public Function PostFile(fileField As String, fileName As String, fileText As String, button As String) As String
+        Dim fields = ReadFormFields(Html)
+        fields(FieldName(ButtonNames(Html), button)) = "x"
+        Dim fileInputs = Regex.Matches(Html, "<input[^>]*type=""file""[^>]*>", RegexOptions.IgnoreCase).Cast(Of Match)().Select(Function(m) Attribute(m.Value, "name"))
+        Dim boundary = "----SiteClient" & Guid.NewGuid().ToString("N")
+        Dim body As New StringBuilder()
+        For Each f In fields
+            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
+        Next
+        body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & FieldName(fileInputs, fileField) & """; filename=""" & fileName & """" & vbCrLf)
+        body.Append("Content-Type: application/octet-stream" & vbCrLf & vbCrLf & fileText & vbCrLf & "--" & boundary & "--" & vbCrLf)
+        Dim action = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value)
+        Return Send(New Uri(New Uri(Url), If(action = String.Empty, Url, action)).ToString(), body.ToString(), "multipart/form-data; boundary=" & boundary)
     End Function
 
     ''' <summary>The text of the element with the given id's end, tags stripped.</summary>
@@ -75,14 +94,19 @@ Public Class SiteClient
         Return fields(FieldName(fields.Keys, nameEnd))
     End Function
 
-    Private Function Send(target As String, body As String) As String
+    ''' <summary>Posts a JSON body to a path (the AI help endpoints).</summary>
+    Public Function PostJson(path As String, json As String) As String
+        Return Send(BaseUrl & path, json, "application/json")
+    End Function
+
+    Private Function Send(target As String, body As String, Optional contentType As String = "application/x-www-form-urlencoded") As String
         Dim request = CType(WebRequest.Create(target), HttpWebRequest)
         request.CookieContainer = _cookies
         request.AllowAutoRedirect = True
         request.Timeout = 120000
         If body IsNot Nothing Then
             request.Method = "POST"
-            request.ContentType = "application/x-www-form-urlencoded"
+            request.ContentType = contentType
             Dim bytes = Encoding.UTF8.GetBytes(body)
             Using stream = request.GetRequestStream()
                 stream.Write(bytes, 0, bytes.Length)
