@@ -1,12 +1,12 @@
 Imports System.Data.SqlClient
-Imports System.IO
 Imports System.Net
 Imports System.Text.RegularExpressions
 Imports Xunit
 
 ' Customers, suppliers, employees, products, fixed assets and the security screens, driven through
-' the running site as the built-in admin (EnterpriseId 0, BranchId 0). Rows the pages read but no
-' page of this area writes (account categories, product groups, invoices) are put in with SQL.
+' the running site as the built-in admin (EnterpriseId 0, BranchId 0). What these pages read but
+' other pages write is made through those pages' services (account categories, product groups) or,
+' for invoices and vouchers, with SQL.
 Public Class MasterDataTests
     Private Shared ReadOnly Suffix As String = Guid.NewGuid().ToString("N").Substring(0, 8)
 
@@ -17,9 +17,8 @@ Public Class MasterDataTests
     <InlineData("Suppliers", "Supplier")>
     <InlineData("Employees", "Employee")>
     Public Sub AccountPageSavesFindsOpensAndDeletes(folder As String, kind As String)
-        Dim site = SiteClient.SignedIn()
+        Dim site = AccountPage(folder)
         Dim name = kind & " A " & Suffix
-        site.Get("/" & folder & "/Index.aspx")
         SaveAccount(site, kind, name, "0300" & Suffix, "a" & Suffix & "@example.com")
         Assert.Contains(kind & " saved successfully.", site.Text("lblMessage"))
 
@@ -40,8 +39,7 @@ Public Class MasterDataTests
     <InlineData("Suppliers", "Supplier", "Another account with this name already exists.")>
     <InlineData("Employees", "Employee", "Another account with this name already exists.")>
     Public Sub AccountSaveRefusesMissingNameOrCategoryDuplicateNameAndBadEmail(folder As String, kind As String, duplicateMessage As String)
-        Dim site = SiteClient.SignedIn()
-        site.Get("/" & folder & "/Index.aspx")
+        Dim site = AccountPage(folder)
         Dim name = kind & " B " & Suffix
         SaveAccount(site, kind, name, "", "")
         Assert.Contains(kind & " saved successfully.", site.Text("lblMessage"))
@@ -59,8 +57,7 @@ Public Class MasterDataTests
 
     <Fact>
     Public Sub CustomerMobileMustBeUniqueInTheBranch()
-        Dim site = SiteClient.SignedIn()
-        site.Get("/Customers/Index.aspx")
+        Dim site = AccountPage("Customers")
         Dim mobile = "0399" & Suffix
         SaveAccount(site, "Customer", "Customer M1 " & Suffix, mobile, "")
         Assert.Contains("Customer saved successfully.", site.Text("lblMessage"))
@@ -70,8 +67,7 @@ Public Class MasterDataTests
 
     <Fact>
     Public Sub CustomerDeleteIsRefusedWhileAnInvoiceOrVoucherUsesIt()
-        Dim site = SiteClient.SignedIn()
-        site.Get("/Customers/Index.aspx")
+        Dim site = AccountPage("Customers")
         Dim name = "Customer D " & Suffix
         SaveAccount(site, "Customer", name, "", "")
         Dim accountId = CInt(Sql("SELECT Id FROM Accounts WHERE EnterpriseId = 0 AND Name = @p0", name))
@@ -354,6 +350,14 @@ Public Class MasterDataTests
 
     ' ---- Helpers ----
 
+    ''' <summary>The signed-in admin on the folder's Index page, with this run's account category in its list.</summary>
+    Private Shared Function AccountPage(folder As String) As SiteClient
+        AccountCategory()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/" & folder & "/Index.aspx")
+        Return site
+    End Function
+
     Private Shared Sub SaveAccount(site As SiteClient, kind As String, name As String, mobile As String, email As String)
         site.Post(New Dictionary(Of String, String) From {
             {"txtName", name}, {"txtMobile", mobile}, {"txtEmailAddress", email},
@@ -363,6 +367,7 @@ Public Class MasterDataTests
     ''' <summary>A customer for the Users page's linked-account list, saved once per run.</summary>
     Private Shared Sub EnsureLinkedAccount(site As SiteClient)
         If Sql("SELECT COUNT(*) FROM Accounts WHERE Name = @p0 AND Deleted = 0", LinkedAccount).ToString() <> "0" Then Return
+        AccountCategory()
         site.Get("/Customers/Index.aspx")
         SaveAccount(site, "Customer", LinkedAccount, "", "")
     End Sub
@@ -449,8 +454,9 @@ Public Class MasterDataTests
         Return Tuple.Create(hidden.Groups(1).Value, prefix & "ddlPermissionKey", prefix & "chkIsEnabled")
     End Function
 
-    ' ---- Data the pages read and no page of this area writes ----
+    ' ---- Data the pages read that other pages write: made through their services ----
 
+    Private Shared ReadOnly Admin As New UserIdentity() With {.UserId = 1, .EnterpriseId = 0, .BranchId = 0}
     Private Shared _category As String
     Private Shared ReadOnly LinkedAccount As String = "Linked " & Suffix
     Private Shared _lookups As String()
@@ -458,9 +464,10 @@ Public Class MasterDataTests
     ''' <summary>An account category for customers, suppliers and employees of the admin's enterprise 0, branch 0.</summary>
     Private Shared Function AccountCategory() As String
         If _category Is Nothing Then
-            _category = "MD category " & Suffix
-            Sql("INSERT INTO AccountMasterCategories (EnterpriseId, BranchId, Id, CategoryName, AppliesToCustomer, AppliesToSupplier, AppliesToEmployee, IsSalesPerson, Inactive, Deleted) " &
-                "SELECT 0, 0, ISNULL(MAX(Id), 0) + 1, @p0, 1, 1, 1, 0, 0, 0 FROM AccountMasterCategories WHERE EnterpriseId = 0 AND BranchId = 0", _category)
+            Dim message As String = Nothing
+            Dim category As New AccountCategoryRecord() With {.CategoryName = "MD category " & Suffix, .AppliesToCustomer = True, .AppliesToSupplier = True, .AppliesToEmployee = True}
+            Assert.True(New AccountCategoryService().Save(Admin, category, message), message)
+            _category = category.CategoryName
         End If
         Return _category
     End Function
@@ -468,18 +475,18 @@ Public Class MasterDataTests
     ''' <summary>Ids of a product group, sub group and company of enterprise 0 made for this run.</summary>
     Private Shared Function ProductLookups() As String()
         If _lookups Is Nothing Then
-            _lookups = {"ProductGroups", "ProductSubGroups", "Companies"}.Select(Function(table)
-                Sql("INSERT INTO " & table & " (EnterpriseId, Id, Name, Deleted) SELECT 0, ISNULL(MAX(Id), 0) + 1, @p0, 0 FROM " & table & " WHERE EnterpriseId = 0", "MD " & table & " " & Suffix)
-                Return Sql("SELECT Id FROM " & table & " WHERE EnterpriseId = 0 AND Name = @p0", "MD " & table & " " & Suffix).ToString()
+            _lookups = {"ProductGroups", "ProductSubGroups", "Companies"}.Select(Function(key)
+                Dim record As New MasterDataRecord() With {.Name = "MD " & key & " " & Suffix}
+                Dim message As String = Nothing
+                Assert.True(New MasterDataService().Save(Admin, key, record, message), message)
+                Return record.Id.ToString()
             End Function).ToArray()
         End If
         Return _lookups
     End Function
 
     Private Shared Function Sql(text As String, ParamArray args() As Object) As Object
-        Dim config = File.ReadAllText(Path.Combine(RepoRoot(), "Web", "web.config"))
-        Dim connectionString = WebUtility.HtmlDecode(Regex.Match(config, "name=""SysConnection""\s+connectionString=""([^""]*)""").Groups(1).Value)
-        Using connection As New SqlConnection(connectionString)
+        Using connection = DatabaseFactory.CreateConnection()
             connection.Open()
             Using command As New SqlCommand(text, connection)
                 For i = 0 To args.Length - 1
@@ -489,13 +496,5 @@ Public Class MasterDataTests
                 Return If(result Is DBNull.Value, Nothing, result)
             End Using
         End Using
-    End Function
-
-    Private Shared Function RepoRoot() As String
-        Dim folder = AppDomain.CurrentDomain.BaseDirectory
-        While folder IsNot Nothing AndAlso Not File.Exists(Path.Combine(folder, "Web", "web.config"))
-            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Return folder
     End Function
 End Class
