@@ -113,11 +113,11 @@ Public Partial Class FixedAssetsRegisterPage
         End If
 
         _service.Delete(CurrentUser, CurrentAssetId)
-        lblFormMessage.Text = "Asset deleted successfully."
-        lblFormMessage.CssClass = "status-message status-success"
         ' Clearing the form empties the hidden id, so the deleted asset is no longer the current
         ' one.
         btnClear_Click(sender, e)
+        lblFormMessage.Text = "Asset deleted successfully."
+        lblFormMessage.CssClass = "status-message status-success"
         BindGrid()
     End Sub
 

@@ -24,6 +24,7 @@ Public Class MasterDataTests
 
         site.Post(New Dictionary(Of String, String) From {{"txt" & kind & "Search", name}}, eventTarget:="txt" & kind & "Search")
         Assert.Contains(name, site.Text("gv" & folder))
+        Assert.Single(Regex.Matches(site.Html, "__doPostBack\(&#39;[^&]*btnRowSelect"))
         site.Post(Nothing, eventTarget:=RowTarget(site, name))
         Assert.Equal(name, site.Field("txtName"))
         Assert.Equal("a" & Suffix & "@example.com", site.Field("txtEmailAddress"))
@@ -262,10 +263,11 @@ Public Class MasterDataTests
 
         Dim cases As New List(Of KeyValuePair(Of Dictionary(Of String, String), String)) From {
             Pair(New Dictionary(Of String, String) From {{"txtLoginName", " "}}, "Username is required."),
+            Pair(New Dictionary(Of String, String) From {{"ddlAccount", ""}}, "Linked account is required."),
             Pair(New Dictionary(Of String, String) From {{"txtPassword", ""}}, "Password is required for a new login."),
             Pair(New Dictionary(Of String, String) From {{"txtPassword", " abc "}}, "Password must be at least 4 characters."),
             Pair(New Dictionary(Of String, String) From {{"ddlStatus", ""}}, "Status is required."),
-            Pair(New Dictionary(Of String, String) From {{"chkBranchEnabled", Nothing}}, "Assign at least one branch role."),
+            Pair(New Dictionary(Of String, String) From {{MainBranchRow(site, "chkBranchEnabled"), Nothing}}, "Assign at least one branch role."),
             Pair(New Dictionary(Of String, String) From {{"txtMaxSalesDiscountPercent", "-1"}}, "Max sales discount percent cannot be negative."),
             Pair(New Dictionary(Of String, String) From {{"txtLoginName", login.ToUpperInvariant()}}, "This username already exists.")}
         For Each c In cases
@@ -326,26 +328,29 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
-    Public Sub MenuConfigurationSetsEachMenuRowsPermissionAndEnabledFlag()
+    Public Sub MenuConfigurationSetsEachRowsPermissionAndEnabledFlagForTheMenuAndTiles()
         Dim admin = SiteClient.SignedIn()
         Dim manager = SiteClient.SignedIn("manager")
         admin.Get("/Security/MenuConfiguration.aspx")
-        Dim row = MenuRow(admin, "Suppliers")
+        Dim suppliers = MenuRow(admin, "Suppliers")
+        Dim fixedAssets = MenuRow(admin, "MenuSetupFixedAssets")
         Try
-            admin.Post(New Dictionary(Of String, String) From {{row.Item2, "AUDIT_TRAIL_VIEW"}, {row.Item3, "on"}}, "btnSaveMenus")
+            admin.Post(New Dictionary(Of String, String) From {{suppliers.Item2, "AUDIT_TRAIL_VIEW"}}, "btnSaveMenus")
             Assert.Contains("Menu configuration saved successfully.", admin.Text("lblMenuMessage"))
-            Assert.Equal("AUDIT_TRAIL_VIEW", admin.Field(row.Item2))
+            Assert.Equal("AUDIT_TRAIL_VIEW", admin.Field(suppliers.Item2))
             Assert.DoesNotContain("lnkSuppliers", manager.Get("/Customers/Index.aspx"))
             Assert.Contains("lnkSuppliers", admin.Get("/Customers/Index.aspx"))
 
             admin.Get("/Security/MenuConfiguration.aspx")
-            admin.Post(New Dictionary(Of String, String) From {{row.Item2, "SUPPLIER_VIEW"}, {row.Item3, Nothing}}, "btnSaveMenus")
+            admin.Post(New Dictionary(Of String, String) From {{suppliers.Item2, "SUPPLIER_VIEW"}, {suppliers.Item3, Nothing}, {fixedAssets.Item3, Nothing}}, "btnSaveMenus")
             Assert.DoesNotContain("lnkSuppliers", admin.Get("/Customers/Index.aspx"))
+            Assert.DoesNotContain("FixedAssetsRegister.aspx", admin.Get("/Setup/Index.aspx"))
         Finally
             admin.Get("/Security/MenuConfiguration.aspx")
-            admin.Post(New Dictionary(Of String, String) From {{row.Item2, "SUPPLIER_VIEW"}, {row.Item3, "on"}}, "btnSaveMenus")
+            admin.Post(New Dictionary(Of String, String) From {{suppliers.Item2, "SUPPLIER_VIEW"}, {suppliers.Item3, "on"}, {fixedAssets.Item3, "on"}}, "btnSaveMenus")
         End Try
         Assert.Contains("lnkSuppliers", manager.Get("/Customers/Index.aspx"))
+        Assert.Contains("FixedAssetsRegister.aspx", admin.Get("/Setup/Index.aspx"))
     End Sub
 
     ' ---- Helpers ----
@@ -407,8 +412,13 @@ Public Class MasterDataTests
     Private Shared Function UserForm(site As SiteClient, login As String, password As String, role As String) As Dictionary(Of String, String)
         Return New Dictionary(Of String, String) From {
             {"txtLoginName", login}, {"txtPassword", password}, {"ddlAccount", site.OptionValue("ddlAccount", LinkedAccount)},
-            {"ddlStatus", site.OptionValue("ddlStatus", "Active")}, {"chkBranchEnabled", "on"},
-            {"ddlBranchRole", site.OptionValue("ddlBranchRole", role)}, {"txtMaxSalesDiscountPercent", "0"}}
+            {"ddlStatus", site.OptionValue("ddlStatus", "Active")}, {MainBranchRow(site, "chkBranchEnabled"), "on"},
+            {MainBranchRow(site, "ddlBranchRole"), site.OptionValue("ddlBranchRole", role)}, {"txtMaxSalesDiscountPercent", "0"}}
+    End Function
+
+    ''' <summary>Full name of a control in the "Main Branch" row of the Users page's branch list (branch 1 of enterprise 1, from the schema).</summary>
+    Private Shared Function MainBranchRow(site As SiteClient, idEnd As String) As String
+        Return Regex.Match(site.Html, "Main Branch</span>.*?name=""([^""]*" & idEnd & ")""", RegexOptions.Singleline).Groups(1).Value
     End Function
 
     Private Shared Function Pair(changes As Dictionary(Of String, String), message As String) As KeyValuePair(Of Dictionary(Of String, String), String)
