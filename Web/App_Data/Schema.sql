@@ -379,5 +379,8 @@ INSERT INTO dbo.LoginStatusList (Id, Name, Deleted) VALUES (2, N'Blocked', 0);
 GO
 INSERT INTO dbo.Enterprises (Id, Name, Deleted) VALUES (1, N'Main Enterprise', 0);
 GO
+-- Enterprise 0: the built-in users of UserRepository (admin, manager) belong to it.
+INSERT INTO dbo.Enterprises (Id, Name, Deleted) VALUES (0, N'Main Enterprise', 0);
+GO
 INSERT INTO dbo.AppBranches (EnterpriseId, BranchId, BranchName, Deleted, LoginId, EntryTime) VALUES (1, 1, N'Main Branch', 0, 0, GETDATE());
 GO
