@@ -58,7 +58,7 @@ Public Class AiHelpService
     ''' HttpWebRequest throws on non-success status codes, so those are caught here too.
     ''' </summary>
     Private Function TryGetOpenAiAnswer(profile As EnterpriseProfileRecord, pagePath As String, pageTitle As String, question As String) As String
-        Dim endpoint As String = "https://api.openai.com/v1/chat/completions"
+        Dim endpoint As String = If(System.Configuration.ConfigurationManager.AppSettings("OpenAiChatCompletionsUrl"), "https://api.openai.com/v1/chat/completions")
         ' The raised length limit keeps large responses from being rejected by the serializer's
         ' default limit.
         Dim serializer As New JavaScriptSerializer() With {.MaxJsonLength = Integer.MaxValue}

@@ -66,7 +66,7 @@ Public Class WhatsAppEnterpriseService
         End If
 
         Dim apiVersion As String = If(String.IsNullOrWhiteSpace(enterprise.WhatsAppApiVersion), "v22.0", enterprise.WhatsAppApiVersion.Trim())
-        Dim requestUrl As String = "https://graph.facebook.com/" & apiVersion & "/" & enterprise.WhatsAppPhoneNumberId.Trim() & "/messages"
+        Dim requestUrl As String = If(System.Configuration.ConfigurationManager.AppSettings("WhatsAppApiBaseUrl"), "https://graph.facebook.com/") & apiVersion & "/" & enterprise.WhatsAppPhoneNumberId.Trim() & "/messages"
         ' The JSON is built by hand, so every value placed in it must go through EscapeJson.
         Dim requestBody As String = "{""messaging_product"":""whatsapp"",""to"":""" & EscapeJson(normalizedMobile) & """,""type"":""text"",""text"":{""preview_url"":false,""body"":""" & EscapeJson(message) & """}}"
 

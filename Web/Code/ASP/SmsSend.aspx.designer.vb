@@ -8,6 +8,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class smssend_aspx
         Inherits Global.SmsSendPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared pageInitialized As Boolean
         Private Shared pageFileDependencies As Object

@@ -7,16 +7,15 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class emailsend_aspx
         Inherits Global.EmailSendPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared initialized As Boolean
-        Private Shared stringResource As Object
         Private Shared fileDependencies As Object
 
         <DebuggerNonUserCode()>
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/EmailSend.aspx"
             If Not initialized Then
-                stringResource = Me.ReadStringResource()
                 Dim dependencies(1) As String
                 dependencies(0) = "~/EmailSend.aspx"
                 dependencies(1) = "~/EmailSend.aspx.vb"
@@ -208,7 +207,6 @@ Namespace ASP
         <DebuggerNonUserCode()>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            Me.SetStringResourcePointer(stringResource, 0)
             BuildControlTree(Me)
             Me.AddWrappedFileDependencies(fileDependencies)
             Me.Request.ValidateInput()

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="WhatsAppSend.aspx.vb" Inherits="WhatsAppSendPage" Title="WhatsApp Send" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="WhatsAppSend.aspx.vb" Inherits="WhatsAppSendPage" Title="WhatsApp Send" %>
 
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">

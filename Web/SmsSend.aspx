@@ -1,4 +1,4 @@
-<%@ Page Title="SMS Send" Language="VB" AutoEventWireup="false" CodeFile="SmsSend.aspx.vb" Inherits="SmsSendPage" %>
+<%@ Page Title="SMS Send" Language="VB" AutoEventWireup="false" CodeBehind="SmsSendPage.aspx.vb" Inherits="SmsSendPage" %>
 
 <!DOCTYPE html>
 <html xmlns="http://www.w3.org/1999/xhtml">
