@@ -1,6 +1,7 @@
 #!/bin/bash
 # scripts/start.sh: builds the app and starts the whole site on this machine
-#   (the database via scripts/db.sh if present, fastcgi-mono-server4, nginx on 127.0.0.1).
+#   (the database via scripts/db.sh if present, the outside-services stand-in stubs/Services,
+#   fastcgi-mono-server4, nginx on 127.0.0.1).
 # Usage: bash scripts/start.sh [start|stop|restart|status]
 # Env:   WEB_DIR   web root to serve (default <repo>/Web; set it to serve another site, e.g. a scratch one)
 #        SKIP_BUILD=1  don't run `dotnet build` (implied when WEB_DIR is set and has no App.vbproj)
@@ -19,6 +20,7 @@ FASTCGI_PORT="${FASTCGI_PORT:-9000}"
 URL="http://127.0.0.1:$HTTP_PORT/"
 MONO_PID="$RUN_DIR/fastcgi-mono.pid"
 NGINX_PID="$RUN_DIR/nginx.pid"
+SERVICES_PID="$RUN_DIR/services.pid"
 
 log() { echo "[start.sh] $*"; }
 
@@ -41,8 +43,25 @@ stop_site() {
     rm -f "$MONO_PID"
 }
 
+# stubs/Services: SMS gateway, WhatsApp Cloud API, OpenAI chat (HTTP 127.0.0.1:8025) and SMTP sink (:2525);
+# what they receive goes to $RUN_DIR/services-requests.jsonl and GET http://127.0.0.1:8025/requests.
+start_services() {
+    stop_services
+    mkdir -p "$RUN_DIR"; : >"$RUN_DIR/services-requests.jsonl"
+    log "starting the outside-services stand-in (stubs/Services/services.py) on 127.0.0.1:8025 and :2525"
+    setsid python3 "$REPO/stubs/Services/services.py" --log "$RUN_DIR/services-requests.jsonl" </dev/null >"$RUN_DIR/services.log" 2>&1 &
+    echo $! >"$SERVICES_PID"
+    sleep 0.5; pid_alive "$SERVICES_PID" || { cat "$RUN_DIR/services.log" >&2; exit 1; }
+}
+
+stop_services() {
+    if pid_alive "$SERVICES_PID"; then log "stopping the outside-services stand-in"; kill "$(pid_of "$SERVICES_PID")" 2>/dev/null || true; fi
+    rm -f "$SERVICES_PID"
+}
+
 stop_all() {
     stop_site
+    stop_services
     if [ -z "${SKIP_DB:-}" ] && [ -f "$REPO/scripts/db.sh" ]; then
         bash "$REPO/scripts/db.sh" stop || true
     fi
@@ -114,6 +133,7 @@ case "${1:-start}" in
             log "starting the database (scripts/db.sh start)"
             bash "$REPO/scripts/db.sh" start
         fi
+        start_services
         start_site
         echo "$URL"
         echo "first sign-in: admin / admin123 (README: Start)"
@@ -124,6 +144,7 @@ case "${1:-start}" in
     status)
         pid_alive "$MONO_PID" && echo "fastcgi-mono-server4: running ($(pid_of "$MONO_PID"))" || echo "fastcgi-mono-server4: stopped"
         pid_alive "$NGINX_PID" && echo "nginx: running ($(pid_of "$NGINX_PID"))" || echo "nginx: stopped"
+        pid_alive "$SERVICES_PID" && echo "services stand-in: running ($(pid_of "$SERVICES_PID"))" || echo "services stand-in: stopped"
         ;;
     *)
         echo "usage: $0 [start|stop|restart|status]" >&2; exit 2 ;;

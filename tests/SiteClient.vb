@@ -14,6 +14,9 @@ Public Class SiteClient
     Public Property Html As String = String.Empty
     Public Property Url As String = String.Empty
     Public Property Status As Integer
+    ''' <summary>False: a redirect is not followed (e.g. one that leaves the site); its target is in Location.</summary>
+    Public Property FollowRedirects As Boolean = True
+    Public Property Location As String
 
     ''' <summary>Signs in on the login page; the built-in users' password is admin123.</summary>
     Public Shared Function SignedIn(Optional userName As String = "admin", Optional password As String = "admin123") As SiteClient
@@ -83,7 +86,7 @@ Public Class SiteClient
     Private Function Send(target As String, body As String, Optional contentType As String = "application/x-www-form-urlencoded") As String
         Dim request = CType(WebRequest.Create(target), HttpWebRequest)
         request.CookieContainer = _cookies
-        request.AllowAutoRedirect = True
+        request.AllowAutoRedirect = FollowRedirects
         request.Timeout = 120000
         If body IsNot Nothing Then
             request.Method = "POST"
@@ -105,6 +108,7 @@ Public Class SiteClient
             End Using
             Url = response.ResponseUri.ToString()
             Status = CInt(response.StatusCode)
+            Location = response.Headers("Location")
         End Using
         Return Html
     End Function

@@ -125,7 +125,7 @@ Public Class AiHelpService
             Return String.Empty
         End If
 
-        Dim choices As ArrayList = TryCast(data("choices"), ArrayList)
+        Dim choices As IList = TryCast(data("choices"), IList)
         If choices Is Nothing OrElse choices.Count = 0 Then
             Return String.Empty
         End If
