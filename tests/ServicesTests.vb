@@ -332,14 +332,15 @@ Public Class ServicesTests
         Using connection = DatabaseFactory.CreateConnection()
             connection.Open()
             Dim id, serial As Integer
-            Using command As New SqlCommand("SELECT ISNULL(MAX(Id), 0) + 1, ISNULL(MAX(SerialId), 0) + 1 FROM Invoice01 WHERE EnterpriseId = 0", connection)
+            Using command As New SqlCommand("SELECT ISNULL(MAX(Id), 0) + 1, ISNULL(MAX(CASE WHEN BranchId = 0 AND InvoiceType = 4 THEN SerialId END), 0) + 1 FROM Invoice01 WHERE EnterpriseId = 0", connection)
                 Using reader = command.ExecuteReader()
                     reader.Read()
                     id = reader.GetInt32(0)
                     serial = reader.GetInt32(1)
                 End Using
             End Using
-            Using command As New SqlCommand("INSERT INTO Invoice01 (EnterpriseId, BranchId, Id, SerialId, [Date], InvoiceType, AccountId, CustomerName, MobileNo, Total, NetAmount, Deleted) VALUES (0, 0, @Id, @SerialId, @Date, 4, @AccountId, @CustomerName, @MobileNo, @Total, @Total, 0)", connection)
+            Using command As New SqlCommand("INSERT INTO Invoice01 (EnterpriseId, BranchId, Id, SerialId, [Date], InvoiceType, AccountId, CustomerName, MobileNo, GrossAmountTotal, ProductWiseDiscountTotal, Discount, Total, NetAmount, CashReceived, Payment, Balance, LoginId, EntryTime, Deleted) " &
+                                            "VALUES (0, 0, @Id, @SerialId, @Date, 4, @AccountId, @CustomerName, @MobileNo, @Total, 0, 0, @Total, @Total, @Total, @Total, 0, 1, @Date, 0)", connection)
                 command.Parameters.AddWithValue("@Id", id)
                 command.Parameters.AddWithValue("@SerialId", serial)
                 command.Parameters.AddWithValue("@Date", Date.Today)
