@@ -2,6 +2,7 @@ Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.Net
 Imports System.Runtime.Serialization.Json
+Imports System.Text.RegularExpressions
 Imports System.Xml
 Imports Xunit
 
@@ -25,11 +26,15 @@ Public Class ServicesTests
         Dim text = "Your invoice #" & sale.Serial & " dated " & Today & " total is 1,234.50."
         WithSettings(AddressOf SmsSettings,
             Sub()
+                ' From the sale's print, by its SMS link (SmsEnterpriseService.BuildSendUrl).
                 Dim site = SiteClient.SignedIn()
-                site.Get("/SmsSend.aspx?kind=SalesInvoice&id=" & sale.Id & "&returnUrl=%2FSalesHistory.aspx")
+                site.Get("/printSalesInvoice.aspx?Id=" & sale.Id)
+                Dim link = Regex.Match(site.Html, "<a[^>]*id=""lnkSms""[^>]*>").Value
+                site.Get(WebUtility.HtmlDecode(Regex.Match(link, "href=""([^""]+)""").Groups(1).Value))
+                Assert.Contains("/SmsSend.aspx?kind=SalesInvoice&id=" & sale.Id & "&", site.Url)
                 Assert.Equal("0300-" & digits, site.Field("txtMobileNo"))
                 Assert.Equal(text, site.Field("txtBody"))
-                Assert.Contains("href=""/SalesHistory.aspx""", site.Html)
+                Assert.Contains("href=""/printSalesInvoice.aspx?Id=" & sale.Id & """", site.Html)
                 site.Post(Nothing, "btnSend")
                 Assert.Equal("SMS sent successfully.", site.Text("lblStatus"))
             End Sub)
@@ -92,7 +97,7 @@ Public Class ServicesTests
         WithSettings(AddressOf EmailSettings,
             Sub()
                 Dim site = SiteClient.SignedIn()
-                site.Get("/EmailSend.aspx?kind=SalesInvoice&id=" & sale.Id & "&returnUrl=%2FSalesHistory.aspx")
+                site.Get("/EmailSend.aspx?kind=SalesInvoice&id=" & sale.Id)
                 Assert.Equal(customer.EmailAddress, site.Field("txtToEmail"))
                 Assert.Equal(subject, site.Field("txtSubject"))
                 Assert.Equal(text, site.Field("txtBody"))
@@ -339,8 +344,8 @@ Public Class ServicesTests
                     serial = reader.GetInt32(1)
                 End Using
             End Using
-            Using command As New SqlCommand("INSERT INTO Invoice01 (EnterpriseId, BranchId, Id, SerialId, [Date], InvoiceType, AccountId, CustomerName, MobileNo, GrossAmountTotal, ProductWiseDiscountTotal, Discount, Total, NetAmount, CashReceived, Payment, Balance, LoginId, EntryTime, Deleted) " &
-                                            "VALUES (0, 0, @Id, @SerialId, @Date, 4, @AccountId, @CustomerName, @MobileNo, @Total, 0, 0, @Total, @Total, @Total, @Total, 0, 1, @Date, 0)", connection)
+            Using command As New SqlCommand("INSERT INTO Invoice01 (EnterpriseId, BranchId, Id, SerialId, [Date], InvoiceType, AccountId, CustomerName, MobileNo, GrossAmountTotal, ProductWiseDiscountTotal, Discount, Total, NetAmount, CashReceived, ChangeReturned, Payment, Balance, LoginId, EntryTime, Deleted) " &
+                                            "VALUES (0, 0, @Id, @SerialId, @Date, 4, @AccountId, @CustomerName, @MobileNo, @Total, 0, 0, @Total, @Total, @Total, 0, @Total, 0, 1, @Date, 0)", connection)
                 command.Parameters.AddWithValue("@Id", id)
                 command.Parameters.AddWithValue("@SerialId", serial)
                 command.Parameters.AddWithValue("@Date", Date.Today)
