@@ -1,4 +1,4 @@
-<%@ Page Title="Sales Summary Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="SalesSummary.aspx.vb" Inherits="Reports_SalesSummaryPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Sales Summary Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="SalesSummaryPage.aspx.vb" Inherits="Reports_SalesSummaryPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="SalesSummaryTitle" ContentPlaceHolderID="TitleContent" runat="server">Sales Summary Report</asp:Content>
 <asp:Content ID="SalesSummaryMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="Index.aspx.vb" Inherits="Reports_IndexPage" MasterPageFile="~/MasterPages/Site.master" Title="Reports" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="index.aspx.vb" Inherits="Reports_IndexPage" MasterPageFile="~/MasterPages/Site.master" Title="Reports" %>
 
 <asp:Content ID="ReportsIndexTitle" ContentPlaceHolderID="TitleContent" runat="server">Reports</asp:Content>
 <asp:Content ID="ReportsIndexMain" ContentPlaceHolderID="MainContent" runat="server">

@@ -1,4 +1,4 @@
-<%@ Page Title="Customer Analytics Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="CustomerAnalytics.aspx.vb" Inherits="Reports_CustomerAnalyticsPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Customer Analytics Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="CustomerAnalyticsPage.aspx.vb" Inherits="Reports_CustomerAnalyticsPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="CustomerAnalyticsTitle" ContentPlaceHolderID="TitleContent" runat="server">Customer Analytics Report</asp:Content>
 <asp:Content ID="CustomerAnalyticsMain" ContentPlaceHolderID="MainContent" runat="server">

@@ -1,4 +1,4 @@
-<%@ Page Title="Analytics" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="Index.aspx.vb" Inherits="Analytics_IndexPage" %>
+<%@ Page Title="Analytics" Language="vb" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="Index.aspx.vb" Inherits="Analytics_IndexPage" %>
 <asp:Content ID="AnalyticsIndexTitle" ContentPlaceHolderID="TitleContent" runat="server">Analytics</asp:Content>
 <asp:Content ID="AnalyticsIndexMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card analytics-hub-panel">

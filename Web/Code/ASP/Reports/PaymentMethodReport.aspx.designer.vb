@@ -8,6 +8,7 @@ Imports System.Web.UI.WebControls
 Namespace ASP
     Public Class reports_paymentmethodreport_aspx
         Inherits Global.Reports_PaymentMethodReportPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Public Sub New()
             MyBase.New()

@@ -1,4 +1,4 @@
-<%@ Page Title="Category / Brand Performance Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="CategoryBrandPerformance.aspx.vb" Inherits="Reports_CategoryBrandPerformancePage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Category / Brand Performance Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="CategoryBrandPerformancePage.aspx.vb" Inherits="Reports_CategoryBrandPerformancePage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="CategoryBrandTitle" ContentPlaceHolderID="TitleContent" runat="server">Category / Brand Performance Report</asp:Content>
 <asp:Content ID="CategoryBrandMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

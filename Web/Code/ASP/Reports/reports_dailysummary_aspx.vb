@@ -6,6 +6,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class reports_dailysummary_aspx
         Inherits Global.Reports_DailySummaryPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' Shared by every instance. The dependency list is built on first construction and then

@@ -6,6 +6,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class reports_salesreport_aspx
         Inherits Global.Reports_SalesReportPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' Shared across all instances in the application domain, so the dependency list is wrapped

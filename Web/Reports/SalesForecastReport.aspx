@@ -1,4 +1,4 @@
-<%@ Page Title="Sales Forecast Report" Language="VB" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeFile="SalesForecastReport.aspx.vb" Inherits="Reports_SalesForecastReportPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Sales Forecast Report" Language="VB" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="SalesForecastReportPage.aspx.vb" Inherits="Reports_SalesForecastReportPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="SalesForecastTitle" ContentPlaceHolderID="TitleContent" runat="server">Sales Forecast Report</asp:Content>
 <asp:Content ID="SalesForecastMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

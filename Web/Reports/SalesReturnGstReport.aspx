@@ -1,4 +1,4 @@
-<%@ Page Title="Sales Return GST Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="SalesReturnGstReport.aspx.vb" Inherits="Reports_SalesReturnGstReportPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Sales Return GST Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="SalesReturnGstReportPage.aspx.vb" Inherits="Reports_SalesReturnGstReportPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="SalesReturnGstTitle" ContentPlaceHolderID="TitleContent" Runat="Server">Sales Return GST Report</asp:Content>
 <asp:Content ID="SalesReturnGstMain" ContentPlaceHolderID="MainContent" Runat="Server">
     <section class="panel-card history-shell">
