@@ -1,0 +1,537 @@
+Imports System.Configuration
+Imports System.Globalization
+Imports System.Net
+Imports System.Text.RegularExpressions
+Imports Xunit
+
+' The sales report and analytics jobs through the running site, on documents these tests write
+' with the app's own services for the signed-in built-in admin's enterprise and branch (0/0): a
+' sale (3 units) and a return (1 unit) today by a cashier login of their own, a purchase on a past
+' day and another the day before it. Every name carries a random suffix; the checks filter on
+' them (customer, category, sales person, payment method, user) or compare a figure before and
+' after a sale written during the test, so other data in the shared database doesn't matter.
+Public Class SalesReportTests
+    Private Shared ReadOnly Admin As UserIdentity = New UserRepository().FindByUserName("admin", False)
+    Private Shared ReadOnly Random As New Random()
+    Private Shared _data As ReportData
+
+    Shared Sub New()
+        ' The runner uses its own process config (-noappdomain), so the App.config's SysConnection
+        ' is added for the services these tests call.
+        If ConfigurationManager.ConnectionStrings("SysConnection") Is Nothing Then
+            Dim config = ConfigurationManager.OpenExeConfiguration(GetType(SalesReportTests).Assembly.Location)
+            Dim setting = config.ConnectionStrings.ConnectionStrings("SysConnection")
+            ConfigurationManager.ConnectionStrings.Add(New ConnectionStringSettings(setting.Name, setting.ConnectionString, setting.ProviderName))
+        End If
+    End Sub
+
+    ' ---- one job per page, through the site ----
+
+    <Fact>
+    Public Sub ReportsIndexShowsTheTilesTheUserMayOpenAndEachOpens()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/Index.aspx")
+        For Each page In {"DailySummary", "SalesReport", "SalesSummary", "SalesForecastReport", "SalesPersonPerformance", "StaffPerformance",
+                          "TopSellingProducts", "CategoryBrandPerformance", "CustomerAnalytics", "PaymentMethodReport", "SalesReturnGstReport",
+                          "HourlySalesReport", "SalesGstReport"}
+            Assert.Contains("/Reports/" & page & ".aspx", site.Html)
+        Next
+        Dim index = site.Html
+        For Each link As Match In Regex.Matches(index, "href=""(/Reports/[A-Za-z]+\.aspx)""")
+            If Not {"DailySummary", "SalesReport", "SalesSummary", "SalesForecastReport", "SalesPersonPerformance", "StaffPerformance", "TopSellingProducts",
+                    "CategoryBrandPerformance", "CustomerAnalytics", "PaymentMethodReport", "SalesReturnGstReport", "HourlySalesReport", "SalesGstReport"}.Any(Function(p) link.Groups(1).Value.EndsWith("/" & p & ".aspx")) Then Continue For
+            site.Get(link.Groups(1).Value)
+            Assert.True(site.Status = 200 AndAlso site.Url.Contains(link.Groups(1).Value), link.Groups(1).Value & " -> " & site.Url)
+        Next
+
+        ' The manager holds REPORTS_VIEW but none of the sales report keys.
+        Dim manager = SiteClient.SignedIn("manager")
+        manager.Get("/Reports/Index.aspx")
+        Assert.Contains("Daily Summary", manager.PlainText)
+        Assert.DoesNotContain("Sales Summary Report", manager.PlainText)
+        Assert.DoesNotContain("Hourly Sales Report", manager.PlainText)
+    End Sub
+
+    <Fact>
+    Public Sub DailySummaryShowsEachDaysPurchasesSalesReturnsAndNetPosition()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/DailySummary.aspx")
+        Search(site, d.PurchaseDate, d.PurchaseDate, "btnSearch")
+        Dim rows = Body(site, "gvDailySummary")
+        Assert.Single(rows)
+        Assert.Equal({Day(d.PurchaseDate), Money(d.PurchaseTotal), "0.00", "0.00", "0.00", "0.00", Money(-d.PurchaseTotal)}, rows(0))
+
+        ' Today's row moves by exactly one more sale and its return.
+        Search(site, Date.Today, Date.Today, "btnSearch")
+        Dim before = Body(site, "gvDailySummary").Single()
+        Dim extra = ExtraSaleAndReturn()
+        site.Post(Nothing, "btnSearch")
+        Dim after = Body(site, "gvDailySummary").Single()
+        Assert.Equal(Money(Amount(before(2)) + extra.Item1), after(2))
+        Assert.Equal(Money(Amount(before(3)) + extra.Item2), after(3))
+        Assert.Equal(Money(Amount(before(4)) + extra.Item1 - extra.Item2), after(4))
+    End Sub
+
+    <Fact>
+    Public Sub SalesReportListsTheInvoiceWithSubtotalsAndPrintLink()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/SalesReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"txtSearch", d.CustomerName}}, "btnSearch")
+        Dim row = Body(site, "gvSalesReport").Single()
+        Assert.Equal(d.SaleSerial.ToString(CultureInfo.InvariantCulture), row(0))
+        Assert.Equal({Day(Date.Today), d.CustomerName, "SR" & d.Suffix, Money(300D), "0.00", Money(d.SaleTotal), Money(d.SaleTotal), "0.00", d.LoginName}, row.Skip(1).Take(9).ToArray())
+        Assert.Contains("printSalesInvoice.aspx?Id=" & d.SaleId, site.Html)
+        Dim totals = Footer(site, "gvSalesReport")
+        Assert.Equal({"Subtotal", Money(300D), "0.00", Money(d.SaleTotal), Money(d.SaleTotal), "0.00"}, totals.Take(6).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SalesSummaryShowsCardsAndTrendForTheCustomer()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/SalesSummary.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", d.CustomerId.ToString(CultureInfo.InvariantCulture)}, {"ddlTrendMode", "month"}}, "btnLoad")
+        Dim text = site.PlainText
+        Assert.Contains("Total sales " & Money(d.SaleTotal), text)
+        Assert.Contains("Total invoices 1 ", text)
+        Assert.Contains("Gross sales " & Money(300D), text)
+        Assert.Contains("GST / tax " & Money(30D), text)
+        Assert.Equal({Date.Today.ToString("MMM yyyy", CultureInfo.InvariantCulture), "1", Money(300D), "0.00", Money(d.SaleTotal), Money(30D)}, Body(site, "gvTrend").Single())
+    End Sub
+
+    <Fact>
+    Public Sub SalesForecastProjectsTheSelectedCustomersMonthANextYear()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/SalesForecastReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlForecastCriteria", "SELECTED_CUSTOMERS"}}, eventTarget:="ddlForecastCriteria")
+        site.Post(New Dictionary(Of String, String) From {{CheckBoxName(site, d.CustomerName), "on"}}, "btnLoad")
+        Dim rows = Body(site, "gvForecast")
+        Assert.Equal(12, rows.Count)
+        Dim sameMonth = Date.Today.AddMonths(12).ToString("MMM yyyy", CultureInfo.InvariantCulture)
+        Assert.Equal({sameMonth, Money(d.SaleTotal)}, rows.Last())
+        Assert.Contains("Forecast total " & Money(d.SaleTotal), site.PlainText)
+    End Sub
+
+    <Fact>
+    Public Sub SalesPersonPerformanceRanksTheSalesPersonsInvoices()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/SalesPersonPerformance.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlSalesPerson", d.SalesPersonId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Assert.Equal({"1", d.SalesPersonName, "1", Money(d.SaleTotal), Money(d.SaleTotal), "0.00"}, Body(site, "gvSalesPersons").Single())
+    End Sub
+
+    <Fact>
+    Public Sub StaffPerformanceShowsTheCashiersInvoicesSalesAndReturns()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/StaffPerformance.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlUser", d.LoginId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Assert.Equal({"1", d.LoginName, "1", Money(d.SaleTotal), Money(d.SaleTotal), "0.00", Money(d.ReturnTotal)}, Body(site, "gvStaff").Single())
+    End Sub
+
+    <Fact>
+    Public Sub TopSellingProductsRanksTheCategorysProductsByQuantityRevenueOrProfit()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/TopSellingProducts.aspx")
+        For Each mode In {"qty", "revenue", "profit"}
+            site.Post(New Dictionary(Of String, String) From {{"ddlCategory", d.GroupId.ToString(CultureInfo.InvariantCulture)}, {"ddlSortMode", mode}}, "btnLoad")
+            Dim row = Body(site, "gvTopSelling").Single()
+            Assert.Equal({d.ProductName, "SR" & d.Suffix, d.GroupName, "3.00", Money(330D)}, row.Take(5).ToArray())
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CategoryBrandPerformanceShowsTheCategorysSalesQuantityProfitAndShare()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/CategoryBrandPerformance.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCategory", d.GroupId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        ' Line amount 330.00 with tax, line cost 3 x 60.00.
+        Assert.Equal({d.GroupName, "1", "3.00", Money(330D), Money(150D), "100.00"}, Body(site, "gvPerformance").Single())
+        site.Post(New Dictionary(Of String, String) From {{"ddlDimension", "brand"}}, "btnLoad")
+        Assert.Equal(d.CompanyName, Body(site, "gvPerformance").Single()(0))
+    End Sub
+
+    <Fact>
+    Public Sub CustomerAnalyticsShowsCardsAndTheCustomersSpending()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/CustomerAnalytics.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", d.CustomerId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Dim text = site.PlainText
+        Assert.Matches("Unique customers\s+1\b", text)
+        Assert.Matches("New customers\s+1\b", text)
+        Assert.Matches("Repeat customers\s+0\b", text)
+        Dim row = Body(site, "gvCustomers").Single()
+        Assert.Equal({d.CustomerName, d.CustomerMobile, "1", Money(d.SaleTotal), Money(d.SaleTotal)}, row.Take(5).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub PaymentMethodReportTotalsThePaymentsPerMethod()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/PaymentMethodReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlPaymentMethod", d.PaymentId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Assert.Equal({d.PaymentName, "1", Money(d.SaleTotal), Money(d.SaleTotal)}, Body(site, "gvPaymentMethods").Single())
+    End Sub
+
+    <Fact>
+    Public Sub GstReportsListTheSaleAndTheReturnWithTheirTax()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/SalesGstReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"txtSearch", d.CustomerName}}, "btnSearch")
+        Assert.Equal({d.SaleSerial.ToString(CultureInfo.InvariantCulture), Day(Date.Today), d.CustomerName, "SR" & d.Suffix, "10.00", Money(30D), Money(d.SaleTotal), d.LoginName},
+                     Body(site, "gvSalesGstReport").Single().Take(8).ToArray())
+        Assert.Equal(Money(30D), Footer(site, "gvSalesGstReport")(5))
+
+        site.Get("/Reports/SalesReturnGstReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"txtSearch", d.CustomerName}}, "btnSearch")
+        Dim row = Body(site, "gvSalesReturnGstReport").Single()
+        Assert.Equal({d.CustomerName, d.SaleSerial.ToString(CultureInfo.InvariantCulture), "10.00", Money(10D), Money(d.ReturnTotal), d.LoginName}, row.Skip(2).Take(6).ToArray())
+        Assert.Contains("printSalesReturn.aspx?Id=" & d.ReturnId, site.Html)
+    End Sub
+
+    <Fact>
+    Public Sub HourlySalesReportCountsASaleInItsHour()
+        Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/HourlySalesReport.aspx")
+        Search(site, Date.Today, Date.Today, "btnSearch")
+        Dim before = Footer(site, "gvHourlySales")
+        Dim extra = ExtraSaleAndReturn()
+        site.Post(Nothing, "btnSearch")
+        Dim after = Footer(site, "gvHourlySales")
+        Assert.Equal(Amount(before(1)) + 1D, Amount(after(1)))
+        Assert.Equal(Money(Amount(before(2)) + extra.Item1), after(2))
+        Assert.Contains(Date.Now.ToString("HH", CultureInfo.InvariantCulture) & ":00", site.PlainText)
+    End Sub
+
+    <Fact>
+    Public Sub AnalyticsIndexLinksEveryDashboardAndEachOpensForTheBranchAndRange()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Analytics/Index.aspx")
+        Dim keys = Regex.Matches(site.Html, "View\.aspx\?dashboard=([a-z-]+)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).Distinct().ToList()
+        Assert.Equal({"weekly-sales-trend", "branch-overview", "branch-wise", "business-analysis", "customer-segmentation", "customer-loyalty", "inventory-management",
+                      "inventory-turnover", "sales", "sales-team-performance", "slow-moving-inventory", "staff-sale-target"}, keys)
+        Dim range = "&fromDate=" & Date.Today.AddDays(-7).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture) & "&toDate=" & Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+        For Each key In keys
+            site.Get("/Analytics/View.aspx?dashboard=" & key & range)
+            Assert.True(site.Status = 200 AndAlso site.Url.Contains("/Analytics/View.aspx"), key & " -> " & site.Url)
+            Assert.NotEqual(String.Empty, site.Text("lblTitle"))
+            Assert.Equal(Date.Today.AddDays(-7).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), site.Field("txtFromDate"))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SalesDashboardCountsASaleOfTheRange()
+        Data()
+        Dim site = SiteClient.SignedIn()
+        Dim today = Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+        site.Get("/Analytics/View.aspx?dashboard=sales&fromDate=" & today & "&toDate=" & today)
+        Dim count0 = Metric(site, "Sales Count")
+        Dim net0 = Metric(site, "Net Sales")
+        Dim extra = ExtraSaleAndReturn()
+        site.Post(Nothing, "btnApplyFilters")
+        Assert.Equal(count0 + 1D, Metric(site, "Sales Count"))
+        Assert.Equal(net0 + extra.Item1, Metric(site, "Net Sales"))
+    End Sub
+
+    ' ---- rules the reports rest on ----
+
+    <Fact>
+    Public Sub DateRangesIncludeBothBoundDaysAndNothingBeyond()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/DailySummary.aspx")
+        ' The day before the purchase holds the other purchase; a range ending on it leaves out
+        ' the later one, a range starting on the later one leaves out the earlier.
+        Search(site, d.OutsideDate.AddDays(-3), d.OutsideDate, "btnSearch")
+        Assert.Equal({Day(d.OutsideDate), Money(d.OutsideTotal)}, Body(site, "gvDailySummary").Single().Take(2).ToArray())
+        Search(site, d.OutsideDate, d.PurchaseDate, "btnSearch")
+        Assert.Equal({Day(d.PurchaseDate), Day(d.OutsideDate)}, Body(site, "gvDailySummary").Select(Function(r) r(0)).ToArray())
+
+        ' A sale dated today is in a range ending today, not in one ending yesterday.
+        site.Get("/Reports/SalesReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"txtFromDate", Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)}, {"txtSearch", d.CustomerName}}, "btnSearch")
+        Assert.Single(Body(site, "gvSalesReport"))
+        Search(site, Date.Today.AddDays(-30), Date.Today.AddDays(-1), "btnSearch")
+        Assert.Empty(Body(site, "gvSalesReport"))
+    End Sub
+
+    <Fact>
+    Public Sub ClearEmptiesTheFiltersAndTheRangeBecomesUnbounded()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/DailySummary.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"txtSearch", "no such day"}}, "btnSearch")
+        Assert.Empty(Body(site, "gvDailySummary"))
+        site.Post(Nothing, "btnClear")
+        Assert.Equal(String.Empty, site.Field("txtFromDate") & site.Field("txtToDate") & site.Field("txtSearch"))
+        Dim days = Body(site, "gvDailySummary").Select(Function(r) r(0)).ToList()
+        Assert.Contains(Day(d.PurchaseDate), days)
+        Assert.Contains(Day(d.OutsideDate), days)
+
+        site.Get("/Reports/PaymentMethodReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlPaymentMethod", d.PaymentId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        site.Post(Nothing, "btnClear")
+        Assert.Equal(String.Empty, site.Field("ddlPaymentMethod"))
+        Assert.Contains(d.PaymentName, site.Text("gvPaymentMethods"))
+    End Sub
+
+    <Fact>
+    Public Sub FiltersKeepOnlyTheirDocumentsAndEmptyResultsShowZeroTotals()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        ' A keyword matching nothing: no rows, zero subtotal.
+        site.Get("/Reports/SalesReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"txtSearch", "nobody " & d.Suffix}}, "btnSearch")
+        Assert.Empty(Body(site, "gvSalesReport"))
+
+        ' The same customer with a payment method it didn't use: zero cards.
+        site.Get("/Reports/SalesSummary.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", d.CustomerId.ToString(CultureInfo.InvariantCulture)}, {"ddlPaymentMethod", d.OtherPaymentId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Assert.Contains("Total sales 0.00", site.PlainText)
+        Assert.Contains("Total invoices 0 ", site.PlainText)
+        Assert.Empty(Body(site, "gvTrend"))
+
+        ' A category keyword narrows the category's lines; the user filter drops other users' sales.
+        site.Get("/Reports/CategoryBrandPerformance.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCategory", d.GroupId.ToString(CultureInfo.InvariantCulture)}, {"txtSearch", "not " & d.Suffix}}, "btnLoad")
+        Assert.Empty(Body(site, "gvPerformance"))
+        site.Post(New Dictionary(Of String, String) From {{"txtSearch", String.Empty}, {"ddlUser", d.LoginId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Assert.Single(Body(site, "gvPerformance"))
+
+        ' Only the chosen user's hours count.
+        site.Get("/Reports/HourlySalesReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlUser", d.LoginId.ToString(CultureInfo.InvariantCulture)}}, "btnSearch")
+        Assert.Equal({"Total", "1", Money(d.SaleTotal)}, Footer(site, "gvHourlySales").Take(3).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ForecastAsksForACustomerOrAYearBeforeLoading()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Reports/SalesForecastReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlForecastCriteria", "SELECTED_CUSTOMERS"}}, eventTarget:="ddlForecastCriteria")
+        site.Post(Nothing, "btnLoad")
+        Assert.Equal("Select at least one customer for selected customer forecast.", site.Text("lblMessage"))
+
+        site.Post(New Dictionary(Of String, String) From {{"ddlForecastCriteria", "BASED_ON_SALES_TREND"}}, eventTarget:="ddlForecastCriteria")
+        site.Post(New Dictionary(Of String, String) From {{"ddlYearSelectionMode", "SPECIFIC"}}, eventTarget:="ddlYearSelectionMode")
+        site.Post(Nothing, "btnLoad")
+        Assert.Equal("Select at least one historical year.", site.Text("lblMessage"))
+        Assert.Contains(Date.Today.Year.ToString(CultureInfo.InvariantCulture), site.Text("cblYears"))
+    End Sub
+
+    <Fact>
+    Public Sub PagesRefuseUsersWithoutTheirPermission()
+        Dim manager = SiteClient.SignedIn("manager")
+        For Each page In {"SalesSummary", "SalesForecastReport", "SalesPersonPerformance", "StaffPerformance", "TopSellingProducts",
+                          "CategoryBrandPerformance", "CustomerAnalytics", "PaymentMethodReport", "HourlySalesReport"}
+            manager.Get("/Reports/" & page & ".aspx")
+            Assert.Contains("denied=1", manager.Url)
+        Next
+        manager.Get("/Reports/SalesGstReport.aspx")
+        Assert.Contains("/Reports/SalesGstReport.aspx", manager.Url)
+    End Sub
+
+    ' ---- helpers ----
+
+    Private Shared Function Data() As ReportData
+        If _data Is Nothing Then _data = ReportData.Create()
+        Return _data
+    End Function
+
+    ''' <summary>A walk-in sale (1 unit of a product of another category) by another user, and its return; their totals.</summary>
+    Private Shared Function ExtraSaleAndReturn() As Tuple(Of Decimal, Decimal)
+        Dim d = Data()
+        Dim other As New UserIdentity() With {.UserId = 0, .UserName = "other", .MaxSalesDiscountPercent = 100D, .AllowBonusItems = True, .PermissionKeys = Admin.PermissionKeys, .Roles = Admin.Roles}
+        Dim sales As New SalesInvoiceService()
+        Dim message As String = Nothing
+        Dim saleId As Integer
+        Assert.True(sales.SaveInvoice(other, 0, 0, d.OtherSalesPersonId, String.Empty, String.Empty, 1000D, 0D, Lines(d.OtherProductId, 1D), saleId, message), message)
+        Dim returnId As Integer
+        Assert.True(sales.SaveSalesReturn(other, saleId, 0, String.Empty, String.Empty, Lines(d.OtherProductId, 1D), returnId, message), message)
+        Return Tuple.Create(InvoiceTotal(saleId, False), InvoiceTotal(returnId, True))
+    End Function
+
+    Private Shared Function Lines(productId As Integer, qty As Decimal) As List(Of SalesInvoiceLineRecord)
+        Dim sales As New SalesInvoiceService()
+        Dim result As New List(Of SalesInvoiceLineRecord)()
+        sales.AddOrIncrementLine(result, sales.GetProduct(Admin, productId))
+        result(0).Qty = qty
+        result(0).DisplayQty = qty
+        Return result
+    End Function
+
+    Private Shared Function InvoiceTotal(invoiceId As Integer, isReturn As Boolean) As Decimal
+        Dim sales As New SalesInvoiceService()
+        Dim history = If(isReturn, sales.GetReturnInvoiceHistory(Admin, True, Date.Today, Date.Today, Nothing), sales.GetInvoiceHistory(Admin, True, Date.Today, Date.Today, Nothing))
+        Return history.Single(Function(item) item.InvoiceId = invoiceId).Total
+    End Function
+
+    Private Shared Sub Search(site As SiteClient, fromDate As Date, toDate As Date, button As String)
+        site.Post(New Dictionary(Of String, String) From {
+            {"txtFromDate", fromDate.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)},
+            {"txtToDate", toDate.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)}}, button)
+    End Sub
+
+    ''' <summary>The grid's rows as cell texts, header and footer left out.</summary>
+    Private Shared Function Body(site As SiteClient, gridId As String) As List(Of String())
+        Dim rows = GridRows(site, gridId)
+        If rows.Count > 0 AndAlso (rows.Last()(0) = "Subtotal" OrElse rows.Last()(0) = "Total") Then rows.RemoveAt(rows.Count - 1)
+        Return rows
+    End Function
+
+    Private Shared Function Footer(site As SiteClient, gridId As String) As String()
+        Return GridRows(site, gridId).Last()
+    End Function
+
+    ''' <summary>An empty grid renders no table.</summary>
+    Private Shared Function GridRows(site As SiteClient, gridId As String) As List(Of String())
+        Assert.True(site.Status = 200 AndAlso Not site.Url.Contains("Error.aspx"), site.Url)
+        Dim table = Regex.Match(site.Html, "<table[^>]*id=""[^""]*" & gridId & """[^>]*>(.*?)</table>", RegexOptions.Singleline)
+        Return Regex.Matches(table.Groups(1).Value, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline).Cast(Of Match)().
+            Where(Function(r) Not r.Value.Contains("<th")).
+            Select(Function(r) Regex.Matches(r.Groups(1).Value, "<td[^>]*>(.*?)</td>", RegexOptions.Singleline).Cast(Of Match)().
+                Select(Function(c) WebUtility.HtmlDecode(Regex.Replace(c.Groups(1).Value, "<[^>]+>", String.Empty)).Replace(ChrW(160), " ").Trim()).ToArray()).
+            Where(Function(cells) cells.Length > 1).ToList()
+    End Function
+
+    ''' <summary>The posted name of the check box whose label is the given text.</summary>
+    Private Shared Function CheckBoxName(site As SiteClient, label As String) As String
+        Dim m = Regex.Match(site.Html, "<input[^>]*id=""([^""]+)""[^>]*type=""checkbox""[^>]*name=""([^""]+)""[^>]*/?>\s*<label for=""\1"">" & Regex.Escape(WebUtility.HtmlEncode(label)) & "</label>")
+        Assert.True(m.Success, "no check box " & label)
+        Return m.Groups(2).Value
+    End Function
+
+    Private Shared Function Metric(site As SiteClient, label As String) As Decimal
+        Dim m = Regex.Match(site.PlainText, Regex.Escape(label) & " ([\d,]+(?:\.\d+)?)")
+        Assert.True(m.Success, label & " not on " & site.Url)
+        Return Amount(m.Groups(1).Value)
+    End Function
+
+    Private Shared Function Amount(text As String) As Decimal
+        Return Decimal.Parse(text, NumberStyles.Number, CultureInfo.InvariantCulture)
+    End Function
+
+    Private Shared Function Money(value As Decimal) As String
+        Return value.ToString("N2", CultureInfo.InvariantCulture)
+    End Function
+
+    Private Shared Function Day(value As Date) As String
+        Return value.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
+    ''' What the tests wrote, once per run: master data, two purchases on adjacent past days, and
+    ''' today's sale of 3 units at 100.00 (10% tax on the line) with its return of 1 unit.
+    ''' </summary>
+    Private NotInheritable Class ReportData
+        Public Suffix, GroupName, CompanyName, ProductName, CustomerName, CustomerMobile, SalesPersonName, PaymentName, LoginName As String
+        Public GroupId, ProductId, OtherProductId, CustomerId, SalesPersonId, OtherSalesPersonId, PaymentId, OtherPaymentId, LoginId As Integer
+        Public PurchaseDate, OutsideDate As Date
+        Public PurchaseTotal, OutsideTotal, SaleTotal, ReturnTotal As Decimal
+        Public SaleId, SaleSerial, ReturnId As Integer
+
+        Public Shared Function Create() As ReportData
+            Dim d As New ReportData() With {.Suffix = Random.Next(100000, 999999).ToString(CultureInfo.InvariantCulture)}
+            Dim message As String = Nothing
+            Dim masters As New MasterDataService()
+            Dim group As New MasterDataRecord() With {.Name = "SR group " & d.Suffix, .Abbreviation = "S" & d.Suffix}
+            Assert.True(masters.Save(Admin, "ProductGroups", group, message), message)
+            Dim otherGroup As New MasterDataRecord() With {.Name = "SR other " & d.Suffix, .Abbreviation = "O" & d.Suffix}
+            Assert.True(masters.Save(Admin, "ProductGroups", otherGroup, message), message)
+            Dim subGroup As New MasterDataRecord() With {.Name = "SR sub " & d.Suffix}
+            Assert.True(masters.Save(Admin, "ProductSubGroups", subGroup, message), message)
+            Dim company As New MasterDataRecord() With {.Name = "SR brand " & d.Suffix}
+            Assert.True(masters.Save(Admin, "Companies", company, message), message)
+            d.GroupId = group.Id
+            d.GroupName = group.Name
+            d.CompanyName = company.Name
+
+            d.ProductId = NewProduct("SR item " & d.Suffix, "SR" & d.Suffix, group.Id, subGroup.Id, company.Id, d.ProductName)
+            Dim ignored As String = Nothing
+            d.OtherProductId = NewProduct("SR other item " & d.Suffix, "SO" & d.Suffix, otherGroup.Id, subGroup.Id, company.Id, ignored)
+
+            Dim customer As New CustomerRecord() With {.Name = "SR customer " & d.Suffix, .MobileNo = "0300" & d.Suffix & "1", .BalanceSide = "Dr"}
+            Assert.True(New CustomerService().Save(Admin, customer, message, True), message)
+            d.CustomerId = customer.AccountId
+            d.CustomerName = customer.Name
+            d.CustomerMobile = customer.MobileNo
+            Dim supplier As New CustomerRecord() With {.Name = "SR supplier " & d.Suffix, .BalanceSide = "Cr"}
+            Assert.True(New SupplierService().Save(Admin, supplier, message), message)
+
+            Dim category As New AccountCategoryRecord() With {.CategoryName = "SR sales staff " & d.Suffix, .AppliesToEmployee = True, .IsSalesPerson = True}
+            Assert.True(New AccountCategoryService().Save(Admin, category, message), message)
+            d.SalesPersonId = NewEmployee("SR sales person " & d.Suffix, category.CategoryId)
+            d.SalesPersonName = "SR sales person " & d.Suffix
+            d.OtherSalesPersonId = NewEmployee("SR other person " & d.Suffix, category.CategoryId)
+
+            Dim payment As New CustomerRecord() With {.Name = "SR till " & d.Suffix}
+            Assert.True(New CashAccountService().Save(Admin, payment, message), message)
+            d.PaymentId = payment.AccountId
+            d.PaymentName = payment.Name
+            Dim otherPayment As New CustomerRecord() With {.Name = "SR card " & d.Suffix}
+            Assert.True(New CashAccountService().Save(Admin, otherPayment, message), message)
+            d.OtherPaymentId = otherPayment.AccountId
+
+            ' The cashier: a login of this branch, assigned a role on branch 1 as the users page does.
+            d.LoginName = "sr" & d.Suffix
+            Dim login As New ManagedLoginRecord() With {.LoginName = d.LoginName, .Password = "sr-pass", .AccountId = d.SalesPersonId, .StatusId = 1, .MaxSalesDiscountPercent = 100D,
+                .BranchAssignments = New List(Of BranchAccessRecord) From {New BranchAccessRecord() With {.BranchId = 1, .RoleId = New SecurityService().GetRoles().First().RoleId}}}
+            d.LoginId = New SecurityService().SaveUser(login, Admin, message)
+            Assert.True(d.LoginId > 0, message)
+            Dim cashier As New UserIdentity() With {.UserId = d.LoginId, .UserName = d.LoginName, .MaxSalesDiscountPercent = 100D, .AllowBonusItems = True, .PermissionKeys = Admin.PermissionKeys, .Roles = Admin.Roles}
+
+            ' Purchases of 10 units each at 60.00, on a past day and the day before it.
+            d.PurchaseDate = Date.Today.AddDays(-Random.Next(400, 4000))
+            d.OutsideDate = d.PurchaseDate.AddDays(-1)
+            d.PurchaseTotal = Purchase(supplier.AccountId, d.ProductId, d.PurchaseDate)
+            d.OutsideTotal = Purchase(supplier.AccountId, d.OtherProductId, d.OutsideDate)
+
+            Dim sales As New SalesInvoiceService()
+            Assert.True(sales.SaveInvoice(cashier, d.CustomerId, d.PaymentId, d.SalesPersonId, "SR" & d.Suffix, String.Empty, 1000D, 0D, Lines(d.ProductId, 3D), d.SaleId, message), message)
+            d.SaleSerial = sales.GetInvoiceSerialId(Admin, d.SaleId)
+            Assert.True(sales.SaveSalesReturn(cashier, d.SaleId, d.CustomerId, String.Empty, String.Empty, Lines(d.ProductId, 1D), d.ReturnId, message), message)
+            d.SaleTotal = InvoiceTotal(d.SaleId, False)
+            d.ReturnTotal = InvoiceTotal(d.ReturnId, True)
+            Return d
+        End Function
+
+        Private Shared Function NewProduct(name As String, barcode As String, groupId As Integer, subGroupId As Integer, companyId As Integer, ByRef productName As String) As Integer
+            Dim catalog As New ProductCatalogService()
+            Dim message As String = Nothing
+            Dim family As New ProductFamilyRecord() With {.FamilyName = name, .GroupId = groupId, .SubGroupId = subGroupId, .CompanyId = companyId}
+            Assert.True(catalog.SaveFamily(Admin, family, message), message)
+            Dim item As New ProductVariantRecord() With {.VariantName = name, .Barcode = barcode, .PurchasePrice = 60D, .SalePrice = 100D, .NetSalePrice = 100D, .MarketSalePrice = 100D,
+                .TaxPercent = 10D, .UnitOfMeasure = "Pcs", .TrackInventory = True, .IsPrimaryVariant = True}
+            Assert.True(catalog.SaveVariant(Admin, family, item, message), message)
+            productName = New SalesInvoiceService().GetProduct(Admin, item.ProductId).ProductName
+            Return item.ProductId
+        End Function
+
+        Private Shared Function NewEmployee(name As String, categoryId As Integer) As Integer
+            Dim employee As New EmployeeRecord() With {.Name = name, .MasterCategoryId = categoryId, .BalanceSide = "Dr"}
+            Dim message As String = Nothing
+            Assert.True(New EmployeeService().Save(Admin, employee, message), message)
+            Return employee.AccountId
+        End Function
+
+        Private Shared Function Purchase(supplierId As Integer, productId As Integer, day As Date) As Decimal
+            Dim purchases As New PurchaseInvoiceService()
+            Dim lines As New List(Of SalesInvoiceLineRecord)()
+            purchases.AddOrIncrementLine(lines, purchases.GetProduct(Admin, productId), String.Empty, Nothing)
+            lines(0).Qty = 10D
+            Dim message As String = Nothing
+            Dim purchaseId As Integer
+            Assert.True(purchases.SaveInvoice(Admin, supplierId, day, String.Empty, String.Empty, 0D, lines, purchaseId, message), message)
+            Return purchases.GetInvoiceHistory(Admin, day, day, Nothing).Single(Function(item) item.InvoiceId = purchaseId).Total
+        End Function
+    End Class
+End Class
