@@ -1,4 +1,5 @@
 Imports System.Configuration
+Imports System.Data.SqlClient
 Imports System.Globalization
 Imports System.Net
 Imports System.Text.RegularExpressions
@@ -64,10 +65,10 @@ Public Class SalesReportTests
 
         ' Today's row moves by exactly one more sale and its return.
         Search(site, Date.Today, Date.Today, "btnSearch")
-        Dim before = Body(site, "gvDailySummary").Single()
+        Dim before = OnlyRow(site, "gvDailySummary")
         Dim extra = ExtraSaleAndReturn()
-        site.Post(Nothing, "btnSearch")
-        Dim after = Body(site, "gvDailySummary").Single()
+        Search(site, Date.Today, Date.Today, "btnSearch")
+        Dim after = OnlyRow(site, "gvDailySummary")
         Assert.Equal(Money(Amount(before(2)) + extra.Item1), after(2))
         Assert.Equal(Money(Amount(before(3)) + extra.Item2), after(3))
         Assert.Equal(Money(Amount(before(4)) + extra.Item1 - extra.Item2), after(4))
@@ -79,7 +80,7 @@ Public Class SalesReportTests
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/SalesReport.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtSearch", d.CustomerName}}, "btnSearch")
-        Dim row = Body(site, "gvSalesReport").Single()
+        Dim row = OnlyRow(site, "gvSalesReport")
         Assert.Equal(d.SaleSerial.ToString(CultureInfo.InvariantCulture), row(0))
         Assert.Equal({Day(Date.Today), d.CustomerName, "SR" & d.Suffix, Money(300D), "0.00", Money(d.SaleTotal), Money(d.SaleTotal), "0.00", d.LoginName}, row.Skip(1).Take(9).ToArray())
         Assert.Contains("printSalesInvoice.aspx?Id=" & d.SaleId, site.Html)
@@ -98,7 +99,12 @@ Public Class SalesReportTests
         Assert.Contains("Total invoices 1 ", text)
         Assert.Contains("Gross sales " & Money(300D), text)
         Assert.Contains("GST / tax " & Money(30D), text)
-        Assert.Equal({Date.Today.ToString("MMM yyyy", CultureInfo.InvariantCulture), "1", Money(300D), "0.00", Money(d.SaleTotal), Money(30D)}, Body(site, "gvTrend").Single())
+        Assert.Equal({Date.Today.ToString("MMM yyyy", CultureInfo.InvariantCulture), "1", Money(300D), "0.00", Money(d.SaleTotal), Money(30D)}, OnlyRow(site, "gvTrend"))
+        site.Post(New Dictionary(Of String, String) From {{"ddlTrendMode", "week"}, {"ddlUser", d.LoginId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Dim week = CultureInfo.InvariantCulture.Calendar.GetWeekOfYear(Date.Today.AddDays(3 - (CInt(Date.Today.DayOfWeek) + 6) Mod 7), CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
+        Assert.Equal("Week " & week & ", " & Date.Today.Year, OnlyRow(site, "gvTrend")(0))
+        site.Post(New Dictionary(Of String, String) From {{"ddlTrendMode", "day"}}, "btnLoad")
+        Assert.Equal(Day(Date.Today), OnlyRow(site, "gvTrend")(0))
     End Sub
 
     <Fact>
@@ -107,7 +113,8 @@ Public Class SalesReportTests
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/SalesForecastReport.aspx")
         site.Post(New Dictionary(Of String, String) From {{"ddlForecastCriteria", "SELECTED_CUSTOMERS"}}, eventTarget:="ddlForecastCriteria")
-        site.Post(New Dictionary(Of String, String) From {{CheckBoxName(site, d.CustomerName), "on"}}, "btnLoad")
+        Dim box = CheckBox(site, d.CustomerName)
+        site.Post(New Dictionary(Of String, String) From {{box.Item1, box.Item2}}, "btnLoad")
         Dim rows = Body(site, "gvForecast")
         Assert.Equal(12, rows.Count)
         Dim sameMonth = Date.Today.AddMonths(12).ToString("MMM yyyy", CultureInfo.InvariantCulture)
@@ -121,7 +128,7 @@ Public Class SalesReportTests
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/SalesPersonPerformance.aspx")
         site.Post(New Dictionary(Of String, String) From {{"ddlSalesPerson", d.SalesPersonId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
-        Assert.Equal({"1", d.SalesPersonName, "1", Money(d.SaleTotal), Money(d.SaleTotal), "0.00"}, Body(site, "gvSalesPersons").Single())
+        Assert.Equal({"1", d.SalesPersonName, "1", Money(d.SaleTotal), Money(d.SaleTotal), "0.00"}, OnlyRow(site, "gvSalesPersons"))
     End Sub
 
     <Fact>
@@ -130,7 +137,7 @@ Public Class SalesReportTests
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/StaffPerformance.aspx")
         site.Post(New Dictionary(Of String, String) From {{"ddlUser", d.LoginId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
-        Assert.Equal({"1", d.LoginName, "1", Money(d.SaleTotal), Money(d.SaleTotal), "0.00", Money(d.ReturnTotal)}, Body(site, "gvStaff").Single())
+        Assert.Equal({"1", d.LoginName, "1", Money(d.SaleTotal), Money(d.SaleTotal), "0.00", Money(d.ReturnTotal)}, OnlyRow(site, "gvStaff"))
     End Sub
 
     <Fact>
@@ -140,7 +147,7 @@ Public Class SalesReportTests
         site.Get("/Reports/TopSellingProducts.aspx")
         For Each mode In {"qty", "revenue", "profit"}
             site.Post(New Dictionary(Of String, String) From {{"ddlCategory", d.GroupId.ToString(CultureInfo.InvariantCulture)}, {"ddlSortMode", mode}}, "btnLoad")
-            Dim row = Body(site, "gvTopSelling").Single()
+            Dim row = OnlyRow(site, "gvTopSelling")
             Assert.Equal({d.ProductName, "SR" & d.Suffix, d.GroupName, "3.00", Money(330D)}, row.Take(5).ToArray())
         Next
     End Sub
@@ -152,9 +159,9 @@ Public Class SalesReportTests
         site.Get("/Reports/CategoryBrandPerformance.aspx")
         site.Post(New Dictionary(Of String, String) From {{"ddlCategory", d.GroupId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
         ' Line amount 330.00 with tax, line cost 3 x 60.00.
-        Assert.Equal({d.GroupName, "1", "3.00", Money(330D), Money(150D), "100.00"}, Body(site, "gvPerformance").Single())
+        Assert.Equal({d.GroupName, "1", "3.00", Money(330D), Money(150D), "100.00"}, OnlyRow(site, "gvPerformance"))
         site.Post(New Dictionary(Of String, String) From {{"ddlDimension", "brand"}}, "btnLoad")
-        Assert.Equal(d.CompanyName, Body(site, "gvPerformance").Single()(0))
+        Assert.Equal(d.CompanyName, OnlyRow(site, "gvPerformance")(0))
     End Sub
 
     <Fact>
@@ -167,7 +174,7 @@ Public Class SalesReportTests
         Assert.Matches("Unique customers\s+1\b", text)
         Assert.Matches("New customers\s+1\b", text)
         Assert.Matches("Repeat customers\s+0\b", text)
-        Dim row = Body(site, "gvCustomers").Single()
+        Dim row = OnlyRow(site, "gvCustomers")
         Assert.Equal({d.CustomerName, d.CustomerMobile, "1", Money(d.SaleTotal), Money(d.SaleTotal)}, row.Take(5).ToArray())
     End Sub
 
@@ -177,7 +184,7 @@ Public Class SalesReportTests
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/PaymentMethodReport.aspx")
         site.Post(New Dictionary(Of String, String) From {{"ddlPaymentMethod", d.PaymentId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
-        Assert.Equal({d.PaymentName, "1", Money(d.SaleTotal), Money(d.SaleTotal)}, Body(site, "gvPaymentMethods").Single())
+        Assert.Equal({d.PaymentName, "1", Money(d.SaleTotal), Money(d.SaleTotal)}, OnlyRow(site, "gvPaymentMethods"))
     End Sub
 
     <Fact>
@@ -187,12 +194,12 @@ Public Class SalesReportTests
         site.Get("/Reports/SalesGstReport.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtSearch", d.CustomerName}}, "btnSearch")
         Assert.Equal({d.SaleSerial.ToString(CultureInfo.InvariantCulture), Day(Date.Today), d.CustomerName, "SR" & d.Suffix, "10.00", Money(30D), Money(d.SaleTotal), d.LoginName},
-                     Body(site, "gvSalesGstReport").Single().Take(8).ToArray())
+                     OnlyRow(site, "gvSalesGstReport").Take(8).ToArray())
         Assert.Equal(Money(30D), Footer(site, "gvSalesGstReport")(5))
 
         site.Get("/Reports/SalesReturnGstReport.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtSearch", d.CustomerName}}, "btnSearch")
-        Dim row = Body(site, "gvSalesReturnGstReport").Single()
+        Dim row = OnlyRow(site, "gvSalesReturnGstReport")
         Assert.Equal({d.CustomerName, d.SaleSerial.ToString(CultureInfo.InvariantCulture), "10.00", Money(10D), Money(d.ReturnTotal), d.LoginName}, row.Skip(2).Take(6).ToArray())
         Assert.Contains("printSalesReturn.aspx?Id=" & d.ReturnId, site.Html)
     End Sub
@@ -205,7 +212,7 @@ Public Class SalesReportTests
         Search(site, Date.Today, Date.Today, "btnSearch")
         Dim before = Footer(site, "gvHourlySales")
         Dim extra = ExtraSaleAndReturn()
-        site.Post(Nothing, "btnSearch")
+        Search(site, Date.Today, Date.Today, "btnSearch")
         Dim after = Footer(site, "gvHourlySales")
         Assert.Equal(Amount(before(1)) + 1D, Amount(after(1)))
         Assert.Equal(Money(Amount(before(2)) + extra.Item1), after(2))
@@ -224,7 +231,7 @@ Public Class SalesReportTests
             site.Get("/Analytics/View.aspx?dashboard=" & key & range)
             Assert.True(site.Status = 200 AndAlso site.Url.Contains("/Analytics/View.aspx"), key & " -> " & site.Url)
             Assert.NotEqual(String.Empty, site.Text("lblTitle"))
-            Assert.Equal(Date.Today.AddDays(-7).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), site.Field("txtFromDate"))
+            Assert.Equal(Date.Today.AddDays(-7).ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " to " & Date.Today.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), site.Text("lblPeriod"))
         Next
     End Sub
 
@@ -237,12 +244,49 @@ Public Class SalesReportTests
         Dim count0 = Metric(site, "Sales Count")
         Dim net0 = Metric(site, "Net Sales")
         Dim extra = ExtraSaleAndReturn()
-        site.Post(Nothing, "btnApplyFilters")
+        Search(site, Date.Today, Date.Today, "btnApplyFilters")
         Assert.Equal(count0 + 1D, Metric(site, "Sales Count"))
         Assert.Equal(net0 + extra.Item1, Metric(site, "Net Sales"))
     End Sub
 
+    <Fact>
+    Public Sub SlowMovingDashboardCountsUnsoldStockAsDead()
+        Dim d = Data()
+        Dim site = SiteClient.SignedIn()
+        Dim today = Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+        site.Get("/Analytics/View.aspx?dashboard=slow-moving-inventory&fromDate=" & today & "&toDate=" & today)
+        Dim slow0 = Metric(site, "Slow Items")
+        Dim dead0 = Metric(site, "Dead Stock")
+        Dim ignored As String = Nothing
+        ReportData.Purchase(d.SupplierId, ReportData.NewProduct("SR idle item " & d.Suffix & Random.Next(1000), "SI" & d.Suffix & Random.Next(1000), d.GroupId, d.SubGroupId, d.CompanyId, ignored), Date.Today)
+        Search(site, Date.Today, Date.Today, "btnApplyFilters")
+        Assert.Equal(slow0 + 1D, Metric(site, "Slow Items"))
+        Assert.Equal(dead0 + 1D, Metric(site, "Dead Stock"))
+    End Sub
+
     ' ---- rules the reports rest on ----
+
+    <Fact>
+    Public Sub MenuConfigurationHidesATileOrChangesItsPermission()
+        Dim security As New SecurityService()
+        Dim saved = security.GetMenuConfigurations().Where(Function(c) c.MenuKey = "HourlySalesReport" OrElse c.MenuKey = "SalesGstReport").ToList()
+        Assert.Equal(2, saved.Count)
+        Dim message As String = Nothing
+        Try
+            security.SaveMenuConfigurations({New AppMenuConfigurationRecord() With {.MenuKey = "HourlySalesReport", .PermissionKey = "HOURLY_SALES_REPORT_VIEW", .IsEnabled = False},
+                                             New AppMenuConfigurationRecord() With {.MenuKey = "SalesGstReport", .PermissionKey = "SALES_SUMMARY_REPORT_VIEW", .IsEnabled = True}}, message)
+            Dim site = SiteClient.SignedIn()
+            site.Get("/Reports/Index.aspx")
+            Assert.DoesNotContain("/Reports/HourlySalesReport.aspx", site.Html)
+            Assert.Contains("/Reports/SalesGstReport.aspx", site.Html)
+            Dim manager = SiteClient.SignedIn("manager")
+            manager.Get("/Reports/Index.aspx")
+            Assert.DoesNotContain("/Reports/SalesGstReport.aspx", manager.Html)
+            Assert.Contains("/Reports/SalesReturnGstReport.aspx", manager.Html)
+        Finally
+            security.SaveMenuConfigurations(saved, message)
+        End Try
+    End Sub
 
     <Fact>
     Public Sub DateRangesIncludeBothBoundDaysAndNothingBeyond()
@@ -252,7 +296,7 @@ Public Class SalesReportTests
         ' The day before the purchase holds the other purchase; a range ending on it leaves out
         ' the later one, a range starting on the later one leaves out the earlier.
         Search(site, d.OutsideDate.AddDays(-3), d.OutsideDate, "btnSearch")
-        Assert.Equal({Day(d.OutsideDate), Money(d.OutsideTotal)}, Body(site, "gvDailySummary").Single().Take(2).ToArray())
+        Assert.Equal({Day(d.OutsideDate), Money(d.OutsideTotal)}, OnlyRow(site, "gvDailySummary").Take(2).ToArray())
         Search(site, d.OutsideDate, d.PurchaseDate, "btnSearch")
         Assert.Equal({Day(d.PurchaseDate), Day(d.OutsideDate)}, Body(site, "gvDailySummary").Select(Function(r) r(0)).ToArray())
 
@@ -269,6 +313,8 @@ Public Class SalesReportTests
         Dim d = Data()
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/DailySummary.aspx")
+        Assert.Equal(Date.Today.AddDays(-30).ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), site.Field("txtFromDate"))
+        Assert.Equal(Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), site.Field("txtToDate"))
         site.Post(New Dictionary(Of String, String) From {{"txtSearch", "no such day"}}, "btnSearch")
         Assert.Empty(Body(site, "gvDailySummary"))
         site.Post(Nothing, "btnClear")
@@ -282,6 +328,13 @@ Public Class SalesReportTests
         site.Post(Nothing, "btnClear")
         Assert.Equal(String.Empty, site.Field("ddlPaymentMethod"))
         Assert.Contains(d.PaymentName, site.Text("gvPaymentMethods"))
+
+        ' Customer analytics with no from date counts a customer new from the first day on.
+        site.Get("/Reports/CustomerAnalytics.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", d.CustomerId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        site.Post(Nothing, "btnClear")
+        Assert.Contains(d.CustomerName, site.Text("gvCustomers"))
+        Assert.Matches("New customers\s+\d", site.PlainText)
     End Sub
 
     <Fact>
@@ -384,8 +437,14 @@ Public Class SalesReportTests
     ''' <summary>The grid's rows as cell texts, header and footer left out.</summary>
     Private Shared Function Body(site As SiteClient, gridId As String) As List(Of String())
         Dim rows = GridRows(site, gridId)
-        If rows.Count > 0 AndAlso (rows.Last()(0) = "Subtotal" OrElse rows.Last()(0) = "Total") Then rows.RemoveAt(rows.Count - 1)
+        If rows.Count > 0 AndAlso rows.Last().Take(2).Any(Function(c) c = "Subtotal" OrElse c = "Total") Then rows.RemoveAt(rows.Count - 1)
         Return rows
+    End Function
+
+    Private Shared Function OnlyRow(site As SiteClient, gridId As String) As String()
+        Dim rows = Body(site, gridId)
+        Assert.True(rows.Count = 1, gridId & ": " & String.Join(" / ", rows.Select(Function(r) String.Join(" | ", r))))
+        Return rows(0)
     End Function
 
     Private Shared Function Footer(site As SiteClient, gridId As String) As String()
@@ -403,11 +462,11 @@ Public Class SalesReportTests
             Where(Function(cells) cells.Length > 1).ToList()
     End Function
 
-    ''' <summary>The posted name of the check box whose label is the given text.</summary>
-    Private Shared Function CheckBoxName(site As SiteClient, label As String) As String
-        Dim m = Regex.Match(site.Html, "<input[^>]*id=""([^""]+)""[^>]*type=""checkbox""[^>]*name=""([^""]+)""[^>]*/?>\s*<label for=""\1"">" & Regex.Escape(WebUtility.HtmlEncode(label)) & "</label>")
+    ''' <summary>The posted name and value of the check box whose label is the given text.</summary>
+    Private Shared Function CheckBox(site As SiteClient, label As String) As Tuple(Of String, String)
+        Dim m = Regex.Match(site.Html, "<input[^>]*id=""([^""]+)""[^>]*type=""checkbox""[^>]*name=""([^""]+)""[^>]*value=""([^""]*)""[^>]*/?>\s*<label for=""\1"">" & Regex.Escape(WebUtility.HtmlEncode(label)) & "</label>")
         Assert.True(m.Success, "no check box " & label)
-        Return m.Groups(2).Value
+        Return Tuple.Create(m.Groups(2).Value, m.Groups(3).Value)
     End Function
 
     Private Shared Function Metric(site As SiteClient, label As String) As Decimal
@@ -434,7 +493,7 @@ Public Class SalesReportTests
     ''' </summary>
     Private NotInheritable Class ReportData
         Public Suffix, GroupName, CompanyName, ProductName, CustomerName, CustomerMobile, SalesPersonName, PaymentName, LoginName As String
-        Public GroupId, ProductId, OtherProductId, CustomerId, SalesPersonId, OtherSalesPersonId, PaymentId, OtherPaymentId, LoginId As Integer
+        Public GroupId, SubGroupId, CompanyId, ProductId, OtherProductId, CustomerId, SupplierId, SalesPersonId, OtherSalesPersonId, PaymentId, OtherPaymentId, LoginId As Integer
         Public PurchaseDate, OutsideDate As Date
         Public PurchaseTotal, OutsideTotal, SaleTotal, ReturnTotal As Decimal
         Public SaleId, SaleSerial, ReturnId As Integer
@@ -442,16 +501,13 @@ Public Class SalesReportTests
         Public Shared Function Create() As ReportData
             Dim d As New ReportData() With {.Suffix = Random.Next(100000, 999999).ToString(CultureInfo.InvariantCulture)}
             Dim message As String = Nothing
-            Dim masters As New MasterDataService()
-            Dim group As New MasterDataRecord() With {.Name = "SR group " & d.Suffix, .Abbreviation = "S" & d.Suffix}
-            Assert.True(masters.Save(Admin, "ProductGroups", group, message), message)
-            Dim otherGroup As New MasterDataRecord() With {.Name = "SR other " & d.Suffix, .Abbreviation = "O" & d.Suffix}
-            Assert.True(masters.Save(Admin, "ProductGroups", otherGroup, message), message)
-            Dim subGroup As New MasterDataRecord() With {.Name = "SR sub " & d.Suffix}
-            Assert.True(masters.Save(Admin, "ProductSubGroups", subGroup, message), message)
-            Dim company As New MasterDataRecord() With {.Name = "SR brand " & d.Suffix}
-            Assert.True(masters.Save(Admin, "Companies", company, message), message)
+            Dim group = NewMaster("ProductGroups", "SR group " & d.Suffix)
+            Dim otherGroup = NewMaster("ProductGroups", "SR other " & d.Suffix)
+            Dim subGroup = NewMaster("ProductSubGroups", "SR sub " & d.Suffix)
+            Dim company = NewMaster("Companies", "SR brand " & d.Suffix)
             d.GroupId = group.Id
+            d.SubGroupId = subGroup.Id
+            d.CompanyId = company.Id
             d.GroupName = group.Name
             d.CompanyName = company.Name
 
@@ -464,11 +520,11 @@ Public Class SalesReportTests
             d.CustomerId = customer.AccountId
             d.CustomerName = customer.Name
             d.CustomerMobile = customer.MobileNo
-            Dim supplier As New CustomerRecord() With {.Name = "SR supplier " & d.Suffix, .BalanceSide = "Cr"}
-            Assert.True(New SupplierService().Save(Admin, supplier, message), message)
-
-            Dim category As New AccountCategoryRecord() With {.CategoryName = "SR sales staff " & d.Suffix, .AppliesToEmployee = True, .IsSalesPerson = True}
+            Dim category As New AccountCategoryRecord() With {.CategoryName = "SR accounts " & d.Suffix, .AppliesToSupplier = True, .AppliesToEmployee = True, .IsSalesPerson = True}
             Assert.True(New AccountCategoryService().Save(Admin, category, message), message)
+            Dim supplier As New CustomerRecord() With {.Name = "SR supplier " & d.Suffix, .MasterCategoryId = category.CategoryId, .BalanceSide = "Cr"}
+            Assert.True(New SupplierService().Save(Admin, supplier, message), message)
+            d.SupplierId = supplier.AccountId
             d.SalesPersonId = NewEmployee("SR sales person " & d.Suffix, category.CategoryId)
             d.SalesPersonName = "SR sales person " & d.Suffix
             d.OtherSalesPersonId = NewEmployee("SR other person " & d.Suffix, category.CategoryId)
@@ -487,6 +543,15 @@ Public Class SalesReportTests
                 .BranchAssignments = New List(Of BranchAccessRecord) From {New BranchAccessRecord() With {.BranchId = 1, .RoleId = New SecurityService().GetRoles().First().RoleId}}}
             d.LoginId = New SecurityService().SaveUser(login, Admin, message)
             Assert.True(d.LoginId > 0, message)
+            ' The users page gives a login a branch of enterprise 1 (1 and up), while the built-in
+            ' admin works in branch 0: the cashier is moved there so the admin's reports list it.
+            Using connection = DatabaseFactory.CreateConnection()
+                Using command As New SqlCommand("UPDATE Logins SET BranchId = 0 WHERE LoginId = @LoginId", connection)
+                    command.Parameters.AddWithValue("@LoginId", d.LoginId)
+                    connection.Open()
+                    command.ExecuteNonQuery()
+                End Using
+            End Using
             Dim cashier As New UserIdentity() With {.UserId = d.LoginId, .UserName = d.LoginName, .MaxSalesDiscountPercent = 100D, .AllowBonusItems = True, .PermissionKeys = Admin.PermissionKeys, .Roles = Admin.Roles}
 
             ' Purchases of 10 units each at 60.00, on a past day and the day before it.
@@ -504,7 +569,15 @@ Public Class SalesReportTests
             Return d
         End Function
 
-        Private Shared Function NewProduct(name As String, barcode As String, groupId As Integer, subGroupId As Integer, companyId As Integer, ByRef productName As String) As Integer
+        ''' <summary>Other areas' tests file their products under group and company 1, so ours take later ids.</summary>
+        Private Shared Function NewMaster(key As String, name As String) As MasterDataRecord
+            Dim record As New MasterDataRecord() With {.Name = name, .Abbreviation = name.Substring(name.Length - 6)}
+            Dim message As String = Nothing
+            Assert.True(New MasterDataService().Save(Admin, key, record, message), message)
+            Return If(record.Id = 1, NewMaster(key, name & " 2"), record)
+        End Function
+
+        Public Shared Function NewProduct(name As String, barcode As String, groupId As Integer, subGroupId As Integer, companyId As Integer, ByRef productName As String) As Integer
             Dim catalog As New ProductCatalogService()
             Dim message As String = Nothing
             Dim family As New ProductFamilyRecord() With {.FamilyName = name, .GroupId = groupId, .SubGroupId = subGroupId, .CompanyId = companyId}
@@ -523,7 +596,7 @@ Public Class SalesReportTests
             Return employee.AccountId
         End Function
 
-        Private Shared Function Purchase(supplierId As Integer, productId As Integer, day As Date) As Decimal
+        Public Shared Function Purchase(supplierId As Integer, productId As Integer, day As Date) As Decimal
             Dim purchases As New PurchaseInvoiceService()
             Dim lines As New List(Of SalesInvoiceLineRecord)()
             purchases.AddOrIncrementLine(lines, purchases.GetProduct(Admin, productId), String.Empty, Nothing)

@@ -873,11 +873,11 @@ Public Class ReportingRepository
                        "FROM FilteredInvoices WHERE AccountId > 0 GROUP BY AccountId" &
                        ") history ON history.AccountId = selected.AccountId"
 
-                ' With no fromDate the lower bound is Date.MinValue. With no toDate the upper
-                ' bound is the start of tomorrow. The upper bound is exclusive and is moved one
-                ' day forward, so a customer whose first invoice falls on toDate still counts as
+                ' With no fromDate the lower bound is the earliest date a SQL Server datetime holds. With
+                ' no toDate the upper bound is the start of tomorrow. The upper bound is exclusive and is
+                ' moved one day forward, so a customer whose first invoice falls on toDate still counts as
                 ' new.
-                Dim firstSelectedDate = If(fromDate.HasValue, fromDate.Value.Date, Date.MinValue)
+                Dim firstSelectedDate = If(fromDate.HasValue, fromDate.Value.Date, System.Data.SqlTypes.SqlDateTime.MinValue.Value)
                 Dim lastSelectedDate = If(toDate.HasValue, toDate.Value.Date.AddDays(1D), Date.Today.AddDays(1D))
                 command.Parameters.AddWithValue("@FirstSelectedDate", firstSelectedDate)
                 command.Parameters.AddWithValue("@LastSelectedDate", lastSelectedDate)
