@@ -32,17 +32,13 @@ Public Class SalesReportTests
     Public Sub ReportsIndexShowsTheTilesTheUserMayOpenAndEachOpens()
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/Index.aspx")
+        Dim index = site.Html
         For Each page In {"DailySummary", "SalesReport", "SalesSummary", "SalesForecastReport", "SalesPersonPerformance", "StaffPerformance",
                           "TopSellingProducts", "CategoryBrandPerformance", "CustomerAnalytics", "PaymentMethodReport", "SalesReturnGstReport",
                           "HourlySalesReport", "SalesGstReport"}
-            Assert.Contains("/Reports/" & page & ".aspx", site.Html)
-        Next
-        Dim index = site.Html
-        For Each link As Match In Regex.Matches(index, "href=""(/Reports/[A-Za-z]+\.aspx)""")
-            If Not {"DailySummary", "SalesReport", "SalesSummary", "SalesForecastReport", "SalesPersonPerformance", "StaffPerformance", "TopSellingProducts",
-                    "CategoryBrandPerformance", "CustomerAnalytics", "PaymentMethodReport", "SalesReturnGstReport", "HourlySalesReport", "SalesGstReport"}.Any(Function(p) link.Groups(1).Value.EndsWith("/" & p & ".aspx")) Then Continue For
-            site.Get(link.Groups(1).Value)
-            Assert.True(site.Status = 200 AndAlso site.Url.Contains(link.Groups(1).Value), link.Groups(1).Value & " -> " & site.Url)
+            Assert.Contains("href=""/Reports/" & page & ".aspx""", index)
+            site.Get("/Reports/" & page & ".aspx")
+            Assert.True(site.Status = 200 AndAlso site.Url.EndsWith("/Reports/" & page & ".aspx"), page & " -> " & site.Url)
         Next
 
         ' The manager holds REPORTS_VIEW but none of the sales report keys.
