@@ -7,7 +7,6 @@ Namespace ASP
         Inherits Global.BonusVoucherPage
 
         Private Shared __initialized As Boolean
-        Private Shared __stringResource As Object
         Private Shared __fileDependencies As Object
         ''' <summary>
         ''' Type.GetType is called with throwOnError False, so it returns Nothing when the tracing
@@ -19,10 +18,9 @@ Namespace ASP
         Public Sub New()
             MyBase.New()
             Me.AppRelativeVirtualPath = "~/BonusVoucher.aspx"
-            ' The string resource and dependency list are read once and stored in shared fields,
+            ' The dependency list is read once and stored in shared fields,
             ' then reused by every later instance in the same application domain.
             If (bonusvoucher_aspx.__initialized = False) Then
-                bonusvoucher_aspx.__stringResource = Me.ReadStringResource()
                 ' VB array bounds are inclusive, so (3) holds four entries, indexes 0 to 3.
                 Dim dependencies(3) As String
                 dependencies(0) = "~/BonusVoucher.aspx"
@@ -94,8 +92,8 @@ Namespace ASP
             ' If an object activator is registered, each control comes from it; otherwise it is
             ' created directly. The activator must return an instance of the requested type,
             ' because the result is cast and used straight away.
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Label)), Label)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Label)), Label)
             Else
                 ctrl = New Label()
             End If
@@ -123,8 +121,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlddlPeriodType() As DropDownList
             Dim ctrl As DropDownList
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
             Else
                 ctrl = New DropDownList()
             End If
@@ -148,8 +146,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControltxtFromDate() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -177,8 +175,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControltxtToDate() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -203,8 +201,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlddlSalesPerson() As DropDownList
             Dim ctrl As DropDownList
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
             Else
                 ctrl = New DropDownList()
             End If
@@ -228,8 +226,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControltxtPaymentDate() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -254,8 +252,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlddlPaidFromCategory() As DropDownList
             Dim ctrl As DropDownList
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
             Else
                 ctrl = New DropDownList()
             End If
@@ -283,8 +281,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlddlPaidFromAccount() As DropDownList
             Dim ctrl As DropDownList
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(DropDownList)), DropDownList)
             Else
                 ctrl = New DropDownList()
             End If
@@ -308,8 +306,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControltxtRemarks() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -333,8 +331,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlbtnLoad() As Button
             Dim ctrl As Button
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Button)), Button)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Button)), Button)
             Else
                 ctrl = New Button()
             End If
@@ -363,8 +361,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlbtnPostSelected() As Button
             Dim ctrl As Button
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(Button)), Button)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(Button)), Button)
             Else
                 ctrl = New Button()
             End If
@@ -389,8 +387,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControl__control18() As CheckBox
             Dim ctrl As CheckBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(CheckBox)), CheckBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(CheckBox)), CheckBox)
             Else
                 ctrl = New CheckBox()
             End If
@@ -486,8 +484,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControl__control28() As HiddenField
             Dim ctrl As HiddenField
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(HiddenField)), HiddenField)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(HiddenField)), HiddenField)
             Else
                 ctrl = New HiddenField()
             End If
@@ -520,8 +518,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControl__control30() As HiddenField
             Dim ctrl As HiddenField
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(HiddenField)), HiddenField)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(HiddenField)), HiddenField)
             Else
                 ctrl = New HiddenField()
             End If
@@ -551,8 +549,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControl__control32() As TextBox
             Dim ctrl As TextBox
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(TextBox)), TextBox)
             Else
                 ctrl = New TextBox()
             End If
@@ -645,8 +643,8 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Private Function __BuildControlgvBonusVoucher() As GridView
             Dim ctrl As GridView
-            If (System.Web.HttpRuntime.WebObjectActivator IsNot Nothing) Then
-                ctrl = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(GridView)), GridView)
+            If (HttpRuntime.WebObjectActivator IsNot Nothing) Then
+                ctrl = CType(HttpRuntime.WebObjectActivator.GetService(GetType(GridView)), GridView)
             Else
                 ctrl = New GridView()
             End If
@@ -783,9 +781,6 @@ Namespace ASP
         <System.Diagnostics.DebuggerNonUserCodeAttribute()>
         Protected Overrides Sub FrameworkInitialize()
             MyBase.FrameworkInitialize()
-            ' The string resource pointer must be set before the tree is built, because literal
-            ' text may be served from that resource.
-            Me.SetStringResourcePointer(bonusvoucher_aspx.__stringResource, 0)
             Me.__BuildControlTree(Me)
             ' Edits to the files listed in the constructor invalidate this page, so the next
             ' request picks up changes to the master page or code-behind.
