@@ -48,11 +48,6 @@ Public Class BasePage
 
         Dim textBox = TryCast(root, TextBox)
         If textBox IsNot Nothing Then
-            ' Mono renders a TextMode="Date" box with neither its type nor its value.
-            If textBox.TextMode = TextBoxMode.Date Then
-                textBox.Attributes("type") = "date"
-                textBox.Attributes("value") = textBox.Text
-            End If
             Dim configuredLimit As Integer = 0
             ' An exact ID in the table wins over the search rule. IDs containing "search" or
             ' "keyword" anywhere, such as "txtKeywordFilter", get 200.
