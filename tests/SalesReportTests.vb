@@ -36,7 +36,7 @@ Public Class SalesReportTests
         For Each page In {"DailySummary", "SalesReport", "SalesSummary", "SalesForecastReport", "SalesPersonPerformance", "StaffPerformance",
                           "TopSellingProducts", "CategoryBrandPerformance", "CustomerAnalytics", "PaymentMethodReport", "SalesReturnGstReport",
                           "HourlySalesReport", "SalesGstReport"}
-            Assert.Contains("href=""/Reports/" & page & ".aspx""", index)
+            Assert.Contains("href='/Reports/" & page & ".aspx'", index)
             site.Get("/Reports/" & page & ".aspx")
             Assert.True(site.Status = 200 AndAlso site.Url.EndsWith("/Reports/" & page & ".aspx"), page & " -> " & site.Url)
         Next
