@@ -10,8 +10,11 @@ if [ -f scripts/start.sh ] && [ "${TEST_NO_SITE:-}" != 1 ]; then
   bash scripts/start.sh || { bash scripts/start.sh stop; exit 1; }
   trap 'bash scripts/start.sh stop >/dev/null 2>&1' EXIT
 fi
-runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-mono "$runner" tests/bin/Tests.dll -parallel none -xml tests/bin/results.xml ${TEST_FILTER:-}
+# The runner runs beside the tests, in their AppDomain, with their App.config (SysConnection) as its own:
+# unloading a separate test AppDomain can hang Mono.
+cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/{xunit.console.exe,xunit.runner.*.dll} tests/bin/
+cp tests/bin/Tests.dll.config tests/bin/xunit.console.exe.config
+mono tests/bin/xunit.console.exe tests/bin/Tests.dll -noappdomain -parallel none -xml tests/bin/results.xml ${TEST_FILTER:-}
 rc=$?
 python3 - tests/bin/results.xml <<'PY'
 import sys, xml.etree.ElementTree as ET
