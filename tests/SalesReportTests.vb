@@ -534,11 +534,14 @@ Public Class SalesReportTests
             d.OtherPaymentId = otherPayment.AccountId
 
             ' The cashier: a login of this branch, assigned a role on branch 1 as the users page does.
-            d.LoginName = "sr" & d.Suffix
-            Dim login As New ManagedLoginRecord() With {.LoginName = d.LoginName, .Password = "sr-pass", .AccountId = d.SalesPersonId, .StatusId = 1, .MaxSalesDiscountPercent = 100D,
-                .BranchAssignments = New List(Of BranchAccessRecord) From {New BranchAccessRecord() With {.BranchId = 1, .RoleId = New SecurityService().GetRoles().First().RoleId}}}
-            d.LoginId = New SecurityService().SaveUser(login, Admin, message)
-            Assert.True(d.LoginId > 0, message)
+            ' Its id must not be 1 or 2, the built-in users' ids that the admin's own documents carry.
+            Do
+                d.LoginName = "sr" & d.Suffix & If(d.LoginId > 0, "x" & d.LoginId.ToString(CultureInfo.InvariantCulture), String.Empty)
+                Dim login As New ManagedLoginRecord() With {.LoginName = d.LoginName, .Password = "sr-pass", .AccountId = d.SalesPersonId, .StatusId = 1, .MaxSalesDiscountPercent = 100D,
+                    .BranchAssignments = New List(Of BranchAccessRecord) From {New BranchAccessRecord() With {.BranchId = 1, .RoleId = New SecurityService().GetRoles().First().RoleId}}}
+                d.LoginId = New SecurityService().SaveUser(login, Admin, message)
+                Assert.True(d.LoginId > 0, message)
+            Loop While d.LoginId <= 2
             ' The users page gives a login a branch of enterprise 1 (1 and up), while the built-in
             ' admin works in branch 0: the cashier is moved there so the admin's reports list it.
             Using connection = DatabaseFactory.CreateConnection()
