@@ -1,4 +1,4 @@
-<%@ Page Title="Inventory Sales Analysis" Language="VB" MasterPageFile="~/MasterPages/Site.master" MaintainScrollPositionOnPostBack="true" AutoEventWireup="false" CodeFile="InventorySalesAnalysis.aspx.vb" Inherits="Reports_InventorySalesAnalysisPage" %>
+<%@ Page Title="Inventory Sales Analysis" Language="VB" MasterPageFile="~/MasterPages/Site.master" MaintainScrollPositionOnPostBack="true" AutoEventWireup="false" CodeBehind="InventorySalesAnalysisPage.aspx.vb" Inherits="Reports_InventorySalesAnalysisPage" %>
 <asp:Content ID="InventorySalesAnalysisTitle" ContentPlaceHolderID="TitleContent" runat="server">Inventory Sales Analysis</asp:Content>
 <asp:Content ID="InventorySalesAnalysisMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

@@ -1,5 +1,5 @@
 <%@ Page Title="Profitability Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false"
-    CodeFile="ProfitabilityReport.aspx.vb" Inherits="Reports_ProfitabilityReportPage" MaintainScrollPositionOnPostBack="true" %>
+    CodeBehind="ProfitabilityReport.aspx.vb" Inherits="Reports_ProfitabilityReportPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="ProfitabilityTitle" ContentPlaceHolderID="TitleContent" runat="server">Profitability Report</asp:Content>
 <asp:Content ID="ProfitabilityMain" ContentPlaceHolderID="MainContent" runat="server">

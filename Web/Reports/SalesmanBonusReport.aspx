@@ -1,5 +1,5 @@
 <%@ Page Title="Salesman Performance Report" Language="VB" MasterPageFile="~/MasterPages/Site.master"
-    AutoEventWireup="false" MaintainScrollPositionOnPostBack="true" CodeFile="SalesmanBonusReport.aspx.vb" Inherits="Reports_SalesmanBonusReportPage" %>
+    AutoEventWireup="false" MaintainScrollPositionOnPostBack="true" CodeBehind="Salesman_Bonus_Report.aspx.vb" Inherits="Reports_SalesmanBonusReportPage" %>
 <asp:Content ID="SalesmanBonusTitle" ContentPlaceHolderID="TitleContent" runat="server">Salesman Performance Report</asp:Content>
 <asp:Content ID="SalesmanBonusMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

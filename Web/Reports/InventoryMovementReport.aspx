@@ -2,7 +2,7 @@
     Language="VB"
     AutoEventWireup="false"
     MasterPageFile="~/MasterPages/Site.master"
-    CodeFile="InventoryMovementReport.aspx.vb"
+    CodeBehind="inventorymovementreport.aspx.vb"
     Inherits="Reports_InventoryMovementReportPage"
     MaintainScrollPositionOnPostBack="true" %>
 

@@ -1,4 +1,4 @@
-<%@ Page Title="Barcode Printing" Language="VB" MasterPageFile="~/MasterPages/Site.master" EnableSessionState="True" AutoEventWireup="false" CodeFile="BarcodePrinting.aspx.vb" Inherits="Reports_BarcodePrintingPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Barcode Printing" Language="VB" MasterPageFile="~/MasterPages/Site.master" EnableSessionState="True" AutoEventWireup="false" CodeBehind="BarcodePrintingPage.aspx.vb" Inherits="Reports_BarcodePrintingPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="BarcodeTitle" ContentPlaceHolderID="TitleContent" runat="server">Barcode Printing</asp:Content>
 <asp:Content ID="BarcodeMain" ContentPlaceHolderID="MainContent" runat="server">

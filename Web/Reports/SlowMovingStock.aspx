@@ -1,4 +1,4 @@
-<%@ Page Title="Slow Moving Stock Report" Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeFile="SlowMovingStock.aspx.vb" Inherits="Reports_SlowMovingStockPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Slow Moving Stock Report" Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="SlowMovingStockPage.aspx.vb" Inherits="Reports_SlowMovingStockPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="SlowStockTitle" ContentPlaceHolderID="TitleContent" runat="server">Slow Moving Stock Report</asp:Content>
 <asp:Content ID="SlowStockMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

@@ -6,6 +6,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()> _
     Public Class reports_bonusreport_aspx
         Inherits Global.Reports_BonusReportPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
 

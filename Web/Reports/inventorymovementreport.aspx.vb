@@ -79,16 +79,17 @@ Public Class Reports_InventoryMovementReportPage
             gvMovement.FooterRow.Cells(0).Text = "Subtotal"
             gvMovement.FooterRow.Cells(1).Text = String.Empty
             gvMovement.FooterRow.Cells(2).Text = String.Empty
-            ' Each column's sum is computed independently over records. Cell indexes 3 to 9 must
+            gvMovement.FooterRow.Cells(3).Text = String.Empty
+            ' Each column's sum is computed independently over records. Cell indexes 4 to 10 must
             ' match the order of the grid's quantity columns, so reordering columns means changing
             ' these indexes too.
-            gvMovement.FooterRow.Cells(3).Text = records.Sum(Function(item) item.OpeningStockQty).ToString("N2", CultureInfo.InvariantCulture)
-            gvMovement.FooterRow.Cells(4).Text = records.Sum(Function(item) item.StockInQty).ToString("N2", CultureInfo.InvariantCulture)
-            gvMovement.FooterRow.Cells(5).Text = records.Sum(Function(item) item.StockOutQty).ToString("N2", CultureInfo.InvariantCulture)
-            gvMovement.FooterRow.Cells(6).Text = records.Sum(Function(item) item.SoldQty).ToString("N2", CultureInfo.InvariantCulture)
-            gvMovement.FooterRow.Cells(7).Text = records.Sum(Function(item) item.BonusQty).ToString("N2", CultureInfo.InvariantCulture)
-            gvMovement.FooterRow.Cells(8).Text = records.Sum(Function(item) item.AdjustedQty).ToString("N2", CultureInfo.InvariantCulture)
-            gvMovement.FooterRow.Cells(9).Text = records.Sum(Function(item) item.ClosingStockQty).ToString("N2", CultureInfo.InvariantCulture)
+            gvMovement.FooterRow.Cells(4).Text = records.Sum(Function(item) item.OpeningStockQty).ToString("N2", CultureInfo.InvariantCulture)
+            gvMovement.FooterRow.Cells(5).Text = records.Sum(Function(item) item.StockInQty).ToString("N2", CultureInfo.InvariantCulture)
+            gvMovement.FooterRow.Cells(6).Text = records.Sum(Function(item) item.StockOutQty).ToString("N2", CultureInfo.InvariantCulture)
+            gvMovement.FooterRow.Cells(7).Text = records.Sum(Function(item) item.SoldQty).ToString("N2", CultureInfo.InvariantCulture)
+            gvMovement.FooterRow.Cells(8).Text = records.Sum(Function(item) item.BonusQty).ToString("N2", CultureInfo.InvariantCulture)
+            gvMovement.FooterRow.Cells(9).Text = records.Sum(Function(item) item.AdjustedQty).ToString("N2", CultureInfo.InvariantCulture)
+            gvMovement.FooterRow.Cells(10).Text = records.Sum(Function(item) item.ClosingStockQty).ToString("N2", CultureInfo.InvariantCulture)
         End If
     End Sub
 

@@ -8,6 +8,7 @@ Namespace ASP
     <CompilerGlobalScope()>
     Public Class reports_payrollregisters_aspx
         Inherits Global.Reports_PayrollRegistersPage
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __fileDependencies As Object

@@ -1,4 +1,4 @@
-<%@ Page Title="Expense Reports" Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeFile="ExpenseReport.aspx.vb" Inherits="Reports_ExpenseReportPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Expense Reports" Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="ExpenseReportPage.aspx.vb" Inherits="Reports_ExpenseReportPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="ExpenseReportTitle" ContentPlaceHolderID="TitleContent" runat="server">Expense Reports</asp:Content>
 <asp:Content ID="ExpenseReportMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

@@ -1,4 +1,4 @@
-<%@ Page Title="Inventory Reports" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" MaintainScrollPositionOnPostBack="true" CodeFile="InventoryReports.aspx.vb" Inherits="Reports_InventoryReportsPage" %>
+<%@ Page Title="Inventory Reports" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" MaintainScrollPositionOnPostBack="true" CodeBehind="InventoryReportsPage.aspx.vb" Inherits="Reports_InventoryReportsPage" %>
 
 <asp:Content ID="InventoryTitle" ContentPlaceHolderID="TitleContent" runat="server">Inventory Reports</asp:Content>
 <asp:Content ID="InventoryMain" ContentPlaceHolderID="MainContent" runat="server">

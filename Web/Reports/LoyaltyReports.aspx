@@ -1,4 +1,4 @@
-<%@ Page Title="Loyalty Reports" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="LoyaltyReports.aspx.vb" Inherits="Reports_LoyaltyReportsPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Loyalty Reports" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="LoyaltyReportsPage.aspx.vb" Inherits="Reports_LoyaltyReportsPage" MaintainScrollPositionOnPostBack="true" %>
 
 <asp:Content ID="LoyaltyReportTitle" ContentPlaceHolderID="TitleContent" runat="server">Loyalty Reports</asp:Content>
 <asp:Content ID="LoyaltyReportMain" ContentPlaceHolderID="MainContent" runat="server">

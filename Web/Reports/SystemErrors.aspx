@@ -1,5 +1,5 @@
 <%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master"
-    AutoEventWireup="false" CodeFile="SystemErrors.aspx.vb" Inherits="Reports_SystemErrorsPage" %>
+    AutoEventWireup="false" CodeBehind="SystemErrors.aspx.vb" Inherits="Reports_SystemErrorsPage" %>
 
 <asp:Content ID="cntTitle" ContentPlaceHolderID="TitleContent" runat="server">System Errors</asp:Content>
 

@@ -1,4 +1,4 @@
-<%@ Page Title="Profit and Loss" Language="VB" MasterPageFile="~/MasterPages/Site.master" MaintainScrollPositionOnPostBack="true" CodeFile="~/Reports/ProfitLoss.aspx.vb" Inherits="Reports_ProfitLossPage" AutoEventWireup="false" %>
+<%@ Page Title="Profit and Loss" Language="VB" MasterPageFile="~/MasterPages/Site.master" MaintainScrollPositionOnPostBack="true" CodeBehind="ProfitLoss.aspx.vb" Inherits="Reports_ProfitLossPage" AutoEventWireup="false" %>
 
 <asp:Content ID="ProfitLossTitle" ContentPlaceHolderID="TitleContent" runat="server">Profit and Loss</asp:Content>
 <asp:Content ID="ProfitLossMain" ContentPlaceHolderID="MainContent" runat="server">

@@ -71,17 +71,18 @@ Partial Public Class Reports_SlowMovingStockPage
         ' FooterRow is Nothing when the grid renders no footer, and then the totals are skipped.
         If gvSlowStock.FooterRow IsNot Nothing Then
             gvSlowStock.FooterRow.CssClass = "grid-footer-row"
-            ' These cell indexes must match the column order in the markup: on-hand quantity in 3,
-            ' sold quantity in 4, stock value in 7.
+            ' These cell indexes must match the column order in the markup: on-hand quantity in 4,
+            ' sold quantity in 5, stock value in 8.
             gvSlowStock.FooterRow.Cells(0).Text = "Subtotal"
             gvSlowStock.FooterRow.Cells(1).Text = String.Empty
             gvSlowStock.FooterRow.Cells(2).Text = String.Empty
-            gvSlowStock.FooterRow.Cells(3).Text = rows.Sum(Function(item) item.OnHandQty).ToString("N2", CultureInfo.InvariantCulture)
-            gvSlowStock.FooterRow.Cells(4).Text = rows.Sum(Function(item) item.SoldQty).ToString("N2", CultureInfo.InvariantCulture)
-            gvSlowStock.FooterRow.Cells(5).Text = String.Empty
+            gvSlowStock.FooterRow.Cells(3).Text = String.Empty
+            gvSlowStock.FooterRow.Cells(4).Text = rows.Sum(Function(item) item.OnHandQty).ToString("N2", CultureInfo.InvariantCulture)
+            gvSlowStock.FooterRow.Cells(5).Text = rows.Sum(Function(item) item.SoldQty).ToString("N2", CultureInfo.InvariantCulture)
             gvSlowStock.FooterRow.Cells(6).Text = String.Empty
-            gvSlowStock.FooterRow.Cells(7).Text = rows.Sum(Function(item) item.StockValue).ToString("N2", CultureInfo.InvariantCulture)
-            gvSlowStock.FooterRow.Cells(8).Text = String.Empty
+            gvSlowStock.FooterRow.Cells(7).Text = String.Empty
+            gvSlowStock.FooterRow.Cells(8).Text = rows.Sum(Function(item) item.StockValue).ToString("N2", CultureInfo.InvariantCulture)
+            gvSlowStock.FooterRow.Cells(9).Text = String.Empty
         End If
     End Sub
 

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="InvestorShareReport.aspx.vb" Inherits="Reports_InvestorShareReportPage" Title="Investor Share Report" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="InvestorShareReportPage.aspx.vb" Inherits="Reports_InvestorShareReportPage" Title="Investor Share Report" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="InvestorShareTitle" ContentPlaceHolderID="TitleContent" runat="server">Investor Share Report</asp:Content>
 <asp:Content ID="InvestorShareMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">

@@ -5,6 +5,7 @@ Imports System.Web.UI.WebControls
 Namespace ASP
 Public Class reports_audittrail_aspx
     Inherits Global.Reports_AuditTrailPage
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Public Sub New()
         Me.AppRelativeVirtualPath = "~/Reports/AuditTrail.aspx"

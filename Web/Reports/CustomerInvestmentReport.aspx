@@ -1,4 +1,4 @@
-<%@ Page Title="Customer Investment Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeFile="CustomerInvestmentReport.aspx.vb" Inherits="Reports_CustomerInvestmentReportPage" MaintainScrollPositionOnPostback="true" %>
+<%@ Page Title="Customer Investment Report" Language="VB" MasterPageFile="~/MasterPages/Site.master" AutoEventWireup="false" CodeBehind="CustomerInvestmentReportPage.aspx.vb" Inherits="Reports_CustomerInvestmentReportPage" MaintainScrollPositionOnPostback="true" %>
 
 <asp:Content ID="CustomerInvestmentReportTitle" ContentPlaceHolderID="TitleContent" runat="server">Customer Investment Report</asp:Content>
 

@@ -1,4 +1,4 @@
-<%@ Page Title="Supplier Ledger" Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeFile="SupplierLedger.aspx.vb" Inherits="Reports_SupplierLedgerPage" MaintainScrollPositionOnPostBack="true" %>
+<%@ Page Title="Supplier Ledger" Language="vb" AutoEventWireup="false" MasterPageFile="~/MasterPages/Site.master" CodeBehind="SupplierLedgerPage.aspx.vb" Inherits="Reports_SupplierLedgerPage" MaintainScrollPositionOnPostBack="true" %>
 <asp:Content ID="SupplierLedgerTitle" ContentPlaceHolderID="TitleContent" runat="server">Supplier Ledger</asp:Content>
 <asp:Content ID="SupplierLedgerMain" ContentPlaceHolderID="MainContent" runat="server">
     <section class="panel-card history-shell">
