@@ -81,10 +81,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControllblMessage() As System.Web.UI.WebControls.Label
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim label As System.Web.UI.WebControls.Label
             If activator IsNot Nothing Then
-                label = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)), System.Web.UI.WebControls.Label)
+                label = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Label)), System.Web.UI.WebControls.Label)
             Else
                 label = New System.Web.UI.WebControls.Label()
             End If
@@ -111,10 +111,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControllitCalculationId() As System.Web.UI.WebControls.Literal
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim literal As System.Web.UI.WebControls.Literal
             If activator IsNot Nothing Then
-                literal = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)), System.Web.UI.WebControls.Literal)
+                literal = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)), System.Web.UI.WebControls.Literal)
             Else
                 literal = New System.Web.UI.WebControls.Literal()
             End If
@@ -136,10 +136,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControllitCalculationMeta() As System.Web.UI.WebControls.Literal
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim literal As System.Web.UI.WebControls.Literal
             If activator IsNot Nothing Then
-                literal = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)), System.Web.UI.WebControls.Literal)
+                literal = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)), System.Web.UI.WebControls.Literal)
             Else
                 literal = New System.Web.UI.WebControls.Literal()
             End If
@@ -164,10 +164,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControllitNetPayable() As System.Web.UI.WebControls.Literal
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim literal As System.Web.UI.WebControls.Literal
             If activator IsNot Nothing Then
-                literal = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)), System.Web.UI.WebControls.Literal)
+                literal = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)), System.Web.UI.WebControls.Literal)
             Else
                 literal = New System.Web.UI.WebControls.Literal()
             End If
@@ -193,10 +193,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControllitPaidAmount() As System.Web.UI.WebControls.Literal
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim literal As System.Web.UI.WebControls.Literal
             If activator IsNot Nothing Then
-                literal = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)), System.Web.UI.WebControls.Literal)
+                literal = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Literal)), System.Web.UI.WebControls.Literal)
             Else
                 literal = New System.Web.UI.WebControls.Literal()
             End If
@@ -222,10 +222,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControlddlPeriodType() As System.Web.UI.WebControls.DropDownList
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim dropDown As System.Web.UI.WebControls.DropDownList
             If activator IsNot Nothing Then
-                dropDown = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)), System.Web.UI.WebControls.DropDownList)
+                dropDown = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)), System.Web.UI.WebControls.DropDownList)
             Else
                 dropDown = New System.Web.UI.WebControls.DropDownList()
             End If
@@ -249,10 +249,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControltxtFromDate() As System.Web.UI.WebControls.TextBox
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim textBox As System.Web.UI.WebControls.TextBox
             If activator IsNot Nothing Then
-                textBox = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)), System.Web.UI.WebControls.TextBox)
+                textBox = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)), System.Web.UI.WebControls.TextBox)
             Else
                 textBox = New System.Web.UI.WebControls.TextBox()
             End If
@@ -277,10 +277,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControltxtToDate() As System.Web.UI.WebControls.TextBox
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim textBox As System.Web.UI.WebControls.TextBox
             If activator IsNot Nothing Then
-                textBox = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)), System.Web.UI.WebControls.TextBox)
+                textBox = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.TextBox)), System.Web.UI.WebControls.TextBox)
             Else
                 textBox = New System.Web.UI.WebControls.TextBox()
             End If
@@ -305,10 +305,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControlddlSalesPerson() As System.Web.UI.WebControls.DropDownList
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim dropDown As System.Web.UI.WebControls.DropDownList
             If activator IsNot Nothing Then
-                dropDown = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)), System.Web.UI.WebControls.DropDownList)
+                dropDown = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.DropDownList)), System.Web.UI.WebControls.DropDownList)
             Else
                 dropDown = New System.Web.UI.WebControls.DropDownList()
             End If
@@ -332,10 +332,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControlbtnLoad() As System.Web.UI.WebControls.Button
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim button As System.Web.UI.WebControls.Button
             If activator IsNot Nothing Then
-                button = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)), System.Web.UI.WebControls.Button)
+                button = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.Button)), System.Web.UI.WebControls.Button)
             Else
                 button = New System.Web.UI.WebControls.Button()
             End If
@@ -442,10 +442,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControlgvSummary() As System.Web.UI.WebControls.GridView
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim grid As System.Web.UI.WebControls.GridView
             If activator IsNot Nothing Then
-                grid = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.GridView)), System.Web.UI.WebControls.GridView)
+                grid = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.GridView)), System.Web.UI.WebControls.GridView)
             Else
                 grid = New System.Web.UI.WebControls.GridView()
             End If
@@ -565,10 +565,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControlgvDetails() As System.Web.UI.WebControls.GridView
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim grid As System.Web.UI.WebControls.GridView
             If activator IsNot Nothing Then
-                grid = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.GridView)), System.Web.UI.WebControls.GridView)
+                grid = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.GridView)), System.Web.UI.WebControls.GridView)
             Else
                 grid = New System.Web.UI.WebControls.GridView()
             End If
@@ -676,10 +676,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControl__control44() As System.Web.UI.WebControls.HyperLink
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim link As System.Web.UI.WebControls.HyperLink
             If activator IsNot Nothing Then
-                link = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.HyperLink)), System.Web.UI.WebControls.HyperLink)
+                link = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.HyperLink)), System.Web.UI.WebControls.HyperLink)
             Else
                 link = New System.Web.UI.WebControls.HyperLink()
             End If
@@ -768,10 +768,10 @@ Namespace ASP
 
         <System.Diagnostics.DebuggerNonUserCode()> _
         Private Function __BuildControlgvPayments() As System.Web.UI.WebControls.GridView
-            Dim activator As System.IServiceProvider = System.Web.HttpRuntime.WebObjectActivator
+            Dim activator As System.IServiceProvider = HttpRuntime.WebObjectActivator
             Dim grid As System.Web.UI.WebControls.GridView
             If activator IsNot Nothing Then
-                grid = CType(System.Web.HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.GridView)), System.Web.UI.WebControls.GridView)
+                grid = CType(HttpRuntime.WebObjectActivator.GetService(GetType(System.Web.UI.WebControls.GridView)), System.Web.UI.WebControls.GridView)
             Else
                 grid = New System.Web.UI.WebControls.GridView()
             End If
