@@ -2,7 +2,7 @@ Imports System.Collections.Generic
 Imports System.Globalization
 Imports System.Web.UI.WebControls
 
-Partial Class Reports_ProfitLossPage
+Partial Public Class Reports_ProfitLossPage
     Inherits AuthenticatedPage
 
     Protected WithEvents txtFromDate As TextBox
