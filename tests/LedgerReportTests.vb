@@ -243,15 +243,17 @@ Public Class LedgerReportTests
     End Sub
 
     <Fact>
-    Public Sub AuditTrailFindsAnEntryByTextAndUser()
+    Public Sub AuditTrailFindsAnEntryByRangeAndText()
         Dim summary = "Ledger audit " & Suffix()
         Call New AuditTrailService().Log(Admin, "Test", "Reports", "Ledger", "1", summary, "detail of " & summary)
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/AuditTrail.aspx")
-        site.Post(New Dictionary(Of String, String) From {{"txtKeyword", summary}}, "btnLoad")
+        site.Post(New Dictionary(Of String, String) From {{"txtFromDate", Iso(Date.Today.AddDays(-1))}, {"txtToDate", Iso(Date.Today.AddDays(-1))}, {"txtKeyword", summary}}, "btnLoad")
+        Assert.Empty(Body(site, "gvAuditTrail"))
+        site.Post(New Dictionary(Of String, String) From {{"txtToDate", Iso(Date.Today)}, {"txtKeyword", summary}}, "btnLoad")
         Dim row = Body(site, "gvAuditTrail").Single()
         Assert.Contains(summary, row)
-        Assert.Contains("admin", row)
+        Assert.Contains("Reports", row)
     End Sub
 
     <Fact>
@@ -291,6 +293,78 @@ Public Class LedgerReportTests
     End Sub
 
     ' ---- rules ----
+
+    <Fact>
+    Public Sub LedgerRangesIncludeBothBoundDaysAndRunFromTheAccountOpeningBalance()
+        Dim d = Data()
+        Dim reports As New ReportingService()
+        Assert.Equal(3, reports.GetCustomerLedger(Admin, d.CustomerId, Date.Today, Date.Today).Count)
+        Assert.Empty(reports.GetCustomerLedger(Admin, d.CustomerId, d.PurchaseDate, Date.Today.AddDays(-1)))
+        Assert.Equal(100D, reports.GetCustomerOpeningBalance(Admin, d.CustomerId))
+        ' Supplier balances run credit minus debit, each range from the account's opening balance.
+        Assert.Equal(700D, reports.GetSupplierLedger(Admin, d.SupplierId, d.PurchaseDate, d.PurchaseDate).Single().RunningBalance)
+        Assert.Equal(-100D, reports.GetSupplierLedger(Admin, d.SupplierId, d.PurchaseDate.AddDays(1), Date.Today).Single().RunningBalance)
+    End Sub
+
+    <Fact>
+    Public Sub SlowMovingStockKeepsStockedProductsSoldUpToTheThreshold()
+        Dim d = Data()
+        Dim reports As New ReportingService()
+        Dim names = Function(fromDate As Date, toDate As Date, threshold As Decimal, deadOnly As Boolean) reports.GetSlowMovingStock(Admin, fromDate, toDate, d.GroupId, Nothing, threshold, deadOnly).Select(Function(r) r.ProductName & " " & r.StockStatus).ToArray()
+        Assert.Equal({d.IdleName & " DeadStock", d.SoldName & " SlowMoving"}, names(Date.Today, Date.Today, 3D, False))
+        Assert.Equal({d.IdleName & " DeadStock"}, names(Date.Today, Date.Today, 2D, False))
+        ' Before the sale both products were dead; the larger stock value comes first.
+        Assert.Equal({d.SoldName & " DeadStock", d.IdleName & " DeadStock"}, names(d.PurchaseDate, Date.Today.AddDays(-1), 0D, True))
+    End Sub
+
+    <Fact>
+    Public Sub PayrollSaveChecksItsFieldsRecomputesTheNetAndRefusesASecondRegisterForTheMonth()
+        Dim d = Data()
+        Dim payroll As New PayrollService()
+        payroll.EnsureSchema()
+        Dim message As String = Nothing
+        Dim record As New EmployeePayrollRecord() With {.PayrollDate = Date.Today, .PayrollMonth = New Date(2002, 3, 1), .PaidFromCategoryKey = "CashAccounts",
+            .ChequeStatus = 1, .BasicSalary = 500D, .Bonus = 20D, .Deductions = 5D, .NetAmount = 1D}
+        Assert.Equal(0, payroll.Save(Admin, record, message))
+        Assert.Equal("Select an employee.", message)
+        record.EmployeeId = d.OtherSalesPersonId
+        Assert.Equal(0, payroll.Save(Admin, record, message))
+        Assert.Equal("Select paid from account.", message)
+        record.PaidFromAccountId = d.TillId
+        Dim id = payroll.Save(Admin, record, message)
+        Assert.True(id > 0, message)
+        Assert.Equal(515D, payroll.GetPayrollById(Admin, id, True).NetAmount)
+
+        Dim again As New EmployeePayrollRecord() With {.PayrollDate = Date.Today, .PayrollMonth = New Date(2002, 3, 1), .EmployeeId = d.OtherSalesPersonId,
+            .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.TillId, .ChequeStatus = 1, .BasicSalary = 1D}
+        Assert.Equal(0, payroll.Save(Admin, again, message))
+        Assert.Equal("A payroll register for this employee and month already exists.", message)
+        ' The register itself is no duplicate of its own month.
+        record.VoucherId = id
+        Assert.Equal(id, payroll.Save(Admin, record, message))
+    End Sub
+
+    <Fact>
+    Public Sub ManagersAreTurnedAwayFromAdminReportsAndSeeOnlyTheirOwnPayrolls()
+        Dim d = Data()
+        Dim message As String = Nothing
+        Dim record As New EmployeePayrollRecord() With {.PayrollDate = Date.Today, .PayrollMonth = New Date(2003, 4, 1), .EmployeeId = d.OtherSalesPersonId,
+            .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.TillId, .ChequeStatus = 1, .BasicSalary = 700D}
+        Dim id = New PayrollService().Save(Admin, record, message)
+        Assert.True(id > 0, message)
+
+        Dim site = SiteClient.SignedIn("manager")
+        For Each page In {"AuditTrail", "CashSessionReport", "BonusReport", "SystemErrors"}
+            site.Get("/Reports/" & page & ".aspx")
+            Assert.Contains("/Dashboard/Home.aspx?denied=1", site.Url)
+        Next
+        site.Get("/Reports/PayrollRegisters.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"txtFromDate", ""}, {"txtSearch", "LR other salesman " & d.Suffix}}, "btnSearch")
+        Assert.Empty(Body(site, "gvPayrolls"))
+        site.Get("/Reports/PayrollEntry.aspx?Id=" & id)
+        Assert.Equal("Payroll register was not found.", site.Text("lblMessage"))
+        Assert.DoesNotContain("btnDelete", site.Html)
+    End Sub
 
     ' ---- helpers ----
 

@@ -52,7 +52,7 @@ Public Class SiteClient
         End If
         Dim action = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value)
         Dim target = New Uri(New Uri(Url), If(action = String.Empty, Url, action)).ToString()
-        Dim body = String.Join("&", fields.Select(Function(f) Uri.EscapeDataString(f.Key) & "=" & Uri.EscapeDataString(If(f.Value, String.Empty))))
+        Dim body = String.Join("&", fields.Select(Function(f) WebUtility.UrlEncode(f.Key) & "=" & WebUtility.UrlEncode(If(f.Value, String.Empty))))
         Return Send(target, body)
     End Function
 
