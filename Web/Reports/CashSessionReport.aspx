@@ -4,8 +4,8 @@
     <section class="panel-card history-shell">
         <h2>Cash Session Report</h2>
         <div>
-            <label for="txtFromDate">From date</label> <asp:TextBox ID="txtFromDate" runat="server" />
-            <label for="txtToDate">To date</label> <asp:TextBox ID="txtToDate" runat="server" />
+            <label for="txtFromDate">From date</label> <asp:TextBox ID="txtFromDate" runat="server" TextMode="Date" />
+            <label for="txtToDate">To date</label> <asp:TextBox ID="txtToDate" runat="server" TextMode="Date" />
             <label for="txtKeyword">Search</label> <asp:TextBox ID="txtKeyword" runat="server" />
             <asp:Button ID="btnSearch" runat="server" Text="Search" />
         </div>

@@ -11,8 +11,8 @@
         </div>
         <div>
             <label for="ddlCustomer">Customer</label> <asp:DropDownList ID="ddlCustomer" runat="server" />
-            <label for="txtFromDate">From date</label> <asp:TextBox ID="txtFromDate" runat="server" />
-            <label for="txtToDate">To date</label> <asp:TextBox ID="txtToDate" runat="server" />
+            <label for="txtFromDate">From date</label> <asp:TextBox ID="txtFromDate" runat="server" TextMode="Date" />
+            <label for="txtToDate">To date</label> <asp:TextBox ID="txtToDate" runat="server" TextMode="Date" />
             <asp:Button ID="btnSearch" runat="server" Text="Load Ledger" />
             <asp:Button ID="btnClear" runat="server" Text="Clear" CausesValidation="false" />
         </div>

@@ -6,8 +6,8 @@
         <asp:HiddenField ID="hidPayrollId" runat="server" />
         <asp:Label ID="lblMessage" runat="server" CssClass="status-message" />
         <div class="form-grid">
-            <div><label for="txtPayrollDate">Payroll date</label><asp:TextBox ID="txtPayrollDate" runat="server" /></div>
-            <div><label for="txtPayrollMonth">Payroll month</label><asp:TextBox ID="txtPayrollMonth" runat="server" /></div>
+            <div><label for="txtPayrollDate">Payroll date</label><asp:TextBox ID="txtPayrollDate" runat="server" TextMode="Date" /></div>
+            <div><label for="txtPayrollMonth">Payroll month</label><asp:TextBox ID="txtPayrollMonth" runat="server" TextMode="Month" /></div>
             <div><label for="ddlEmployee">Employee</label><asp:DropDownList ID="ddlEmployee" runat="server" AutoPostBack="true" /></div>
             <div><label for="ddlPaidFromCategory">Paid from</label><asp:DropDownList ID="ddlPaidFromCategory" runat="server" AutoPostBack="true">
                 <asp:ListItem Text="Cash" Value="CashAccounts" />
@@ -15,14 +15,14 @@
             </asp:DropDownList></div>
             <div><label for="ddlPaidFrom">Paid from account</label><asp:DropDownList ID="ddlPaidFrom" runat="server" /></div>
             <div><label for="txtInstrumentNo">Instrument no</label><asp:TextBox ID="txtInstrumentNo" runat="server" MaxLength="100" /></div>
-            <div><label for="txtChequeDate">Cheque date</label><asp:TextBox ID="txtChequeDate" runat="server" /></div>
+            <div><label for="txtChequeDate">Cheque date</label><asp:TextBox ID="txtChequeDate" runat="server" TextMode="Date" /></div>
             <div><label for="ddlChequeStatus">Cheque status</label><asp:DropDownList ID="ddlChequeStatus" runat="server">
                 <asp:ListItem Text="Waiting" Value="1" />
                 <asp:ListItem Text="Honored" Value="2" />
                 <asp:ListItem Text="Bounced" Value="3" />
                 <asp:ListItem Text="Return" Value="4" />
             </asp:DropDownList></div>
-            <div><label for="txtChequeStatusDate">Cheque status date</label><asp:TextBox ID="txtChequeStatusDate" runat="server" /></div>
+            <div><label for="txtChequeStatusDate">Cheque status date</label><asp:TextBox ID="txtChequeStatusDate" runat="server" TextMode="Date" /></div>
             <div><label for="txtBasicSalary">Basic salary</label><asp:TextBox ID="txtBasicSalary" runat="server" /></div>
             <div><label for="txtFuelAllowance">Fuel allowance</label><asp:TextBox ID="txtFuelAllowance" runat="server" /></div>
             <div><label for="txtMobileAllowance">Mobile allowance</label><asp:TextBox ID="txtMobileAllowance" runat="server" /></div>
