@@ -158,9 +158,9 @@ Public Class LedgerReportTests
         Dim d = Data()
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/LoyaltyReports.aspx")
-        Dim activity = Row(site, "gvActivity", d.CustomerName)
-        Assert.Equal({"ManualAdjust", "40.00"}, {activity(2), activity(3)})
-        Assert.Equal("40.00", Row(site, "gvTopCustomers", d.CustomerName)(2))
+        ' The sale may have earned points too, when another test left a loyalty rule in force.
+        Dim adjustment = Body(site, "gvActivity").Where(Function(r) r(1) = d.CustomerName AndAlso r(2) = "ManualAdjust").Single()
+        Assert.Equal({Date.Today.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), "40.00"}, {adjustment(0), adjustment(3)})
     End Sub
 
     ' ---- payroll ----
