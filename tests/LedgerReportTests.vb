@@ -124,7 +124,7 @@ Public Class LedgerReportTests
         Dim d = Data()
         Dim site = SiteClient.SignedIn()
         site.Get("/Reports/ProfitabilityReport.aspx")
-        site.Post(New Dictionary(Of String, String) From {{"ddlGroupBy", "product"}, {"txtSearch", d.IdleName.Replace("idle", "sold")}}, "btnLoad")
+        site.Post(New Dictionary(Of String, String) From {{"ddlGroupBy", "product"}, {"txtSearch", d.SoldName}}, "btnLoad")
         Assert.Equal({d.SoldName, "1", "300.00", "180.00", "120.00", "40.00"}, Row(site, "gvProfitability", d.SoldName))
     End Sub
 
@@ -238,7 +238,8 @@ Public Class LedgerReportTests
         Assert.Equal("To date must be greater than or equal to from date.", site.Text("lblMessage"))
 
         site.Post(New Dictionary(Of String, String) From {{"txtToDate", Iso(Date.Today)}, {"txtKeyword", d.CashName}}, "btnSearch")
-        ' The till took the 100.00 paid on the sale and the 50.00 receipt, and paid the supplier's 100.00 and the 75.00 expense.
+        ' The till took the 100.00 paid on the sale and the 50.00 receipt and paid out the supplier's
+        ' 100.00 and the 75.00 expense, all posted by the session's cashier.
         Dim row = Body(site, "gvCashSessions").Single()
         Assert.Equal({Day(Date.Today), d.CashName, "123.45", "100.00", "50.00", "175.00", "0.00", "98.45"}, {row(1), row(2), row(4), row(5), row(6), row(7), row(8), row(9)})
         Assert.Equal({"Subtotal", "123.45", "100.00", "50.00", "175.00", "0.00", "98.45", "0.00"}, Footer(site, "gvCashSessions").Take(8).ToArray())
@@ -288,6 +289,9 @@ Public Class LedgerReportTests
         Assert.Equal({d.SoldName, d.SoldBarcode, "100.00", "2"}, Body(site, "gvBarcodeItems").Single().Take(4).ToArray())
         Assert.Equal(2, Regex.Matches(site.Html, "<svg xmlns").Count)
         Assert.Equal(2, Regex.Matches(site.Html, ">\*?" & d.SoldBarcode & "\*?</text>").Count)
+        ' Code 39: five bars for each character and for the start and stop characters.
+        Dim label = Regex.Match(site.Html, "<svg xmlns.*?</svg>").Value
+        Assert.Equal(5 * (d.SoldBarcode.Length + 2), Regex.Matches(label, "<rect x=").Count)
 
         site.Post(Nothing, eventTarget:="btnRemove")
         Assert.Empty(Body(site, "gvBarcodeItems"))
@@ -394,8 +398,8 @@ Public Class LedgerReportTests
         Return Body(site, "gvProfitLoss").Select(Function(r) Amount(r(1))).ToArray()
     End Function
 
-    ''' <summary>Sells a quantity of a product for a customer (0 = walk-in) with the cash paid; the invoice id.</summary>
-    Private Shared Function Sell(user As UserIdentity, productId As Integer, qty As Decimal, customerId As Integer, cash As Decimal, salesPersonId As Integer, cashId As Integer) As Integer
+    ''' <summary>Sells a quantity of a product for a customer (0 = walk-in) with the cash paid.</summary>
+    Private Shared Sub Sell(user As UserIdentity, productId As Integer, qty As Decimal, customerId As Integer, cash As Decimal, salesPersonId As Integer, cashId As Integer)
         Dim sales As New SalesInvoiceService()
         Dim lines As New List(Of SalesInvoiceLineRecord)()
         sales.AddOrIncrementLine(lines, sales.GetProduct(Admin, productId))
@@ -404,8 +408,7 @@ Public Class LedgerReportTests
         Dim message As String = Nothing
         Dim invoiceId As Integer
         Assert.True(sales.SaveInvoice(user, customerId, cashId, salesPersonId, String.Empty, String.Empty, cash, 0D, lines, invoiceId, message), message)
-        Return invoiceId
-    End Function
+    End Sub
 
     ''' <summary>An expense voucher paid from a cash account.</summary>
     Private Shared Sub Expense(user As UserIdentity, expenseId As Integer, cashId As Integer, amount As Decimal)
@@ -464,10 +467,12 @@ Public Class LedgerReportTests
 
     ''' <summary>
     ''' Written once per run: a category with two products bought 40 days ago (10 at 60.00 and 5 at
-    ''' 20.00, from one supplier, later paid 100.00), today's sale of 3 of the first at 100.00 to a
-    ''' customer with an opening balance of 100.00 (100.00 paid on the invoice, 50.00 received later,
-    ''' 40 loyalty points, 1000.00 invested), a 75.00 expense, a salesman on 10% bonus with today's
-    ''' calculation, an investor, an employee on 1000 + 100 + 50 and a cash session of 123.45.
+    ''' 20.00, from one supplier), and a spare product elsewhere for the profit and loss test; a cash
+    ''' session of 123.45 for a cashier who pays the supplier 100.00 from the till, sells 3 of the
+    ''' first product at 100.00 to a customer with an opening balance of 100.00 (100.00 paid on the
+    ''' invoice), receives 50.00 from the customer and pays a 75.00 expense; the customer's 40 loyalty
+    ''' points and 1000.00 investment; a salesman on 10% bonus with today's calculation; an investor;
+    ''' an employee on 1000 + 100 + 50.
     ''' </summary>
     Private NotInheritable Class LedgerData
         Public Suffix, GroupName, SoldName, SoldBarcode, IdleName, CustomerName, CustomerMobile, SalesPersonName, CashName, ExpenseName, ExpenseCategoryName, InvestorName, EmployeeName, LoginName As String
