@@ -14,6 +14,9 @@ Public Class SiteClient
     Public Property Html As String = String.Empty
     Public Property Url As String = String.Empty
     Public Property Status As Integer
+    ''' <summary>False: a redirect is not followed (e.g. one that leaves the site); its target is in Location.</summary>
+    Public Property FollowRedirects As Boolean = True
+    Public Property Location As String
 
     ''' <summary>Signs in on the login page; the built-in users' password is admin123.</summary>
     Public Shared Function SignedIn(Optional userName As String = "admin", Optional password As String = "admin123") As SiteClient
@@ -56,6 +59,25 @@ Public Class SiteClient
         Return Send(target, body)
     End Function
 
+    ''' <summary>
+    ''' Posts the current page's form as multipart/form-data with a text file (an SVG, say) in the
+    ''' file input whose name ends with fileField, pressing the given button.
+    ''' </summary>
+    Public Function PostFile(fileField As String, fileName As String, fileText As String, button As String) As String
+        Dim fields = ReadFormFields(Html)
+        fields(FieldName(ButtonNames(Html), button)) = "x"
+        Dim fileInputs = Regex.Matches(Html, "<input[^>]*type=""file""[^>]*>", RegexOptions.IgnoreCase).Cast(Of Match)().Select(Function(m) Attribute(m.Value, "name"))
+        Dim boundary = "----SiteClient" & Guid.NewGuid().ToString("N")
+        Dim body As New StringBuilder()
+        For Each f In fields
+            body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
+        Next
+        body.Append("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & FieldName(fileInputs, fileField) & """; filename=""" & fileName & """" & vbCrLf)
+        body.Append("Content-Type: application/octet-stream" & vbCrLf & vbCrLf & fileText & vbCrLf & "--" & boundary & "--" & vbCrLf)
+        Dim action = WebUtility.HtmlDecode(Regex.Match(Html, "<form[^>]*action=""([^""]*)""", RegexOptions.IgnoreCase).Groups(1).Value)
+        Return Send(New Uri(New Uri(Url), If(action = String.Empty, Url, action)).ToString(), body.ToString(), "multipart/form-data; boundary=" & boundary)
+    End Function
+
     ''' <summary>The text of the element with the given id's end, tags stripped.</summary>
     Public Function Text(idEnd As String) As String
         Dim m = Regex.Match(Html, "<(\w+)[^>]*\sid=""[^""]*" & Regex.Escape(idEnd) & """[^>]*>(.*?)</\1>", RegexOptions.Singleline)
@@ -83,7 +105,7 @@ Public Class SiteClient
     Private Function Send(target As String, body As String, Optional contentType As String = "application/x-www-form-urlencoded") As String
         Dim request = CType(WebRequest.Create(target), HttpWebRequest)
         request.CookieContainer = _cookies
-        request.AllowAutoRedirect = True
+        request.AllowAutoRedirect = FollowRedirects
         request.Timeout = 120000
         If body IsNot Nothing Then
             request.Method = "POST"
@@ -105,6 +127,7 @@ Public Class SiteClient
             End Using
             Url = response.ResponseUri.ToString()
             Status = CInt(response.StatusCode)
+            Location = response.Headers("Location")
         End Using
         Return Html
     End Function
