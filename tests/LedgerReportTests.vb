@@ -421,14 +421,14 @@ Public Class LedgerReportTests
 
     ''' <summary>The grid's body rows as cell texts (header and footer left out).</summary>
     Private Shared Function Body(site As SiteClient, gridId As String) As List(Of String())
-        Dim rows = GridRows(site, gridId)
+        Dim rows = site.GridRows(gridId)
         If rows.Count > 0 AndAlso rows.Last()(0) = "Subtotal" Then rows.RemoveAt(rows.Count - 1)
         Return rows
     End Function
 
     ''' <summary>The footer's visible cells.</summary>
     Private Shared Function Footer(site As SiteClient, gridId As String) As String()
-        Dim rows = GridRows(site, gridId)
+        Dim rows = site.GridRows(gridId)
         Assert.Equal("Subtotal", rows.Last()(0))
         Return rows.Last()
     End Function
@@ -437,16 +437,6 @@ Public Class LedgerReportTests
         Dim found = Body(site, gridId).Where(Function(r) r.Contains(text)).ToList()
         Assert.True(found.Count = 1, text & " rows in " & gridId & ": " & found.Count)
         Return found(0)
-    End Function
-
-    Private Shared Function GridRows(site As SiteClient, gridId As String) As List(Of String())
-        Assert.True(site.Status = 200 AndAlso Not site.Url.Contains("Error.aspx"), site.Url)
-        Dim table = Regex.Match(site.Html, "<table[^>]*id=""[^""]*" & gridId & """[^>]*>(.*?)</table>", RegexOptions.Singleline)
-        Return Regex.Matches(table.Groups(1).Value, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline).Cast(Of Match)().
-            Where(Function(r) Not r.Value.Contains("<th")).
-            Select(Function(r) Regex.Matches(r.Groups(1).Value, "<td[^>]*>(.*?)</td>", RegexOptions.Singleline).Cast(Of Match)().
-                Select(Function(c) WebUtility.HtmlDecode(Regex.Replace(c.Groups(1).Value, "<[^>]+>", String.Empty)).Replace(ChrW(160), " ").Trim()).ToArray()).
-            Where(Function(cells) cells.Length > 1 AndAlso cells.Any(Function(c) c <> String.Empty)).ToList()
     End Function
 
     Private Shared Function Amount(text As String) As Decimal

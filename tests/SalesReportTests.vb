@@ -432,7 +432,7 @@ Public Class SalesReportTests
 
     ''' <summary>The grid's rows as cell texts, header and footer left out.</summary>
     Private Shared Function Body(site As SiteClient, gridId As String) As List(Of String())
-        Dim rows = GridRows(site, gridId)
+        Dim rows = site.GridRows(gridId)
         If rows.Count > 0 AndAlso rows.Last().Take(2).Any(Function(c) c = "Subtotal" OrElse c = "Total") Then rows.RemoveAt(rows.Count - 1)
         Return rows
     End Function
@@ -444,18 +444,7 @@ Public Class SalesReportTests
     End Function
 
     Private Shared Function Footer(site As SiteClient, gridId As String) As String()
-        Return GridRows(site, gridId).Last()
-    End Function
-
-    ''' <summary>An empty grid renders no table.</summary>
-    Private Shared Function GridRows(site As SiteClient, gridId As String) As List(Of String())
-        Assert.True(site.Status = 200 AndAlso Not site.Url.Contains("Error.aspx"), site.Url)
-        Dim table = Regex.Match(site.Html, "<table[^>]*id=""[^""]*" & gridId & """[^>]*>(.*?)</table>", RegexOptions.Singleline)
-        Return Regex.Matches(table.Groups(1).Value, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline).Cast(Of Match)().
-            Where(Function(r) Not r.Value.Contains("<th")).
-            Select(Function(r) Regex.Matches(r.Groups(1).Value, "<td[^>]*>(.*?)</td>", RegexOptions.Singleline).Cast(Of Match)().
-                Select(Function(c) WebUtility.HtmlDecode(Regex.Replace(c.Groups(1).Value, "<[^>]+>", String.Empty)).Replace(ChrW(160), " ").Trim()).ToArray()).
-            Where(Function(cells) cells.Length > 1).ToList()
+        Return site.GridRows(gridId).Last()
     End Function
 
     ''' <summary>The posted name and value of the check box whose label is the given text.</summary>

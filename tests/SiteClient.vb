@@ -182,4 +182,18 @@ Public Class SiteClient
         Next
         Throw New InvalidOperationException("No option '" & optionText & "' in " & selectNameEnd)
     End Function
+
+    ''' <summary>
+    ''' The cell texts of each body and footer row of the grid whose id ends so (an empty grid renders
+    ''' no table, so no rows); the page must not have failed.
+    ''' </summary>
+    Public Function GridRows(gridId As String) As List(Of String())
+        Xunit.Assert.True(Status = 200 AndAlso Not Url.Contains("Error.aspx"), Url)
+        Dim table = Regex.Match(Html, "<table[^>]*id=""[^""]*" & gridId & """[^>]*>(.*?)</table>", RegexOptions.Singleline)
+        Return Regex.Matches(table.Groups(1).Value, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline).Cast(Of Match)().
+            Where(Function(r) Not r.Value.Contains("<th")).
+            Select(Function(r) Regex.Matches(r.Groups(1).Value, "<td[^>]*>(.*?)</td>", RegexOptions.Singleline).Cast(Of Match)().
+                Select(Function(c) WebUtility.HtmlDecode(Regex.Replace(c.Groups(1).Value, "<[^>]+>", String.Empty)).Replace(ChrW(160), " ").Trim()).ToArray()).
+            Where(Function(cells) cells.Length > 1 AndAlso cells.Any(Function(c) c <> String.Empty)).ToList()
+    End Function
 End Class
