@@ -182,6 +182,7 @@ Public Class SetupTests
         Dim second = "Benchmark " & Suffix()
         Try
             client.Post(Fields("txtBenchmarkName", first, "txtExpectedMultiple", "2.5", Check("chkIsDefault"), "on"), "btnSave")
+            Assert.Equal("Customer investment benchmark saved successfully.", client.Text("lblMessage"))
             client.Post(Fields("txtBenchmarkName", second, "txtExpectedMultiple", "3", Check("chkIsDefault"), "on"), "btnSave")
             Assert.Contains("2.50x", RowText(client, first))
             Assert.False(IsDefault(Row(client, first)))

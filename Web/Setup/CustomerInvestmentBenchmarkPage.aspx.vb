@@ -38,9 +38,9 @@ Partial Public Class Setup_CustomerInvestmentBenchmarkPage
         Dim errorMessage As String = Nothing
 
         If _service.SaveBenchmark(CurrentUser, record, newId, errorMessage) Then
+            ClearForm()
             lblMessage.CssClass = "status-message status-success"
             lblMessage.Text = "Customer investment benchmark saved successfully."
-            ClearForm()
             BindGrid()
         Else
             lblMessage.CssClass = "status-message status-error"
