@@ -282,8 +282,8 @@ Public Class InventoryTransferRepository
         Dim serialId As Integer = If(transferId > 0, GetSerialId(currentUser, transferId), GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId))
         ' One timestamp serves as both entry and modified time, so a new header has equal values.
         Dim entryTime As DateTime = DateTime.Now
-        ' Amounts are taken as given, not recomputed from Qty and Rate. Lines with amounts of 10
-        ' and 12 give a total of 22.
+        ' Each line's Amount is its Qty times Rate (InventoryTransferLineRecord), so the total is
+        ' their sum: lines of 2 x 5 and 3 x 4 give 22.
         Dim totalAmount As Decimal = lines.Sum(Function(item) item.Amount)
 
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
