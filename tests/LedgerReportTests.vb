@@ -173,14 +173,19 @@ Public Class LedgerReportTests
         site.Post(New Dictionary(Of String, String) From {{"ddlEmployee", d.EmployeeId.ToString(CultureInfo.InvariantCulture)}}, eventTarget:="ddlEmployee")
         Assert.Equal("1,000.00", site.Field("txtBasicSalary"))
         Assert.Equal("1,150.00", site.Field("txtNetAmount"))
-        site.Post(New Dictionary(Of String, String) From {{"txtPayrollMonth", "2001-02"}, {"txtBonus", "25"}, {"txtDeductions", "10"}, {"ddlPaidFrom", d.TillId.ToString(CultureInfo.InvariantCulture)}}, "btnSave")
+        ' Paid from the till that Cash Accounts saved.
+        site.Post(New Dictionary(Of String, String) From {{"ddlPaidFromCategory", "CashAccounts"}}, eventTarget:="ddlPaidFromCategory")
+        Dim till = "LR drawer " & d.Suffix
+        site.Post(New Dictionary(Of String, String) From {{"txtPayrollMonth", "2001-02"}, {"txtBonus", "25"}, {"txtDeductions", "10"}, {"ddlPaidFrom", site.OptionValue("ddlPaidFrom", till)}}, "btnSave")
         Dim id = Regex.Match(site.Url, "PayrollEntry\.aspx\?Id=(\d+)").Groups(1).Value
         Assert.NotEqual(String.Empty, id)
         Assert.Equal("1,165.00", site.Field("txtNetAmount"))
+        Assert.Equal(site.OptionValue("ddlPaidFrom", till), site.Field("ddlPaidFrom"))
 
         site.Get("/Reports/PayrollRegisters.aspx")
         site.Post(New Dictionary(Of String, String) From {{"txtFromDate", ""}, {"txtSearch", d.EmployeeName}}, "btnSearch")
-        Assert.Contains("1,165.00", Body(site, "gvPayrolls").Single())
+        Dim row = Body(site, "gvPayrolls").Single()
+        Assert.Equal({till, "1,165.00"}, {row(4), row(8)})
         Assert.Contains("PayrollEntry.aspx?Id=" & id, site.Html)
 
         site.Get("/Reports/PayrollEntry.aspx?Id=" & id)
@@ -499,10 +504,9 @@ Public Class LedgerReportTests
             Dim spareCash As New CustomerRecord() With {.Name = "LS till " & spare}
             Assert.True(New CashAccountService().Save(Admin, spareCash, message), message)
             d.SpareCashId = spareCash.AccountId
-            ' Payroll pays from the CashAccounts table.
-            Dim till As New MasterDataRecord() With {.Name = "LR drawer " & d.Suffix}
-            Assert.True(masters.Save(Admin, "CashAccounts", till, message), message)
-            d.TillId = till.Id
+            Dim till As New CustomerRecord() With {.Name = "LR drawer " & d.Suffix}
+            Assert.True(New CashAccountService().Save(Admin, till, message), message)
+            d.TillId = till.AccountId
 
             Dim staff As New AccountCategoryRecord() With {.CategoryName = "LR sales staff " & d.Suffix, .AppliesToEmployee = True, .IsSalesPerson = True}
             Assert.True(New AccountCategoryService().Save(Admin, staff, message), message)
