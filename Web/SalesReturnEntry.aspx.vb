@@ -631,7 +631,8 @@ Partial Public Class SalesReturnEntry
                 .DiscountPercent = sourceLine.DiscountPercent,
                 .DiscountPerUnit = sourceLine.DiscountPerUnit,
                 .MarketSalePrice = sourceLine.MarketSalePrice,
-                .PurchasePrice = sourceLine.PurchasePrice
+                .PurchasePrice = sourceLine.PurchasePrice,
+                .TaxPercent = sourceLine.TaxPercent
             })
         End If
 

@@ -43,9 +43,9 @@ Public Class SalesTests
 
     <Fact>
     Public Sub ReturnIsSavedAgainstTheSaleListedPrintedAndPutsStockBack()
-        Dim product = NewProduct(price:=50D, cost:=30D, stock:=10D)
+        Dim product = NewProduct(price:=50D, cost:=30D, stock:=10D, taxPercent:=10D)
         Dim site = SiteClient.SignedIn()
-        Dim invoiceId = SellOnSite(site, product, 3D, 0, 150D)
+        Dim invoiceId = SellOnSite(site, product, 3D, 0, 165D)
 
         Dim returnId = ReturnOnSite(site, SerialOf(invoiceId), 1D)
         Assert.Contains("status=created", site.Url)
@@ -58,6 +58,13 @@ Public Class SalesTests
         site.Get("/printSalesReturn.aspx?Id=" & returnId)
         Assert.Contains(product.Name, site.Text("gvPrintLines"))
         Assert.Equal("50.00", site.Text("lblGrandTotal"))
+
+        ' The return, its source sale and its 10% tax on the day's Sales Return GST report.
+        Dim today = Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+        site.Get("/Reports/SalesReturnGstReport.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"txtFromDate", today}, {"txtToDate", today}}, "btnSearch")
+        Assert.Contains(String.Join(" ", SerialOf(returnId), SerialOf(invoiceId), "10.00", "5.00", "50.00"),
+                        site.GridRows("gvSalesReturnGstReport").Select(Function(r) String.Join(" ", r(0), r(3), r(4), r(5), r(6))))
     End Sub
 
     <Fact>
@@ -347,7 +354,7 @@ Public Class SalesTests
     End Function
 
     ''' <summary>A product of the catalogue, with stock bought in on a purchase invoice.</summary>
-    Private Shared Function NewProduct(price As Decimal, cost As Decimal, stock As Decimal, Optional alternateUnit As String = Nothing, Optional alternateQty As Decimal = 0D, Optional alternatePrice As Decimal = 0D) As TestProduct
+    Private Shared Function NewProduct(price As Decimal, cost As Decimal, stock As Decimal, Optional alternateUnit As String = Nothing, Optional alternateQty As Decimal = 0D, Optional alternatePrice As Decimal = 0D, Optional taxPercent As Decimal? = Nothing) As TestProduct
         Dim catalog As New ProductCatalogService()
         Dim name = "Sales item " & Suffix()
         Dim message As String = Nothing
@@ -356,7 +363,7 @@ Public Class SalesTests
         Dim item As New ProductVariantRecord() With {
             .VariantName = name, .Barcode = "SL" & Suffix() & Suffix(), .PurchasePrice = cost, .SalePrice = price, .NetSalePrice = price,
             .MarketSalePrice = price, .UnitOfMeasure = "Pcs", .TrackInventory = True, .IsPrimaryVariant = True,
-            .AlternateSaleUnit = alternateUnit, .AlternateSaleQty = alternateQty, .AlternateSalePrice = alternatePrice}
+            .AlternateSaleUnit = alternateUnit, .AlternateSaleQty = alternateQty, .AlternateSalePrice = alternatePrice, .TaxPercent = taxPercent}
         Assert.True(catalog.SaveVariant(Admin, family, item, message), message)
         If stock > 0D Then
             Dim purchases As New PurchaseInvoiceService()
