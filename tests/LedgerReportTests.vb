@@ -23,13 +23,13 @@ Public Class LedgerReportTests
 
         Search(site, d.PurchaseDate, Date.Today, "btnSearch", "ddlCustomer", d.CustomerId)
         Assert.Equal("100.00", site.Text("lblOpeningBalance"))
-        ' 100 opening + 300 sale - 100 paid on the invoice - 50 receipt.
-        Assert.Equal("250.00", site.Text("lblClosingBalance"))
+        ' 100 opening + 300 sale - 100 paid on the invoice - 50 receipt + 20 paid to the customer.
+        Assert.Equal("270.00", site.Text("lblClosingBalance"))
         ' Rows of one day come in document-number order, so only the last balance is fixed.
         Dim rows = Body(site, "gvLedger")
-        Assert.Equal({"Invoice Payment 0.00 100.00", "Payment Receipt 0.00 50.00", "Sales Invoice 300.00 0.00"}, rows.Select(Function(r) r(1) & " " & r(6) & " " & r(7)).OrderBy(Function(r) r).ToArray())
-        Assert.Equal("250.00", rows.Last()(8))
-        Assert.Equal({"Subtotal", "300.00", "150.00", "250.00"}, Footer(site, "gvLedger"))
+        Assert.Equal({"Invoice Payment 0.00 100.00", "Payment Receipt 0.00 50.00", "Payment Voucher 20.00 0.00", "Sales Invoice 300.00 0.00"}, rows.Select(Function(r) r(1) & " " & r(6) & " " & r(7)).OrderBy(Function(r) r).ToArray())
+        Assert.Equal("270.00", rows.Last()(8))
+        Assert.Equal({"Subtotal", "320.00", "150.00", "270.00"}, Footer(site, "gvLedger"))
         Assert.Contains("https://wa.me/" & d.CustomerMobile & "?text=", WebUtility.HtmlDecode(site.Html))
         Assert.Equal(1, Regex.Matches(site.Html, "wa\.me/").Count)
     End Sub
@@ -304,7 +304,7 @@ Public Class LedgerReportTests
     Public Sub LedgerRangesIncludeBothBoundDaysAndRunFromTheAccountOpeningBalance()
         Dim d = Data()
         Dim reports As New ReportingService()
-        Assert.Equal(3, reports.GetCustomerLedger(Admin, d.CustomerId, Date.Today, Date.Today).Count)
+        Assert.Equal(4, reports.GetCustomerLedger(Admin, d.CustomerId, Date.Today, Date.Today).Count)
         Assert.Empty(reports.GetCustomerLedger(Admin, d.CustomerId, d.PurchaseDate, Date.Today.AddDays(-1)))
         Assert.Equal(100D, reports.GetCustomerOpeningBalance(Admin, d.CustomerId))
         ' Supplier balances run credit minus debit, each range from the account's opening balance.
@@ -460,9 +460,9 @@ Public Class LedgerReportTests
     ''' 20.00, from one supplier), and a spare product elsewhere for the profit and loss test; a cash
     ''' session of 123.45 for a cashier who pays the supplier 100.00 from the till, sells 3 of the
     ''' first product at 100.00 to a customer with an opening balance of 100.00 (100.00 paid on the
-    ''' invoice), receives 50.00 from the customer and pays a 75.00 expense; the customer's 40 loyalty
-    ''' points and 1000.00 investment; a salesman on 10% bonus with today's calculation; an investor;
-    ''' an employee on 1000 + 100 + 50.
+    ''' invoice), receives 50.00 from the customer and pays a 75.00 expense; 20.00 paid to the
+    ''' customer from the spare till; the customer's 40 loyalty points and 1000.00 investment; a
+    ''' salesman on 10% bonus with today's calculation; an investor; an employee on 1000 + 100 + 50.
     ''' </summary>
     Private NotInheritable Class LedgerData
         Public Suffix, GroupName, SoldName, SoldBarcode, IdleName, CustomerName, CustomerMobile, SalesPersonName, CashName, ExpenseName, ExpenseCategoryName, InvestorName, EmployeeName, LoginName As String
@@ -554,6 +554,10 @@ Public Class LedgerReportTests
                 .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.CashId, .Amount = 50D, .Remarks = "LR receipt"}
             Dim receiptId As Integer
             Assert.True(New CustomerPaymentReceiptService().Save(cashier, receipt, receiptId, message), message)
+            Dim refund As New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToCategoryKey = "Customer", .PaidToAccountId = d.CustomerId,
+                .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.SpareCashId, .Amount = 20D, .Remarks = "LR refund"}
+            Dim refundId As Integer
+            Assert.True(New PaymentVoucherService().Save(Admin, refund, refundId, message), message)
             Assert.True(New LoyaltyService().SaveManualAdjustment(Admin, d.CustomerId, 40D, "LR points", message), message)
             Dim investment As New CustomerInvestmentRecord() With {.AccountId = d.CustomerId, .InvestmentDate = Date.Today.AddDays(-1), .PeriodStartDate = Date.Today.AddDays(-1),
                 .PeriodEndDate = Date.Today, .InvestmentTypeKey = New CustomerInvestmentService().GetInvestmentTypes().First().Value, .InvestedAmount = 1000D}
