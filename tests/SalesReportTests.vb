@@ -144,7 +144,8 @@ Public Class SalesReportTests
         For Each mode In {"qty", "revenue", "profit"}
             site.Post(New Dictionary(Of String, String) From {{"ddlCategory", d.GroupId.ToString(CultureInfo.InvariantCulture)}, {"ddlSortMode", mode}}, "btnLoad")
             Dim row = OnlyRow(site, "gvTopSelling")
-            Assert.Equal({d.ProductName, "SR" & d.Suffix, d.GroupName, "3.00", Money(330D)}, row.Take(5).ToArray())
+            ' Profit: 3 x 100.00 less the line's cost 3 x 60.00.
+            Assert.Equal({d.ProductName, "SR" & d.Suffix, d.GroupName, "3.00", Money(330D), Money(120D)}, row.Take(6).ToArray())
         Next
     End Sub
 

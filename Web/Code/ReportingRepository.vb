@@ -707,12 +707,12 @@ Public Class ReportingRepository
 
     Public Function GetTopSellingProducts(ByVal currentUser As UserIdentity, ByVal fromDate As Date?, ByVal toDate As Date?, ByVal groupId As Integer?, ByVal keyword As String, ByVal sortMode As String) As List(Of TopSellingProductReportRecord)
         ' TOP 10 is applied after the ORDER BY built below. Profit per line is (Rate −
-        ' DiscountPerUnit − Cost) × Qty. Example: rate 50, discount 5, cost 30 and quantity 4 give
-        ' 60.
+        ' DiscountPerUnit) × Qty − Cost, Cost being the line's total. Example: rate 50, discount 5,
+        ' quantity 4 and cost 120 (30 a unit) give 60.
         Dim sql As String = "SELECT TOP 10 p.Id, p.Name AS ProductName, ISNULL(p.Barcode, '') AS Barcode, ISNULL(pg.Name, '') AS GroupName, " &
                             "ISNULL(SUM(d.Qty), 0) AS QuantitySold, " &
                             "ISNULL(SUM(d.Amount), 0) AS RevenueAmount, " &
-                            "ISNULL(SUM((ISNULL(d.Rate, 0) - ISNULL(d.DiscountPerUnit, 0) - ISNULL(d.Cost, 0)) * ISNULL(d.Qty, 0)), 0) AS ProfitAmount " &
+                            "ISNULL(SUM((ISNULL(d.Rate, 0) - ISNULL(d.DiscountPerUnit, 0)) * ISNULL(d.Qty, 0) - ISNULL(d.Cost, 0)), 0) AS ProfitAmount " &
                             "FROM Invoice11 d " &
                             "INNER JOIN Invoice01 i ON i.EnterpriseId = d.EnterpriseId AND i.BranchId = d.BranchId AND i.Id = d.Id AND i.InvoiceType = d.InvoiceType " &
                             "INNER JOIN Products p ON p.EnterpriseId = d.EnterpriseId AND p.Id = d.ProductId " &
