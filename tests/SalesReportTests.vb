@@ -173,6 +173,18 @@ Public Class SalesReportTests
         Assert.Matches("Repeat customers\s+0\b", text)
         Dim row = OnlyRow(site, "gvCustomers")
         Assert.Equal({d.CustomerName, d.CustomerMobile, "1", Money(d.SaleTotal), Money(d.SaleTotal)}, row.Take(5).ToArray())
+
+        ' A customer of its own with two invoices today counts once as new and once as repeat.
+        Dim message As String = Nothing
+        Dim regular As New CustomerRecord() With {.Name = "SR regular " & d.Suffix, .BalanceSide = "Dr"}
+        Assert.True(New CustomerService().Save(Admin, regular, message, True), message)
+        Dim saleId As Integer
+        For sale = 1 To 2
+            Assert.True(New SalesInvoiceService().SaveInvoice(Admin, regular.AccountId, 0, d.OtherSalesPersonId, String.Empty, String.Empty, 1000D, 0D, Lines(d.OtherProductId, 1D), saleId, message), message)
+        Next
+        site.Get("/Reports/CustomerAnalytics.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", regular.AccountId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Assert.Matches("Unique customers\s+1\b.*New customers\s+1\b.*Repeat customers\s+1\b", site.PlainText)
     End Sub
 
     <Fact>

@@ -863,8 +863,8 @@ Public Class ReportingRepository
                 ' the header filters are appended and before anything else is added.
                 sql &= ") SELECT " &
                        "COUNT(DISTINCT CASE WHEN selected.AccountId > 0 THEN selected.AccountId END) AS UniqueCustomerCount, " &
-                       "ISNULL(SUM(CASE WHEN history.FirstInvoiceDate >= @FirstSelectedDate AND history.FirstInvoiceDate < @LastSelectedDate THEN 1 ELSE 0 END), 0) AS NewCustomerCount, " &
-                       "ISNULL(SUM(CASE WHEN history.TotalInvoiceCount > 1 THEN 1 ELSE 0 END), 0) AS RepeatCustomerCount, " &
+                       "COUNT(DISTINCT CASE WHEN history.FirstInvoiceDate >= @FirstSelectedDate AND history.FirstInvoiceDate < @LastSelectedDate THEN selected.AccountId END) AS NewCustomerCount, " &
+                       "COUNT(DISTINCT CASE WHEN history.TotalInvoiceCount > 1 THEN selected.AccountId END) AS RepeatCustomerCount, " &
                        "ISNULL(SUM(selected.TotalAmount), 0) AS TotalSalesAmount, " &
                        "COUNT(*) AS InvoiceCount " &
                        "FROM SelectedInvoices selected " &
