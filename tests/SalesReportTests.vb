@@ -230,6 +230,9 @@ Public Class SalesReportTests
 
     <Fact>
     Public Sub AnalyticsIndexLinksEveryDashboardAndEachOpensForTheBranchAndRange()
+        Dim d = Data()
+        Dim message As String = Nothing
+        Assert.True(New LoyaltyService().SaveManualAdjustment(Admin, d.CustomerId, 12.5D, "SR points", message), message)
         Dim site = SiteClient.SignedIn()
         site.Get("/Analytics/Index.aspx")
         Dim keys = Regex.Matches(site.Html, "View\.aspx\?dashboard=([a-z-]+)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).Distinct().ToList()
@@ -242,6 +245,11 @@ Public Class SalesReportTests
             Assert.NotEqual(String.Empty, site.Text("lblTitle"))
             Assert.Equal(Date.Today.AddDays(-7).ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " to " & Date.Today.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), site.Text("lblPeriod"))
         Next
+
+        ' The loyalty dashboard shows points as the money beside them, the customer's adjustment among them.
+        site.Get("/Analytics/View.aspx?dashboard=customer-loyalty" & range)
+        Assert.Matches("Points Earned [\d,]+\.\d\d Total", site.PlainText)
+        Assert.Contains(d.CustomerName & " ManualAdjust on " & Date.Today.ToString("dd MMM", CultureInfo.InvariantCulture) & " 12.50 pts", site.PlainText)
     End Sub
 
     <Fact>

@@ -308,16 +308,16 @@ Public Class AnalyticsService
         pageRecord.Description = "Review loyalty balances, recent movement, customer tiers, and branch-wide points liability."
         pageRecord.Eyebrow = "Analytics"
         pageRecord.Metrics.Add(Metric("Members With Points", CountText(loyaltySummary.TotalCustomersWithPoints), "Customers currently carrying points.", "accent-blue"))
-        pageRecord.Metrics.Add(Metric("Points Earned", loyaltySummary.TotalPointsEarned.ToString("N0.##", CultureInfo.InvariantCulture), "Total earned in period.", "accent-gold"))
-        pageRecord.Metrics.Add(Metric("Points Redeemed", loyaltySummary.TotalPointsRedeemed.ToString("N0.##", CultureInfo.InvariantCulture), "Total redeemed in period.", "accent-green"))
+        pageRecord.Metrics.Add(Metric("Points Earned", loyaltySummary.TotalPointsEarned.ToString("N2", CultureInfo.InvariantCulture), "Total earned in period.", "accent-gold"))
+        pageRecord.Metrics.Add(Metric("Points Redeemed", loyaltySummary.TotalPointsRedeemed.ToString("N2", CultureInfo.InvariantCulture), "Total redeemed in period.", "accent-green"))
         pageRecord.Metrics.Add(Metric("Loyalty Liability", Money(loyaltySummary.OutstandingLiabilityAmount), "Outstanding redemption value.", "accent-teal"))
         pageRecord.Panels.Add(BarPanel("Top Loyalty Customers", "Customers with strongest balances.",
                                      AggregateLoyaltyBalances(scopedUsers).
-                                     Select(Function(item) Bar(item.CustomerName, item.AvailablePoints.ToString("N0.##", CultureInfo.InvariantCulture) & " pts", item.TierName, item.AvailablePoints)).
+                                     Select(Function(item) Bar(item.CustomerName, item.AvailablePoints.ToString("N2", CultureInfo.InvariantCulture) & " pts", item.TierName, item.AvailablePoints)).
                                      ToList()))
         pageRecord.Panels.Add(RowPanel("Recent Loyalty Activity", "Latest loyalty movements across scope.",
                                      AggregateLoyaltyLedger(scopedUsers).
-                                     Select(Function(item) Row(item.CustomerName, item.TransactionType & " on " & item.EntryDate.ToString("dd MMM", CultureInfo.InvariantCulture), item.PointsDelta.ToString("N0.##", CultureInfo.InvariantCulture) & " pts", item.Remarks)).
+                                     Select(Function(item) Row(item.CustomerName, item.TransactionType & " on " & item.EntryDate.ToString("dd MMM", CultureInfo.InvariantCulture), item.PointsDelta.ToString("N2", CultureInfo.InvariantCulture) & " pts", item.Remarks)).
                                      ToList(), String.Empty))
 
     End Sub
