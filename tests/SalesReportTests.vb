@@ -144,7 +144,8 @@ Public Class SalesReportTests
         For Each mode In {"qty", "revenue", "profit"}
             site.Post(New Dictionary(Of String, String) From {{"ddlCategory", d.GroupId.ToString(CultureInfo.InvariantCulture)}, {"ddlSortMode", mode}}, "btnLoad")
             Dim row = OnlyRow(site, "gvTopSelling")
-            Assert.Equal({d.ProductName, "SR" & d.Suffix, d.GroupName, "3.00", Money(330D)}, row.Take(5).ToArray())
+            ' Profit: 3 x 100.00 less the line's cost 3 x 60.00.
+            Assert.Equal({d.ProductName, "SR" & d.Suffix, d.GroupName, "3.00", Money(330D), Money(120D)}, row.Take(6).ToArray())
         Next
     End Sub
 
@@ -172,6 +173,18 @@ Public Class SalesReportTests
         Assert.Matches("Repeat customers\s+0\b", text)
         Dim row = OnlyRow(site, "gvCustomers")
         Assert.Equal({d.CustomerName, d.CustomerMobile, "1", Money(d.SaleTotal), Money(d.SaleTotal)}, row.Take(5).ToArray())
+
+        ' A customer of its own with two invoices today counts once as new and once as repeat.
+        Dim message As String = Nothing
+        Dim regular As New CustomerRecord() With {.Name = "SR regular " & d.Suffix, .BalanceSide = "Dr"}
+        Assert.True(New CustomerService().Save(Admin, regular, message, True), message)
+        Dim saleId As Integer
+        For sale = 1 To 2
+            Assert.True(New SalesInvoiceService().SaveInvoice(Admin, regular.AccountId, 0, d.OtherSalesPersonId, String.Empty, String.Empty, 1000D, 0D, Lines(d.OtherProductId, 1D), saleId, message), message)
+        Next
+        site.Get("/Reports/CustomerAnalytics.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", regular.AccountId.ToString(CultureInfo.InvariantCulture)}}, "btnLoad")
+        Assert.Matches("Unique customers\s+1\b.*New customers\s+1\b.*Repeat customers\s+1\b", site.PlainText)
     End Sub
 
     <Fact>
@@ -217,6 +230,9 @@ Public Class SalesReportTests
 
     <Fact>
     Public Sub AnalyticsIndexLinksEveryDashboardAndEachOpensForTheBranchAndRange()
+        Dim d = Data()
+        Dim message As String = Nothing
+        Assert.True(New LoyaltyService().SaveManualAdjustment(Admin, d.CustomerId, 12.5D, "SR points", message), message)
         Dim site = SiteClient.SignedIn()
         site.Get("/Analytics/Index.aspx")
         Dim keys = Regex.Matches(site.Html, "View\.aspx\?dashboard=([a-z-]+)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).Distinct().ToList()
@@ -229,6 +245,11 @@ Public Class SalesReportTests
             Assert.NotEqual(String.Empty, site.Text("lblTitle"))
             Assert.Equal(Date.Today.AddDays(-7).ToString("dd MMM yyyy", CultureInfo.InvariantCulture) & " to " & Date.Today.ToString("dd MMM yyyy", CultureInfo.InvariantCulture), site.Text("lblPeriod"))
         Next
+
+        ' The loyalty dashboard shows points as the money beside them, the customer's adjustment among them.
+        site.Get("/Analytics/View.aspx?dashboard=customer-loyalty" & range)
+        Assert.Matches("Points Earned [\d,]+\.\d\d Total", site.PlainText)
+        Assert.Contains(d.CustomerName & " ManualAdjust on " & Date.Today.ToString("dd MMM", CultureInfo.InvariantCulture) & " 12.50 pts", site.PlainText)
     End Sub
 
     <Fact>
