@@ -522,24 +522,17 @@ Public Class SalesReportTests
             Assert.True(New CashAccountService().Save(Admin, otherPayment, message), message)
             d.OtherPaymentId = otherPayment.AccountId
 
-            ' The cashier: a login of this branch, assigned a role on branch 1 as the users page does.
+            ' The cashier: a login of the admin's enterprise and branch (0/0), whose reports these tests
+            ' read (a login made on the users page works in enterprise 1): as in CashTests, its branch
+            ' role names the admin's branch 0, so the service saves the login there.
             ' Its id must not be 1 or 2, the built-in users' ids that the admin's own documents carry.
             Do
                 d.LoginName = "sr" & d.Suffix & If(d.LoginId > 0, "x" & d.LoginId.ToString(CultureInfo.InvariantCulture), String.Empty)
                 Dim login As New ManagedLoginRecord() With {.LoginName = d.LoginName, .Password = "sr-pass", .AccountId = d.SalesPersonId, .StatusId = 1, .MaxSalesDiscountPercent = 100D,
-                    .BranchAssignments = New List(Of BranchAccessRecord) From {New BranchAccessRecord() With {.BranchId = 1, .RoleId = New SecurityService().GetRoles().First().RoleId}}}
+                    .BranchAssignments = New List(Of BranchAccessRecord) From {New BranchAccessRecord() With {.BranchId = Admin.BranchId, .RoleId = New SecurityService().GetRoles().First().RoleId}}}
                 d.LoginId = New SecurityService().SaveUser(login, Admin, message)
                 Assert.True(d.LoginId > 0, message)
             Loop While d.LoginId <= 2
-            ' The users page gives a login a branch of enterprise 1 (1 and up), while the built-in
-            ' admin works in branch 0: the cashier is moved there so the admin's reports list it.
-            Using connection = DatabaseFactory.CreateConnection()
-                Using command As New SqlCommand("UPDATE Logins SET BranchId = 0 WHERE LoginId = @LoginId", connection)
-                    command.Parameters.AddWithValue("@LoginId", d.LoginId)
-                    connection.Open()
-                    command.ExecuteNonQuery()
-                End Using
-            End Using
             Dim cashier As New UserIdentity() With {.UserId = d.LoginId, .UserName = d.LoginName, .MaxSalesDiscountPercent = 100D, .AllowBonusItems = True, .PermissionKeys = Admin.PermissionKeys, .Roles = Admin.Roles}
 
             ' Purchases of 10 units each at 60.00, on a past day and the day before it.

@@ -264,12 +264,56 @@ Public Class LegacySignInTests
         Dim again = SiteClient.SignedIn(_fixture.ChangerName, newPassword)
         Assert.EndsWith("/Dashboard/Home.aspx", again.Url)
     End Sub
+
+    <Fact>
+    Public Sub UsersPageLoginTakesARoleInABranchItAddsAndSeesATransferLeaveMainBranchAndArriveThere()
+        ' The login the built-in admin made on the users page works in Main Branch: it buys 10 there.
+        Dim user = New UserRepository().FindByUserName(_fixture.OwnerName, True)
+        Dim message As String = Nothing
+        Dim family As New ProductFamilyRecord() With {.FamilyName = "Owner goods " & ShellTests.Suffix(), .GroupId = 1, .SubGroupId = 1, .CompanyId = 1}
+        Assert.True(New ProductCatalogService().SaveFamily(user, family, message), message)
+        Dim item As New ProductVariantRecord() With {.VariantName = "Tea", .Barcode = "OW" & ShellTests.Suffix(), .UnitOfMeasure = "Pcs", .PurchasePrice = 40D, .SalePrice = 70D, .NetSalePrice = 70D, .MarketSalePrice = 70D, .TrackInventory = True, .StatusId = 1}
+        Assert.True(New ProductCatalogService().SaveVariant(user, family, item, message), message)
+        Dim owner = SiteClient.SignedIn(_fixture.OwnerName, _fixture.Password)
+        Assert.Equal(owner.OptionValue("ddlBranchSwitcher", "Main Branch"), owner.Field("ddlBranchSwitcher"))
+        owner.Get("/PurchaseInvoiceEntry.aspx")
+        owner.Post(ShellTests.Fields("txtBarcodeEntry", item.Barcode), eventTarget:="txtBarcodeEntry")
+        owner.Post(ShellTests.Fields("txtLineQty", "10"), "btnSaveInvoice")
+
+        ' It adds a branch and gives itself a role there.
+        Dim branch = "Owner Store " & ShellTests.Suffix()
+        owner.Get("/Setup/Branches.aspx")
+        owner.Post(ShellTests.Fields("txtBranchName", branch), "btnSave")
+        owner.Get("/Security/Users.aspx")
+        owner.Post(Nothing, eventTarget:=Regex.Match(owner.Html, ">" & _fixture.OwnerName & "<.*?__doPostBack\(&#39;([^&]+)", RegexOptions.Singleline).Groups(1).Value)
+        owner.Post(ShellTests.Fields(LegacyModeFixture.BranchRow(owner, branch, "chkBranchEnabled"), "on", LegacyModeFixture.BranchRow(owner, branch, "ddlBranchRole"), owner.OptionValue("ddlBranchRole", "Manager")), "btnSaveUser")
+        Assert.Equal("Main Branch - Admin, " & branch & " - Manager", owner.GridRows("gvUsers").Single(Function(row) row(1) = _fixture.OwnerName)(5))
+
+        ' Signed in again, it sends 4 to that branch: they leave Main Branch and, after the switch, arrive.
+        owner = SiteClient.SignedIn(_fixture.OwnerName, _fixture.Password)
+        Dim branchId = owner.OptionValue("ddlBranchSwitcher", branch)
+        owner.Get("/InventoryTransferEntry.aspx")
+        owner.Post(ShellTests.Fields("txtBarcodeEntry", item.Barcode), eventTarget:="txtBarcodeEntry")
+        owner.Post(ShellTests.Fields("txtLineQty", "4", "ddlToBranch", branchId), "btnSaveTransfer")
+        ' Purchased, transfer in, transfer out and on hand of the item on the inventory report.
+        Dim quantities = Function()
+                             owner.Post(ShellTests.Fields("txtSearch", item.Barcode), "btnSearch")
+                             Dim cells = owner.GridRows("gvInventory")(0)
+                             Return {cells(6), cells(12), cells(13), cells(14)}
+                         End Function
+        owner.Get("/Reports/InventoryReports.aspx")
+        Assert.Equal({"10.00", "0.00", "4.00", "6.00"}, quantities())
+        owner.Post(ShellTests.Fields("ddlBranchSwitcher", branchId), eventTarget:="ddlBranchSwitcher")
+        Assert.Equal(branchId, owner.Field("ddlBranchSwitcher"))
+        Assert.Equal({"0.00", "4.00", "0.00", "4.00"}, quantities())
+    End Sub
 End Class
 
 ''' <summary>
 ''' Writes, through the application's own services, two branches, a linked account and logins
 ''' (Cashier in one branch and Manager in the other; one more to change its password; one blocked),
-''' then turns UseLegacySqlAuth on in Web/web.config until the class is done.
+''' has the built-in admin make one more on the users page (Admin on Main Branch), then turns
+''' UseLegacySqlAuth on in Web/web.config until the class is done.
 ''' </summary>
 Public Class LegacyModeFixture
     Implements IDisposable
@@ -279,6 +323,7 @@ Public Class LegacyModeFixture
     Public ReadOnly LoginName As String = "clerk" & ShellTests.Suffix()
     Public ReadOnly ChangerName As String = "changer" & ShellTests.Suffix()
     Public ReadOnly BlockedName As String = "blocked" & ShellTests.Suffix()
+    Public ReadOnly OwnerName As String = "owner" & ShellTests.Suffix()
     Public ReadOnly Password As String = "pass-" & ShellTests.Suffix()
     Public ReadOnly DisplayName As String = "Legacy Clerk " & ShellTests.Suffix()
     Public ReadOnly CashierBranchId As Integer
@@ -310,6 +355,12 @@ Public Class LegacyModeFixture
             Assert.True(security.SaveUser(record, admin, message) > 0, message)
         Next
 
+        Dim site = SiteClient.SignedIn()
+        site.Get("/Security/Users.aspx")
+        site.Post(ShellTests.Fields("txtLoginName", OwnerName, "txtPassword", Password, "ddlAccount", site.OptionValue("ddlAccount", DisplayName), "ddlStatus", "1",
+                                    BranchRow(site, "Main Branch", "chkBranchEnabled"), "on", BranchRow(site, "Main Branch", "ddlBranchRole"), roleId("Admin").ToString()), "btnSaveUser")
+        Assert.Equal("Login saved successfully.", site.Text("lblUsersMessage"))
+
         _originalConfig = File.ReadAllText(WebConfigPath)
         File.WriteAllText(WebConfigPath, Regex.Replace(_originalConfig, "(key=""UseLegacySqlAuth"" value="")\w+", "${1}true"))
         WaitForSignIn(LoginName, Password)
@@ -319,6 +370,11 @@ Public Class LegacyModeFixture
         File.WriteAllText(WebConfigPath, _originalConfig)
         WaitForSignIn("admin", "admin123")
     End Sub
+
+    ''' <summary>Full name of a control in the users page's row of the given branch.</summary>
+    Friend Shared Function BranchRow(site As SiteClient, branchName As String, idEnd As String) As String
+        Return Regex.Match(site.Html, Regex.Escape(branchName) & "</span>.*?name=""([^""]*" & idEnd & ")""", RegexOptions.Singleline).Groups(1).Value
+    End Function
 
     ' The site restarts when web.config changes (a request that comes while it unloads can hang, hence
     ' the pause); wait until the given sign-in works there.

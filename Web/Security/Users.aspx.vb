@@ -61,7 +61,7 @@ Partial Public Class Security_Users
             .LoginId = ParseInt(hfLoginId.Value),
             .LoginName = txtLoginName.Text.Trim(),
             .Password = txtPassword.Text,
-            .EnterpriseId = If(CurrentUser Is Nothing, 1, CurrentUser.EnterpriseId),
+            .EnterpriseId = If(CurrentUser Is Nothing OrElse CurrentUser.EnterpriseId <= 0, 1, CurrentUser.EnterpriseId),
             .AccountId = ParseInt(ddlAccount.SelectedValue),
             .StatusId = ParseInt(ddlStatus.SelectedValue),
             .RequiresOtp = chkOtp.Checked,
