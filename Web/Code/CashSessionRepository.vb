@@ -339,7 +339,7 @@ Public Class CashSessionRepository
         ' The Id is MAX(Id)+1 over all rows of the branch, deleted ones included. The serial comes
         ' from the branch's distinct SerialIds, also including deleted rows, with 1 as the start
         ' value.
-        Dim sessionId As Integer = GetNextSessionId(currentUser.EnterpriseId, currentUser.BranchId)
+        Dim sessionId As Integer
         Dim serialId As Integer = GetNextSessionSerialId(currentUser.EnterpriseId, currentUser.BranchId)
 
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
@@ -347,11 +347,13 @@ Public Class CashSessionRepository
             ' ClosedTime. MapSession therefore reads ClosedByLoginId as 0 for a session never
             ' closed.
             Using command As New SqlCommand(
+                "SET XACT_ABORT ON; BEGIN TRAN; " &
+                "DECLARE @Id int = (SELECT ISNULL(MAX(Id),0)+1 FROM CashSessions WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId); " &
                 "INSERT INTO CashSessions (EnterpriseId, BranchId, Id, SerialId, SessionDate, CashAccountId, AssignedLoginId, OpeningAmount, OpeningRemarks, ExpectedClosingAmount, ActualClosingAmount, DifferenceAmount, ClosingRemarks, IsClosed, OpenedBy, OpenedTime, ClosedBy, ClosedTime, ModifiedBy, ModifiedTime, Deleted, DeletedBy, DeletedTime, DeletedReason) " &
-                "VALUES (@EnterpriseId, @BranchId, @Id, @SerialId, @SessionDate, @CashAccountId, @AssignedLoginId, @OpeningAmount, @OpeningRemarks, @ExpectedClosingAmount, NULL, 0, NULL, 0, @OpenedBy, @OpenedTime, 0, NULL, @ModifiedBy, @ModifiedTime, 0, 0, NULL, NULL)", connection)
+                "VALUES (@EnterpriseId, @BranchId, @Id, @SerialId, @SessionDate, @CashAccountId, @AssignedLoginId, @OpeningAmount, @OpeningRemarks, @ExpectedClosingAmount, NULL, 0, NULL, 0, @OpenedBy, @OpenedTime, 0, NULL, @ModifiedBy, @ModifiedTime, 0, 0, NULL, NULL); " &
+                "COMMIT; SELECT @Id;", connection)
                 command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                 command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
-                command.Parameters.AddWithValue("@Id", sessionId)
                 command.Parameters.AddWithValue("@SerialId", serialId)
                 ' Only the date part is kept, because the session's transaction window starts at
                 ' that day's midnight.
@@ -372,7 +374,7 @@ Public Class CashSessionRepository
                 command.Parameters.AddWithValue("@ModifiedTime", Date.Now)
 
                 connection.Open()
-                command.ExecuteNonQuery()
+                sessionId = Convert.ToInt32(command.ExecuteScalar())
             End Using
         End Using
 
@@ -385,16 +387,17 @@ Public Class CashSessionRepository
     ''' for sessions.
     ''' </summary>
     Public Sub AddDeposit(currentUser As UserIdentity, deposit As CashSessionDepositRecord)
-        Dim depositId As Integer = GetNextDepositId(currentUser.EnterpriseId, currentUser.BranchId)
         Dim serialId As Integer = GetNextDepositSerialId(currentUser.EnterpriseId, currentUser.BranchId)
 
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
             Using command As New SqlCommand(
+                "SET XACT_ABORT ON; BEGIN TRAN; " &
+                "DECLARE @Id int = (SELECT ISNULL(MAX(Id),0)+1 FROM CashSessionDeposits WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId); " &
                 "INSERT INTO CashSessionDeposits (EnterpriseId, BranchId, Id, SessionId, SerialId, DepositDate, DepositToCategory, DepositToAccountId, Amount, Remarks, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted, DeletedBy, DeletedTime, DeletedReason) " &
-                "VALUES (@EnterpriseId, @BranchId, @Id, @SessionId, @SerialId, @DepositDate, @DepositToCategory, @DepositToAccountId, @Amount, @Remarks, @LoginId, @EntryTime, @ModifiedBy, @ModifiedTime, 0, 0, NULL, NULL)", connection)
+                "VALUES (@EnterpriseId, @BranchId, @Id, @SessionId, @SerialId, @DepositDate, @DepositToCategory, @DepositToAccountId, @Amount, @Remarks, @LoginId, @EntryTime, @ModifiedBy, @ModifiedTime, 0, 0, NULL, NULL); " &
+                "COMMIT;", connection)
                 command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                 command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
-                command.Parameters.AddWithValue("@Id", depositId)
                 command.Parameters.AddWithValue("@SessionId", deposit.SessionId)
                 command.Parameters.AddWithValue("@SerialId", serialId)
                 command.Parameters.AddWithValue("@DepositDate", deposit.DepositDate)
