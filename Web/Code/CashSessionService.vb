@@ -182,13 +182,13 @@ Public Class CashSessionService
             Return False
         End If
 
-        If Not CanAddDeposits(currentUser, session) Then
-            validationMessage = "You can only add deposits for your assigned cash session."
+        If session.IsClosed Then
+            validationMessage = "This cash session is already closed."
             Return False
         End If
 
-        If session.IsClosed Then
-            validationMessage = "This cash session is already closed."
+        If Not CanAddDeposits(currentUser, session) Then
+            validationMessage = "You can only add deposits for your assigned cash session."
             Return False
         End If
 
