@@ -168,7 +168,7 @@ Public Class CurrentUserService
         ' Any decrypt or deserialize failure is treated the same as having no ticket.
         Try
             Dim ticket = FormsAuthentication.Decrypt(cookie.Value)
-            If ticket Is Nothing Then
+            If ticket Is Nothing OrElse ticket.Expired Then
                 Return Nothing
             End If
 
