@@ -191,22 +191,10 @@ Public Class CustomerFollowUpRepository
     ''' rows too. For example, Ids 1 to 7 give 8, and an empty branch gives 1.
     ''' </summary>
     Public Sub SaveFollowUp(ByVal currentUser As UserIdentity, ByVal invoiceId As Integer, ByVal followUpDate As DateTime, ByVal feedback As String, ByVal nextFollowUpDate As DateTime?, ByVal status As String)
-        Dim nextId As Integer = 0
-
         Using cn As SqlConnection = DatabaseFactory.CreateConnection()
-            Using cmd As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM CustomerFollowUps WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId", cn)
+            Using cmd As New SqlCommand("INSERT INTO CustomerFollowUps (EnterpriseId, BranchId, Id, InvoiceId, FollowUpDate, Feedback, NextFollowUpDate, Status, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted) SELECT @EnterpriseId,@BranchId,ISNULL(MAX(Id),0)+1,@InvoiceId,@FollowUpDate,@Feedback,@NextFollowUpDate,@Status,@LoginId,@EntryTime,@ModifiedBy,@ModifiedTime,0 FROM CustomerFollowUps WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId", cn)
                 cmd.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                 cmd.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
-                cn.Open()
-                nextId = Convert.ToInt32(cmd.ExecuteScalar())
-            End Using
-        End Using
-
-        Using cn As SqlConnection = DatabaseFactory.CreateConnection()
-            Using cmd As New SqlCommand("INSERT INTO CustomerFollowUps (EnterpriseId, BranchId, Id, InvoiceId, FollowUpDate, Feedback, NextFollowUpDate, Status, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted) VALUES (@EnterpriseId,@BranchId,@Id,@InvoiceId,@FollowUpDate,@Feedback,@NextFollowUpDate,@Status,@LoginId,@EntryTime,@ModifiedBy,@ModifiedTime,0)", cn)
-                cmd.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
-                cmd.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
-                cmd.Parameters.AddWithValue("@Id", nextId)
                 cmd.Parameters.AddWithValue("@InvoiceId", invoiceId)
                 ' Only the date is stored, so entries made on the same day are ordered by Id.
                 cmd.Parameters.AddWithValue("@FollowUpDate", followUpDate.Date)
