@@ -87,8 +87,8 @@ Public Class CustomerInvestmentRepository
     End Function
 
     Public Function SaveBenchmark(currentUser As UserIdentity, benchmark As CustomerInvestmentBenchmarkRecord) As Integer
-        ' A new Id is taken before the transaction opens, on its own connection.
-        Dim targetId As Integer = If(benchmark.BenchmarkId > 0, benchmark.BenchmarkId, GetNextBenchmarkId(currentUser))
+        ' A new Id is taken inside the transaction below, just before the insert.
+        Dim targetId As Integer = benchmark.BenchmarkId
         Dim nowValue As DateTime = DateTime.Now
 
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
@@ -108,14 +108,19 @@ Public Class CustomerInvestmentRepository
                     End Using
                 End If
 
-                ' A BenchmarkId above zero means update. Zero or less means insert with the Id
-                ' generated above.
+                ' A BenchmarkId above zero means update. Zero or less means insert with an Id
+                ' generated within this transaction.
                 If benchmark.BenchmarkId > 0 Then
                     Using command As New SqlCommand("UPDATE CustomerInvestmentBenchmarks SET BenchmarkName=@BenchmarkName, ExpectedSalesMultiple=@ExpectedSalesMultiple, IsDefault=@IsDefault, IsActive=@IsActive, ModifiedBy=@ModifiedBy, ModifiedTime=@ModifiedTime WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId AND Id=@Id", connection, transaction)
                         FillBenchmarkParameters(command, currentUser, benchmark, targetId, nowValue)
                         command.ExecuteNonQuery()
                     End Using
                 Else
+                    Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM CustomerInvestmentBenchmarks WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId", connection, transaction)
+                        command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
+                        command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
+                        targetId = Convert.ToInt32(command.ExecuteScalar(), CultureInfo.InvariantCulture)
+                    End Using
                     Using command As New SqlCommand("INSERT INTO CustomerInvestmentBenchmarks (EnterpriseId, BranchId, Id, BenchmarkName, ExpectedSalesMultiple, IsDefault, IsActive, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted) VALUES (@EnterpriseId, @BranchId, @Id, @BenchmarkName, @ExpectedSalesMultiple, @IsDefault, @IsActive, @LoginId, @EntryTime, @ModifiedBy, @ModifiedTime, 0)", connection, transaction)
                         FillBenchmarkParameters(command, currentUser, benchmark, targetId, nowValue)
                         command.Parameters.AddWithValue("@LoginId", currentUser.UserId)
@@ -427,19 +432,6 @@ Public Class CustomerInvestmentRepository
             Case Else
                 Return If(String.IsNullOrWhiteSpace(customTypeName), typeKey, customTypeName.Trim())
         End Select
-    End Function
-
-    Private Function GetNextBenchmarkId(currentUser As UserIdentity) As Integer
-        ' The next Id is the highest Id for this enterprise and branch plus one, or 1 when there
-        ' are none. Deleted rows are included, so their Ids are not reused.
-        Using connection As SqlConnection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM CustomerInvestmentBenchmarks WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId", connection)
-                command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
-                command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
-                connection.Open()
-                Return Convert.ToInt32(command.ExecuteScalar(), CultureInfo.InvariantCulture)
-            End Using
-        End Using
     End Function
 
     Private Function GetNextInvestmentId(currentUser As UserIdentity) As Integer
