@@ -95,9 +95,6 @@ Public Class CustomerPaymentReceiptRepository
     Public Function GetReceiptById(currentUser As UserIdentity, voucherId As Integer) As PaymentVoucherRecord
         Dim restrictToCurrentUser As Boolean = Not IsAdministrator(currentUser)
         Dim receipt As PaymentVoucherRecord = GetReceiptByIdInternal(currentUser, voucherId, restrictToCurrentUser)
-        If receipt Is Nothing AndAlso Not IsAdministrator(currentUser) Then
-            receipt = GetReceiptByIdInternal(currentUser, voucherId, False)
-        End If
         Return receipt
     End Function
 
@@ -182,9 +179,6 @@ Public Class CustomerPaymentReceiptRepository
     Public Function GetReceiptHistory(currentUser As UserIdentity, fromDate As DateTime, toDate As DateTime, keyword As String) As List(Of PaymentVoucherHistoryRecord)
         Dim restrictToCurrentUser As Boolean = Not IsAdministrator(currentUser)
         Dim items As List(Of PaymentVoucherHistoryRecord) = GetReceiptHistoryInternal(currentUser, fromDate, toDate, keyword, restrictToCurrentUser)
-        If items.Count = 0 AndAlso Not IsAdministrator(currentUser) Then
-            items = GetReceiptHistoryInternal(currentUser, fromDate, toDate, keyword, False)
-        End If
         Return items
     End Function
 
@@ -260,11 +254,12 @@ Public Class CustomerPaymentReceiptRepository
 
     Public Sub DeleteReceipt(currentUser As UserIdentity, voucherId As Integer, deleteReason As String)
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("UPDATE Vouchers SET Deleted = 1, DeletedBy = @DeletedBy, DeletedTime = @DeletedTime, DeletedReason = @DeletedReason, ModifiedBy = @ModifiedBy, ModifiedTime = @ModifiedTime WHERE EnterpriseId = @EnterpriseId AND BranchId = @BranchId AND Id = @Id AND VoucherType = @VoucherType AND ISNULL(Deleted, 0) = 0", connection)
+            Using command As New SqlCommand("UPDATE Vouchers SET Deleted = 1, DeletedBy = @DeletedBy, DeletedTime = @DeletedTime, DeletedReason = @DeletedReason, ModifiedBy = @ModifiedBy, ModifiedTime = @ModifiedTime WHERE EnterpriseId = @EnterpriseId AND BranchId = @BranchId AND Id = @Id AND VoucherType IN (@VoucherType, @LegacyVoucherType) AND ISNULL(Deleted, 0) = 0", connection)
                 command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                 command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
                 command.Parameters.AddWithValue("@Id", voucherId)
                 command.Parameters.AddWithValue("@VoucherType", CustomerPaymentReceiptType)
+                command.Parameters.AddWithValue("@LegacyVoucherType", LegacyCustomerPaymentReceiptType)
                 command.Parameters.AddWithValue("@DeletedBy", currentUser.UserId)
                 command.Parameters.AddWithValue("@DeletedTime", DateTime.Now)
                 command.Parameters.AddWithValue("@DeletedReason", deleteReason.Trim())
@@ -322,11 +317,12 @@ Public Class CustomerPaymentReceiptRepository
 
     Private Sub UpdateReceipt(currentUser As UserIdentity, receipt As PaymentVoucherRecord)
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("UPDATE Vouchers SET [Date] = @Date, Amount = @Amount, DrAccountId = @DrAccountId, CrAccountId = @CrAccountId, InstrumentNo = @InstrumentNo, ChequeDate = @ChequeDate, ChequeStatus = @ChequeStatus, ChequeStatusDate = @ChequeStatusDate, Remarks = @Remarks, ModifiedBy = @ModifiedBy, ModifiedTime = @ModifiedTime, DrAccountCategory = @DrAccountCategory, CrAccountCategory = 'Customer' WHERE EnterpriseId = @EnterpriseId AND BranchId = @BranchId AND Id = @Id AND VoucherType = @VoucherType AND ISNULL(Deleted, 0) = 0", connection)
+            Using command As New SqlCommand("UPDATE Vouchers SET [Date] = @Date, Amount = @Amount, DrAccountId = @DrAccountId, CrAccountId = @CrAccountId, InstrumentNo = @InstrumentNo, ChequeDate = @ChequeDate, ChequeStatus = @ChequeStatus, ChequeStatusDate = @ChequeStatusDate, Remarks = @Remarks, ModifiedBy = @ModifiedBy, ModifiedTime = @ModifiedTime, DrAccountCategory = @DrAccountCategory, CrAccountCategory = 'Customer' WHERE EnterpriseId = @EnterpriseId AND BranchId = @BranchId AND Id = @Id AND VoucherType IN (@VoucherType, @LegacyVoucherType) AND ISNULL(Deleted, 0) = 0", connection)
                 command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                 command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
                 command.Parameters.AddWithValue("@Id", receipt.VoucherId)
                 command.Parameters.AddWithValue("@VoucherType", CustomerPaymentReceiptType)
+                command.Parameters.AddWithValue("@LegacyVoucherType", LegacyCustomerPaymentReceiptType)
                 command.Parameters.AddWithValue("@Date", receipt.VoucherDate)
                 command.Parameters.AddWithValue("@Amount", receipt.Amount)
                 command.Parameters.AddWithValue("@DrAccountId", receipt.PaidFromAccountId)
