@@ -213,7 +213,7 @@ Public Class DamageItemRepository
     Public Function SaveDamage(ByVal currentUser As UserIdentity, ByVal damageId As Integer, ByVal entryDate As Date, ByVal remarks As String, ByVal lines As List(Of DamageItemLineRecord)) As Integer
         ' Id is numbered across the whole enterprise, while serial numbers are numbered per
         ' branch.
-        Dim newId As Integer = If(damageId > 0, damageId, GetNextId(currentUser.EnterpriseId))
+        Dim newId As Integer = damageId
         Dim serialId As Integer = If(damageId > 0, GetSerialId(currentUser, newId), GetNextSerialId(currentUser))
         ' The header total is the sum of the line amounts. An empty list gives 0, and the header
         ' is then saved with no lines.
@@ -247,6 +247,10 @@ Public Class DamageItemRepository
                         command.ExecuteNonQuery()
                     End Using
                 Else
+                    Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM DamageItemHeaders WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId=@EnterpriseId", connection, transaction)
+                        command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
+                        newId = Convert.ToInt32(command.ExecuteScalar())
+                    End Using
                     ' A new voucher starts undeleted, with DeletedBy 0 and no delete time or
                     ' reason.
                     Using command As New SqlCommand("INSERT INTO DamageItemHeaders (EnterpriseId, BranchId, Id, SerialId, [Date], Remarks, TotalAmount, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted, DeletedBy, DeletedTime, DeletedReason) VALUES (@EnterpriseId,@BranchId,@Id,@SerialId,@Date,@Remarks,@TotalAmount,@LoginId,@EntryTime,@ModifiedBy,@ModifiedTime,0,0,NULL,NULL)", connection, transaction)
