@@ -106,11 +106,11 @@ Public Class EnterpriseProfileService
         _repository.SaveEnterprise(record)
 
         Dim context = HttpContext.Current
-        ' The cached profile is replaced with the saved record, so the next GetEnterprise returns
-        ' it without reading the repository again.
+        ' The cached profile is dropped, so the next GetEnterprise reads the stored row from the
+        ' repository again.
         If context IsNot Nothing AndAlso context.Session IsNot Nothing Then
             Dim sessionKey = SessionKeyPrefix & currentUser.EnterpriseId.ToString(CultureInfo.InvariantCulture)
-            context.Session(sessionKey) = record
+            context.Session.Remove(sessionKey)
         End If
 
         validationMessage = Nothing
