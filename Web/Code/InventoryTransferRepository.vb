@@ -276,10 +276,11 @@ Public Class InventoryTransferRepository
     ''' zero.
     ''' </summary>
     Public Function SaveTransfer(currentUser As UserIdentity, transferId As Integer, transferDate As DateTime, toBranchId As Integer, remarks As String, lines As List(Of InventoryTransferLineRecord)) As Integer
-        ' New Ids and serials are read on separate connections before the transaction starts.
-        Dim finalTransferId As Integer = If(transferId > 0, transferId, GetNextTransferId(currentUser.EnterpriseId, currentUser.BranchId))
+        ' New Ids and serials are read on separate connections once the transaction holds the
+        ' branch lock below.
+        Dim finalTransferId As Integer = transferId
         ' Editing keeps the existing serial.
-        Dim serialId As Integer = If(transferId > 0, GetSerialId(currentUser, transferId), GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId))
+        Dim serialId As Integer = If(transferId > 0, GetSerialId(currentUser, transferId), 0)
         ' One timestamp serves as both entry and modified time, so a new header has equal values.
         Dim entryTime As DateTime = DateTime.Now
         ' Each line's Amount is its Qty times Rate (InventoryTransferLineRecord), so the total is
@@ -320,6 +321,16 @@ Public Class InventoryTransferRepository
                             command.ExecuteNonQuery()
                         End Using
                     Else
+                        Using command As New SqlCommand("DECLARE @Result int; EXEC @Result = sp_getapplock @Resource=@Resource, @LockMode='Exclusive', @LockOwner='Transaction'; SELECT @Result", connection, transaction)
+                            command.Parameters.AddWithValue("@Resource", String.Format(CultureInfo.InvariantCulture, "InventoryTransferHeaders:{0}:{1}", currentUser.EnterpriseId, currentUser.BranchId))
+                            If Convert.ToInt32(command.ExecuteScalar(), CultureInfo.InvariantCulture) < 0 Then
+                                Throw New InvalidOperationException("The next transfer number could not be reserved.")
+                            End If
+                        End Using
+
+                        finalTransferId = GetNextTransferId(currentUser.EnterpriseId, currentUser.BranchId)
+                        serialId = GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId)
+
                         ' A new header records the creator as the first modifier.
                         Using command As New SqlCommand( _
                             "INSERT INTO InventoryTransferHeaders (EnterpriseId, FromBranchId, Id, SerialId, TransferDate, ToBranchId, Remarks, TotalAmount, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted, DeletedBy, DeletedTime, DeletedReason) " & _
