@@ -189,7 +189,7 @@ Public Class InvestorRepository
     End Sub
 
     ''' <summary>
-    ''' There is no category or Deleted filter. Any row with this id in the branch counts as
+    ''' There is no Deleted filter. Any investor row with this id in the branch counts as
     ''' existing, including a soft-deleted one, which UpdateAccount then restores with Deleted=0.
     ''' </summary>
     Private Function AccountExists(connection As SqlConnection, transaction As SqlTransaction, enterpriseId As Integer, branchId As Integer, accountId As Integer) As Boolean
@@ -198,10 +198,12 @@ Public Class InvestorRepository
              FROM Accounts
              WHERE EnterpriseId=@EnterpriseId
                AND BranchId=@BranchId
-               AND Id=@AccountId", connection, transaction)
+               AND Id=@AccountId
+               AND Category=@Category", connection, transaction)
             command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
             command.Parameters.AddWithValue("@BranchId", branchId)
             command.Parameters.AddWithValue("@AccountId", accountId)
+            command.Parameters.AddWithValue("@Category", InvestorCategory)
             Return command.ExecuteScalar() IsNot Nothing
         End Using
     End Function
@@ -228,11 +230,12 @@ Public Class InvestorRepository
         Using command As New SqlCommand(
             "UPDATE Accounts
              SET Name=@Name, PhoneNo=@PhoneNo, MobileNo=@MobileNo, Address=@Address,
-                 AccountOB=@AccountOB, AccountCB=@AccountCB, Inactive=@Inactive,
+                 AccountOB=@AccountOB, AccountCB=ISNULL(AccountCB,0)+@AccountOB-ISNULL(AccountOB,0), Inactive=@Inactive,
                  LoginId=@LoginId, EntryTime=@EntryTime, Deleted=0
              WHERE EnterpriseId=@EnterpriseId
                AND BranchId=@BranchId
-               AND Id=@Id", connection, transaction)
+               AND Id=@Id
+               AND Category=@Category", connection, transaction)
             FillCommonParameters(command, record, investmentAmount)
             command.ExecuteNonQuery()
         End Using
@@ -249,7 +252,7 @@ Public Class InvestorRepository
         command.Parameters.AddWithValue("@MobileNo", NullIfEmpty(record.MobileNo))
         command.Parameters.AddWithValue("@Address", NullIfEmpty(record.Address))
         command.Parameters.AddWithValue("@AccountOB", investmentAmount)
-        ' The closing balance is set equal to the opening balance, so every save resets AccountCB.
+        ' On insert the closing balance equals the opening balance; an update shifts AccountCB by the change in AccountOB.
         command.Parameters.AddWithValue("@AccountCB", investmentAmount)
         command.Parameters.AddWithValue("@Inactive", record.IsInactive)
         command.Parameters.AddWithValue("@LoginId", record.CreatedByLoginId)
