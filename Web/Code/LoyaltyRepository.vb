@@ -517,15 +517,15 @@ Public Class LoyaltyRepository
 
     ''' <summary>
     ''' Finds positive earn-type rows past their expiry that are not yet flagged. For each one it
-    ''' writes an Expire entry for the row's full original PointsDelta, then flags those rows. The
+    ''' writes an Expire entry for the row's unapplied points, capped at the available balance, then flags the row. The
     ''' cutoff is strictly before today, so points expiring today remain usable until tomorrow.
     ''' </summary>
     Public Sub ExpirePoints(ByVal currentUser As UserIdentity)
-        Dim expiryBuckets As New List(Of Tuple(Of Integer, Decimal, Date))()
+        Dim expiryBuckets As New List(Of Tuple(Of Integer, Decimal, Date, Integer, Decimal))()
 
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
             Using command As New SqlCommand(
-                "SELECT AccountId, PointsDelta, ExpiryDate FROM LoyaltyLedger " &
+                "SELECT AccountId, PointsDelta, ExpiryDate, Id, ISNULL(ExpiredAppliedPoints,0) AS ExpiredAppliedPoints FROM LoyaltyLedger " &
                 "WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId AND TransactionType IN ('Earn','BonusEarn','RedeemRestore','ManualAdjust') " &
                 "AND PointsDelta > 0 AND ExpiryDate IS NOT NULL AND ExpiryDate < CAST(GETDATE() AS date) AND ISNULL(IsExpired,0)=0 AND ISNULL(Deleted,0)=0",
                 connection)
@@ -539,7 +539,9 @@ Public Class LoyaltyRepository
                         expiryBuckets.Add(Tuple.Create(
                             Convert.ToInt32(reader("AccountId"), CultureInfo.InvariantCulture),
                             Convert.ToDecimal(reader("PointsDelta"), CultureInfo.InvariantCulture),
-                            Convert.ToDateTime(reader("ExpiryDate"), CultureInfo.InvariantCulture)))
+                            Convert.ToDateTime(reader("ExpiryDate"), CultureInfo.InvariantCulture),
+                            Convert.ToInt32(reader("Id"), CultureInfo.InvariantCulture),
+                            Convert.ToDecimal(reader("ExpiredAppliedPoints"), CultureInfo.InvariantCulture)))
                     End While
                 End Using
             End Using
@@ -548,11 +550,15 @@ Public Class LoyaltyRepository
         ' Each bucket is written through AddLedgerEntry, so each expiry is checked against the
         ' balance as it stands at that moment.
         For Each item In expiryBuckets
-            AddLedgerEntry(currentUser, item.Item1, DateTime.Now, "Expire", -item.Item2, 0D, 0, 0, "Points expired on " & item.Item3.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), Nothing)
+            Dim pointsToExpire As Decimal = Math.Min(item.Item2 - item.Item5, GetAvailablePoints(currentUser, item.Item1))
+            If pointsToExpire > 0D Then
+                AddLedgerEntry(currentUser, item.Item1, DateTime.Now, "Expire", -pointsToExpire, 0D, 0, 0, "Points expired on " & item.Item3.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), Nothing)
+            End If
+            UpdateExpiredAppliedPoints(currentUser, item.Item4, item.Item2)
         Next
 
-        ' This uses the same filter as the read above, so it flags the rows that were just
-        ' expired. The Expire entries are written before the flags are set.
+        ' This uses the same filter as the read above, so it flags any matching row still left
+        ' unflagged. The Expire entries are written before the flags are set.
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
             Using command As New SqlCommand(
                 "UPDATE LoyaltyLedger SET IsExpired=1 WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId AND TransactionType IN ('Earn','BonusEarn','RedeemRestore','ManualAdjust') " &
