@@ -111,8 +111,16 @@ Public Class LoyaltyService
             End If
         End If
 
-        ' The invoice total limits only the amount; ApprovedPoints is not recomputed after this.
+        ' The invoice total limits the amount, and ApprovedPoints is reduced to match.
         maxAmount = Math.Min(maxAmount, invoiceTotal)
+        If rule.RedemptionValuePerPoint > 0D Then
+            maxPoints = Math.Min(maxPoints, Math.Floor(maxAmount / rule.RedemptionValuePerPoint))
+        End If
+
+        If maxPoints > 0D AndAlso maxPoints < rule.MinimumRedemptionPoints Then
+            quote.ValidationMessage = "Minimum redemption points are " & rule.MinimumRedemptionPoints.ToString("0.##", CultureInfo.InvariantCulture) & "."
+            Return quote
+        End If
 
         quote.ApprovedPoints = Math.Max(maxPoints, 0D)
         quote.RedemptionAmount = Math.Max(maxAmount, 0D)
@@ -254,7 +262,7 @@ Public Class LoyaltyService
 
     ''' <summary>
     ''' Expires each ledger bucket past its date, partly or fully. ExpiredAppliedPoints records what
-    ''' has been taken, so later runs expire only the remainder.
+    ''' has been expired or found already spent, so later runs expire only the remainder.
     ''' </summary>
     Public Sub RunExpiryProcessing(currentUser As UserIdentity)
         Dim candidates As List(Of LoyaltyExpiryCandidateRecord) = _repository.GetExpiryCandidates(currentUser)
@@ -278,12 +286,13 @@ Public Class LoyaltyService
             ' Expiry is capped at the current balance, so the balance cannot go below zero.
             Dim expirePoints As Decimal = Math.Min(remainingPoints, balanceCache(candidate.AccountId))
             If expirePoints <= 0D Then
+                _repository.UpdateExpiredAppliedPoints(currentUser, candidate.LedgerId, candidate.ExpiredAppliedPoints + remainingPoints)
                 Continue For
             End If
 
             ' The expiry entry is dated at processing time, not at the bucket's expiry date.
             _repository.AddLedgerEntry(currentUser, candidate.AccountId, DateTime.Now, "Expire", -expirePoints, 0D, candidate.SourceInvoiceId, candidate.SourceReturnInvoiceId, "Points expired from loyalty bucket dated " & candidate.EntryDate.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), Nothing)
-            _repository.UpdateExpiredAppliedPoints(currentUser, candidate.LedgerId, candidate.ExpiredAppliedPoints + expirePoints)
+            _repository.UpdateExpiredAppliedPoints(currentUser, candidate.LedgerId, candidate.ExpiredAppliedPoints + remainingPoints)
             balanceCache(candidate.AccountId) = Math.Max(balanceCache(candidate.AccountId) - expirePoints, 0D)
         Next
     End Sub
