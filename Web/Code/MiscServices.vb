@@ -63,9 +63,9 @@ Public Class AuthenticatedPage
         Dim missingPermissions = RequiredPermissionKeys.Where(Function(key) Not currentUserIdentity.HasPermission(key)).ToList()
         If missingPermissions.Count > 0 Then
             Response.StatusCode = 403
-            ' Passing False and then calling CompleteRequest ends the request without the thread
-            ' abort that Response.Redirect would otherwise raise.
-            Response.Redirect("~/Dashboard/Home.aspx?denied=1", False)
+            ' Passing True ends the response at once, so no postback event handler of the page
+            ' runs for a user who lacks the required permissions.
+            Response.Redirect("~/Dashboard/Home.aspx?denied=1", True)
             Context.ApplicationInstance.CompleteRequest()
             Return
         End If
