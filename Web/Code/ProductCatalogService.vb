@@ -111,12 +111,14 @@ Public Class ProductCatalogService
         End If
 
         ' The name check is given the family id, so a new family (id 0) gets its id first.
+        Dim originalFamilyId = productFamily.FamilyId
         If productFamily.FamilyId = 0 Then
             productFamily.FamilyId = _repository.GetNextFamilyId(currentUser.EnterpriseId)
         End If
 
         If _repository.FamilyNameExists(currentUser.EnterpriseId, productFamily.FamilyName, productFamily.FamilyId) Then
             validationMessage = "Family name already exists."
+            productFamily.FamilyId = originalFamilyId
             Return False
         End If
 
