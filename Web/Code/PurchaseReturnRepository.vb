@@ -308,6 +308,9 @@ Public Class PurchaseReturnRepository
                             "ISNULL((SELECT SUM(r.Qty) FROM Invoice11 r " & _
                             "INNER JOIN Invoice01 rh ON rh.EnterpriseId=r.EnterpriseId AND rh.BranchId=r.BranchId AND rh.Id=r.Id " & _
                             "WHERE rh.InvoiceType=@ReturnInvoiceType AND rh.InvoiceId=@SourceInvoiceId " & _
+                            "AND rh.EnterpriseId=@EnterpriseId AND rh.BranchId=@BranchId " & _
+                            "AND ISNULL(LTRIM(RTRIM(r.BatchNo)),'')=ISNULL(LTRIM(RTRIM(d.BatchNo)),'') " & _
+                            "AND ISNULL(CAST(r.ExpiryDate AS date),'19000101')=ISNULL(CAST(d.ExpiryDate AS date),'19000101') " & _
                             "AND r.ProductId=d.ProductId AND ISNULL(r.Deleted,0)=0 AND ISNULL(rh.Deleted,0)=0), 0) AS ReturnedQty " & _
                             "FROM Invoice11 d INNER JOIN Products p ON p.EnterpriseId=d.EnterpriseId AND p.Id=d.ProductId " & _
                             "WHERE d.EnterpriseId=@EnterpriseId AND d.BranchId=@BranchId AND d.Id=@SourceInvoiceId " & _
