@@ -416,8 +416,8 @@ Public Class SalesInvoiceRepository
     Public Sub SaveReturnExchange(currentUser As UserIdentity, sourceInvoiceId As Integer, accountId As Integer, customerName As String, mobileNo As String, returnRemarks As String, returnLines As List(Of SalesInvoiceLineRecord), paymentAccountId As Integer, salesPersonId As Integer, saleRemarks As String, cashReceived As Decimal, replacementLines As List(Of SalesInvoiceLineRecord), ByRef savedReturnInvoiceId As Integer, ByRef savedSaleInvoiceId As Integer)
         Dim nowValue As DateTime = DateTime.Now
         Dim invoiceDate As Date = nowValue.Date
-        ' Ids and serials for both documents are read on their own connections before the
-        ' transaction below begins.
+        ' Serials for both documents are read on their own connections before the transaction
+        ' below begins; the return Id is read again inside it.
         Dim returnInvoiceId As Integer = GetNextInvoiceId(currentUser.EnterpriseId)
         Dim returnInvoiceSerialId As Integer = GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId, SalesReturnType)
         ' The sale takes the Id right after the return, both from a single MAX(Id) read, so the
@@ -458,6 +458,8 @@ Public Class SalesInvoiceRepository
 
             Using transaction = connection.BeginTransaction()
                 Try
+                    returnInvoiceId = GetNextInvoiceId(connection, transaction, currentUser.EnterpriseId)
+                    saleInvoiceId = returnInvoiceId + 1
                     ' The return header stores sourceInvoiceId in InvoiceId, which
                     ' GetReturnableLines uses to count what has been returned. Its Payment is 0,
                     ' and its Balance carries any credit the replacement did not use.
@@ -632,6 +634,7 @@ Public Class SalesInvoiceRepository
                             MarkReturnLinesDeleted(connection, transaction, currentUser, invoiceId)
                         End If
                     Else
+                        invoiceId = GetNextInvoiceId(connection, transaction, currentUser.EnterpriseId)
                         SaveInvoiceHeader(connection, transaction, currentUser, invoiceId, serialId, invoiceDate, sourceInvoiceId, accountId, paymentAccountId, salesPersonId, customerName, mobileNo, manualInvoiceNo, remarks, cashReceived, grossTotal, discountTotal, billPayableAmount, costTotal, marketTotal, customerSaving, changeReturned, balance, invoiceBalance, nowValue, invoiceType, loyaltyPointsRedeemed, loyaltyRedemptionAmount, loyaltyPointsEarned)
                     End If
                     For index = 0 To lines.Count - 1
@@ -659,6 +662,13 @@ Public Class SalesInvoiceRepository
                 connection.Open()
                 Return Convert.ToInt32(command.ExecuteScalar())
             End Using
+        End Using
+    End Function
+
+    Private Function GetNextInvoiceId(connection As SqlConnection, transaction As SqlTransaction, enterpriseId As Integer) As Integer
+        Using command As New SqlCommand("SELECT ISNULL(MAX(Id), 0) + 1 FROM Invoice01 WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId = @EnterpriseId", connection, transaction)
+            command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
+            Return Convert.ToInt32(command.ExecuteScalar())
         End Using
     End Function
 
@@ -937,12 +947,12 @@ Public Class SalesInvoiceRepository
         Dim returnSql As String =
             "SELECT d.ProductId, p.Name AS ProductName, p.Barcode, d.BatchNo, d.ExpiryDate, " &
             "SUM(d.Qty) AS SoldQty, SUM(ISNULL(NULLIF(d.DisplayQty, 0), d.Qty)) AS SoldDisplayQty, MAX(d.Rate) AS Rate, MAX(d.DiscountPer) AS DiscountPercent, MAX(d.DiscountPerUnit) AS DiscountPerUnit, " &
-            "MAX(d.TaxPer) AS TaxPercent, MAX(d.MarketSalePrice) AS MarketSalePrice, MAX(d.Cost) AS LineCost, " &
+            "MAX(d.TaxPer) AS TaxPercent, MAX(d.MarketSalePrice) AS MarketSalePrice, SUM(d.Cost) AS LineCost, " &
             "MAX(ISNULL(NULLIF(d.SaleUnitName, ''), ISNULL(p.UnitOfMeasure, 'Unit'))) AS SaleUnitName, " &
             "MAX(ISNULL(NULLIF(d.SaleUnitFactor, 0), 1)) AS SaleUnitFactor, " &
             "MAX(CAST(ISNULL(d.TrackInventory, 1) AS int)) AS TrackInventory, " &
             "MAX(CAST(ISNULL(d.IsServiceItem, 0) AS int)) AS IsServiceItem, " &
-            "ISNULL((SELECT SUM(r.Qty) FROM Invoice11 r INNER JOIN Invoice01 rh ON rh.EnterpriseId = r.EnterpriseId AND rh.BranchId = r.BranchId AND rh.Id = r.Id WHERE rh.InvoiceType = @ReturnInvoiceType AND rh.InvoiceId = @SourceInvoiceId AND r.ProductId = d.ProductId AND ISNULL(r.Deleted, 0) = 0 AND ISNULL(rh.Deleted, 0) = 0), 0) AS ReturnedQty " &
+            "ISNULL((SELECT SUM(r.Qty) FROM Invoice11 r INNER JOIN Invoice01 rh ON rh.EnterpriseId = r.EnterpriseId AND rh.BranchId = r.BranchId AND rh.Id = r.Id WHERE rh.EnterpriseId = @EnterpriseId AND rh.BranchId = @BranchId AND rh.InvoiceType = @ReturnInvoiceType AND rh.InvoiceId = @SourceInvoiceId AND r.ProductId = d.ProductId AND ISNULL(r.BatchNo, '') = ISNULL(d.BatchNo, '') AND ISNULL(CAST(r.ExpiryDate AS date), '19000101') = ISNULL(CAST(d.ExpiryDate AS date), '19000101') AND ISNULL(r.Deleted, 0) = 0 AND ISNULL(rh.Deleted, 0) = 0), 0) AS ReturnedQty " &
             "FROM Invoice11 d " &
             "INNER JOIN Products p ON p.EnterpriseId = d.EnterpriseId AND p.Id = d.ProductId " &
             "WHERE d.EnterpriseId = @EnterpriseId AND d.BranchId = @BranchId AND d.Id = @SourceInvoiceId AND d.InvoiceType = @InvoiceType AND ISNULL(d.Deleted, 0) = 0 " &
