@@ -247,7 +247,7 @@ Public Class SalesInvoiceService
     End Function
 
     ''' <summary>
-    ''' Returns use the same line rules as sales, including the branch stock restriction. Line
+    ''' Returns use the same line rules as sales, except the branch stock restriction. Line
     ''' validation runs before the source invoice check.
     ''' </summary>
     Public Function SaveSalesReturn(currentUser As UserIdentity, returnInvoiceId As Integer, sourceInvoiceId As Integer, accountId As Integer, manualInvoiceNo As String, remarks As String, lines As List(Of SalesInvoiceLineRecord), ByRef savedInvoiceId As Integer, ByRef validationMessage As String) As Boolean
@@ -434,13 +434,13 @@ Public Class SalesInvoiceService
             End If
 
             ' Applies only when the branch restricts sales to available stock and the item tracks
-            ' inventory.
-            If restrictSalesToAvailableQty AndAlso lineItem.TrackInventory AndAlso lineItem.QtyOnHand <= 0D Then
+            ' inventory. Return lines (ReturnableQty above zero) add stock and are not restricted.
+            If restrictSalesToAvailableQty AndAlso lineItem.ReturnableQty <= 0D AndAlso lineItem.TrackInventory AndAlso lineItem.QtyOnHand <= 0D Then
                 validationMessage = "Only items with available quantity can be sold."
                 Return False
             End If
 
-            If restrictSalesToAvailableQty AndAlso lineItem.TrackInventory AndAlso lineItem.TotalStockQty > lineItem.QtyOnHand Then
+            If restrictSalesToAvailableQty AndAlso lineItem.ReturnableQty <= 0D AndAlso lineItem.TrackInventory AndAlso lineItem.TotalStockQty > lineItem.QtyOnHand Then
                 validationMessage = "Sale quantity cannot be greater than available quantity for one or more items."
                 Return False
             End If
