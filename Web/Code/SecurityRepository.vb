@@ -368,7 +368,7 @@ Public Class SecurityRepository
 
                     EnsureAppUserMirror(conn, tran, loginId, record)
                     SaveUserRoles(conn, tran, loginId, normalizedAssignments.Select(Function(item) item.RoleId))
-                    SaveUserBranchRoles(conn, tran, loginId, record.EnterpriseId, normalizedAssignments)
+                    SaveUserBranchRoles(conn, tran, loginId, If(record.EnterpriseId > 0, record.EnterpriseId, If(performedBy Is Nothing, 1, performedBy.EnterpriseId)), normalizedAssignments)
                     tran.Commit()
                     Return loginId
                 Catch
@@ -794,7 +794,7 @@ Public Class SecurityRepository
     End Sub
 
     Private Shared Function GetNextLoginId(connection As SqlConnection, transaction As SqlTransaction) As Integer
-        Using cmd As New SqlCommand("SELECT ISNULL(MAX(LoginId), 0) + 1 FROM Logins", connection, transaction)
+        Using cmd As New SqlCommand("SELECT ISNULL(MAX(LoginId), 0) + 1 FROM Logins WITH (UPDLOCK, HOLDLOCK)", connection, transaction)
             Return Convert.ToInt32(cmd.ExecuteScalar(), CultureInfo.InvariantCulture)
         End Using
     End Function
