@@ -14,33 +14,35 @@ Public NotInheritable Class SequenceNumberHelper
         Dim expectedValue As Integer = Math.Max(startValue, 1)
         Dim connectionWasClosed As Boolean = connection.State <> ConnectionState.Open
 
-        Using command As New SqlCommand(sql, connection)
-            If configureCommand IsNot Nothing Then
-                configureCommand(command)
-            End If
+        Try
+            Using command As New SqlCommand(sql, connection)
+                If configureCommand IsNot Nothing Then
+                    configureCommand(command)
+                End If
 
-            If connectionWasClosed Then
-                connection.Open()
-            End If
+                If connectionWasClosed Then
+                    connection.Open()
+                End If
 
-            Using reader As SqlDataReader = command.ExecuteReader()
-                While reader.Read()
-                    If reader.IsDBNull(0) Then
-                        Continue While
-                    End If
+                Using reader As SqlDataReader = command.ExecuteReader()
+                    While reader.Read()
+                        If reader.IsDBNull(0) Then
+                            Continue While
+                        End If
 
-                    Dim currentValue As Integer = Convert.ToInt32(reader(0))
-                    If currentValue < expectedValue Then Continue While
-                    If currentValue > expectedValue Then Exit While
+                        Dim currentValue As Integer = Convert.ToInt32(reader(0))
+                        If currentValue < expectedValue Then Continue While
+                        If currentValue > expectedValue Then Exit While
 
-                    expectedValue += 1
-                End While
+                        expectedValue += 1
+                    End While
+                End Using
             End Using
-        End Using
-
-        If connectionWasClosed AndAlso connection.State = ConnectionState.Open Then
-            connection.Close()
-        End If
+        Finally
+            If connectionWasClosed AndAlso connection.State = ConnectionState.Open Then
+                connection.Close()
+            End If
+        End Try
 
         Return expectedValue
     End Function
@@ -49,33 +51,35 @@ Public NotInheritable Class SequenceNumberHelper
         Dim expectedValue As Long = Math.Max(startValue, 1L)
         Dim connectionWasClosed As Boolean = connection.State <> ConnectionState.Open
 
-        Using command As New SqlCommand(sql, connection)
-            If configureCommand IsNot Nothing Then
-                configureCommand(command)
-            End If
+        Try
+            Using command As New SqlCommand(sql, connection)
+                If configureCommand IsNot Nothing Then
+                    configureCommand(command)
+                End If
 
-            If connectionWasClosed Then
-                connection.Open()
-            End If
+                If connectionWasClosed Then
+                    connection.Open()
+                End If
 
-            Using reader As SqlDataReader = command.ExecuteReader()
-                While reader.Read()
-                    If reader.IsDBNull(0) Then
-                        Continue While
-                    End If
+                Using reader As SqlDataReader = command.ExecuteReader()
+                    While reader.Read()
+                        If reader.IsDBNull(0) Then
+                            Continue While
+                        End If
 
-                    Dim currentValue As Long = Convert.ToInt64(reader(0))
-                    If currentValue < expectedValue Then Continue While
-                    If currentValue > expectedValue Then Exit While
+                        Dim currentValue As Long = Convert.ToInt64(reader(0))
+                        If currentValue < expectedValue Then Continue While
+                        If currentValue > expectedValue Then Exit While
 
-                    expectedValue += 1L
-                End While
+                        expectedValue += 1L
+                    End While
+                End Using
             End Using
-        End Using
-
-        If connectionWasClosed AndAlso connection.State = ConnectionState.Open Then
-            connection.Close()
-        End If
+        Finally
+            If connectionWasClosed AndAlso connection.State = ConnectionState.Open Then
+                connection.Close()
+            End If
+        End Try
 
         Return expectedValue
     End Function
