@@ -78,7 +78,12 @@ Public Class SupplierService
             Return False
         End If
 
-        ' Keyed by enterprise and id only; the branch is not passed.
+        If _repository.GetSupplier(currentUser.EnterpriseId, currentUser.BranchId, accountId) Is Nothing Then
+            validationMessage = "Selected supplier was not found."
+            Return False
+        End If
+
+        ' Keyed by enterprise and id only; the branch is checked by the lookup above.
         _repository.Delete(currentUser.EnterpriseId, accountId)
         validationMessage = Nothing
         Return True
