@@ -127,12 +127,21 @@ Public Class WhatsAppEnterpriseService
     ''' replaced before Lf and Cr so one line break gives one "\n".
     ''' </summary>
     Private Shared Function EscapeJson(value As String) As String
-        Return (If(value, String.Empty)) _
+        Dim escaped As String = (If(value, String.Empty)) _
             .Replace("\", "\\") _
             .Replace("""", "\""") _
             .Replace(ControlChars.CrLf, "\n") _
             .Replace(ControlChars.Lf, "\n") _
             .Replace(ControlChars.Cr, "\n")
+        Dim builder As New StringBuilder(escaped.Length)
+        For Each ch As Char In escaped
+            If AscW(ch) < 32 Then
+                builder.Append("\u").Append(AscW(ch).ToString("x4", CultureInfo.InvariantCulture))
+            Else
+                builder.Append(ch)
+            End If
+        Next
+        Return builder.ToString()
     End Function
 
     ''' <summary>
