@@ -66,6 +66,7 @@ Partial Class Reports_AuditTrailPage
     End Sub
 
     Private Sub BindGrid()
+        If Not IsAdministrator(CurrentUser) Then Return
         Dim fromDate As Date? = ParseDate(txtFromDate.Text)
         Dim toDate As Date? = ParseDate(txtToDate.Text)
 
