@@ -97,7 +97,10 @@ Public Class Reports_BarcodePrintingPage
             Return
         End If
 
-        SelectedItems = SelectedItems.Where(Function(item) item.ProductId <> productId).ToList()
+        Dim rowIndex As Integer = CType(CType(e.CommandSource, Control).NamingContainer, GridViewRow).RowIndex
+        If rowIndex < SelectedItems.Count AndAlso SelectedItems(rowIndex).ProductId = productId Then
+            SelectedItems.RemoveAt(rowIndex)
+        End If
         BindItems()
         ShowMessage(String.Empty, False)
     End Sub
