@@ -52,6 +52,7 @@ Partial Public Class Reports_BonusReportPage
             Return
         End If
 
+        Me.lblMessage.Text = String.Empty
         Me.litCalculationId.Text = Snapshot.Header.CalculationId.ToString(CultureInfo.InvariantCulture)
         Me.litCalculationMeta.Text = "Created " & If(Snapshot.Header.CreatedOn.HasValue, Snapshot.Header.CreatedOn.Value.ToString("MM/dd/yyyy HH:mm", CultureInfo.InvariantCulture), "-") & " by " & Snapshot.Header.CreatedByName
 
