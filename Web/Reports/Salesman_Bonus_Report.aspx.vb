@@ -41,6 +41,8 @@ Partial Public Class Reports_SalesmanBonusReportPage
         Dim lines = If(calculation Is Nothing, New List(Of BonusCalculationLineRecord)(), calculation.Lines)
         If calculation Is Nothing Then
             lblMessage.Text = "No bonus calculation found for the selected filters."
+        Else
+            lblMessage.Text = String.Empty
         End If
 
         gvPerformance.DataSource = lines
