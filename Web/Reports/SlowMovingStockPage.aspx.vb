@@ -51,7 +51,7 @@ Partial Public Class Reports_SlowMovingStockPage
 
     Private Sub BindGrid()
         Dim threshold As Decimal = 5D
-        Decimal.TryParse(txtThreshold.Text, NumberStyles.Number, CultureInfo.InvariantCulture, threshold)
+        If Not Decimal.TryParse(txtThreshold.Text, NumberStyles.Number, CultureInfo.InvariantCulture, threshold) Then threshold = 5D
         If threshold < 0D Then
             threshold = 0D
         End If
