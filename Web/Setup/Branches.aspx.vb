@@ -160,6 +160,11 @@ Public Class Setup_BranchesPage
             Return
         End If
 
+        If String.Equals(extension, ".svg", StringComparison.OrdinalIgnoreCase) AndAlso Not IsScriptFreeSvg(fuBranchLogo.FileBytes) Then
+            ShowMessage("An SVG logo must be a well-formed image without scripts.", True)
+            Return
+        End If
+
         Dim branchIdForFile = If(CurrentBranchId > 0, CurrentBranchId, RequestedBranchId)
         If branchIdForFile <= 0 Then
             branchIdForFile = 0
@@ -180,9 +185,6 @@ Public Class Setup_BranchesPage
     End Sub
 
     Protected Sub btnDeleteLogo_Click(sender As Object, e As EventArgs) Handles btnDeleteLogo.Click
-        DeleteCurrentLogoFile(txtLogoUrl.Text)
-        txtLogoUrl.Text = String.Empty
-
         If CurrentBranchId > 0 Then
             Dim errorMessage As String = Nothing
             Dim branch = New BranchSettingsRecord() With {
@@ -204,10 +206,15 @@ Public Class Setup_BranchesPage
                 .RestrictSalesToAvailableQty = chkRestrictSalesToAvailableQty.Checked
             }
 
-            _service.SaveBranch(CurrentUser, branch, errorMessage)
+            If Not _service.SaveBranch(CurrentUser, branch, errorMessage) Then
+                ShowMessage(errorMessage, True)
+                Return
+            End If
             _auditService.Log(CurrentUser, "Update", "Setup", "Branch", CurrentBranchId.ToString(CultureInfo.InvariantCulture), "Branch logo deleted.", $"Logo was removed from branch '{txtBranchName.Text}'.")
         End If
 
+        DeleteCurrentLogoFile(txtLogoUrl.Text)
+        txtLogoUrl.Text = String.Empty
         BindLogoPreview()
         ShowMessage("Branch logo deleted.", False)
     End Sub
@@ -317,6 +324,45 @@ Public Class Setup_BranchesPage
             File.Delete(physicalPath)
         End If
     End Sub
+
+    ''' <summary>
+    ''' The logo is served from the site's own folder, where script in an SVG would run in the
+    ''' viewer's session, so an SVG is taken only as well-formed XML with no script, foreignObject or
+    ''' XHTML element, no style sheet instruction, no event attribute and no javascript: value.
+    ''' </summary>
+    Private Shared Function IsScriptFreeSvg(content As Byte()) As Boolean
+        Dim document As New System.Xml.XmlDocument() With {.XmlResolver = Nothing}
+        Dim settings As New System.Xml.XmlReaderSettings() With {.DtdProcessing = System.Xml.DtdProcessing.Parse, .XmlResolver = Nothing, .MaxCharactersFromEntities = 1000000}
+        Try
+            Using reader = System.Xml.XmlReader.Create(New MemoryStream(content), settings)
+                document.Load(reader)
+            End Using
+        Catch ex As System.Xml.XmlException
+            Return False
+        End Try
+
+        If document.SelectSingleNode("//processing-instruction('xml-stylesheet')") IsNot Nothing Then
+            Return False
+        End If
+
+        For Each element As System.Xml.XmlElement In document.GetElementsByTagName("*")
+            If String.Equals(element.LocalName, "script", StringComparison.OrdinalIgnoreCase) OrElse
+               String.Equals(element.LocalName, "foreignObject", StringComparison.OrdinalIgnoreCase) OrElse
+               element.NamespaceURI = "http://www.w3.org/1999/xhtml" Then
+                Return False
+            End If
+
+            For Each attribute As System.Xml.XmlAttribute In element.Attributes
+                Dim compactValue = New String(attribute.Value.Where(Function(ch) Not Char.IsWhiteSpace(ch) AndAlso Not Char.IsControl(ch)).ToArray())
+                If attribute.LocalName.StartsWith("on", StringComparison.OrdinalIgnoreCase) OrElse
+                   compactValue.IndexOf("javascript:", StringComparison.OrdinalIgnoreCase) >= 0 Then
+                    Return False
+                End If
+            Next
+        Next
+
+        Return True
+    End Function
 
     Private Function ParseDecimal(value As String) As Decimal
         Dim parsedValue As Decimal
