@@ -91,10 +91,10 @@ Partial Public Class Setup_CustomerInvestmentBenchmarkPage
 
     Private Shared Function ParseDecimal(ByVal value As String) As Decimal
         Dim result As Decimal
-        ' The invariant culture is tried first so the "0.##" text written on edit always reads
-        ' back, e.g. "2.5" gives 2.5; only then is the user's culture tried. Input neither accepts
-        ' becomes 0 and is still passed to the service.
-        If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, result) Then
+        ' The invariant culture, without thousands separators, is tried first so the "0.##" text
+        ' written on edit always reads back, e.g. "2.5" gives 2.5; only then is the user's culture
+        ' tried. Input neither accepts becomes 0 and is still passed to the service.
+        If Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, result) Then
             Return result
         End If
 
