@@ -51,7 +51,7 @@ Partial Class Setup_SalesDiscountPolicy
     ''' </summary>
     Private Shared Function ParseDecimal(ByVal value As String) As Decimal
         Dim decimalValue As Decimal
-        Decimal.TryParse(value, System.Globalization.NumberStyles.Any, CultureInfo.InvariantCulture, decimalValue)
+        Decimal.TryParse(value, System.Globalization.NumberStyles.Any And Not System.Globalization.NumberStyles.AllowThousands, CultureInfo.InvariantCulture, decimalValue)
         If decimalValue = 0D Then
             Decimal.TryParse(value, System.Globalization.NumberStyles.Any, CultureInfo.CurrentCulture, decimalValue)
         End If
