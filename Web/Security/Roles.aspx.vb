@@ -146,7 +146,7 @@ Public Partial Class Security_Roles
         End If
 
         hfRoleId.Value = roleId.ToString(CultureInfo.InvariantCulture)
-        lblSelectedRole.Text = role.RoleName
+        lblSelectedRole.Text = Server.HtmlEncode(role.RoleName)
         txtRoleName.Text = role.RoleName
         chkRoleActive.Checked = role.IsActive
         ' Only permissions flagged as assigned are ticked. All others are unticked.
