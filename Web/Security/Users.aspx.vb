@@ -276,7 +276,7 @@ Partial Public Class Security_Users
 
     Private Shared Function ParseDecimal(value As String) As Decimal
         Dim result As Decimal
-        Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, result)
+        Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, result)
         ' A zero result means the invariant parse failed or the text was zero; the current culture
         ' then gets a second try. Text that neither culture parses yields 0.
         If result = Decimal.Zero Then
