@@ -599,9 +599,9 @@ Namespace ASP
             Dim target As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
             Dim container As IDataItemContainer = CType(target.BindingContainer, IDataItemContainer)
             target.SetDataBoundString(0, Convert.ToString(If(Convert.ToBoolean(Me.Eval("IsServiceItem")), "Service", "Product"), CultureInfo.CurrentCulture))
-            target.SetDataBoundString(1, Convert.ToString(Me.Eval("ProductName"), CultureInfo.CurrentCulture))
-            target.SetDataBoundString(2, Convert.ToString(If(String.IsNullOrWhiteSpace(Convert.ToString(Me.Eval("Barcode"))), "-", Me.Eval("Barcode")), CultureInfo.CurrentCulture))
-            target.SetDataBoundString(3, Convert.ToString(If(String.IsNullOrWhiteSpace(Convert.ToString(Me.Eval("BatchNo"))), "Batch: -", "Batch: " & Convert.ToString(Me.Eval("BatchNo"))), CultureInfo.CurrentCulture))
+            target.SetDataBoundString(1, HttpUtility.HtmlEncode(Convert.ToString(Me.Eval("ProductName"), CultureInfo.CurrentCulture)))
+            target.SetDataBoundString(2, HttpUtility.HtmlEncode(Convert.ToString(If(String.IsNullOrWhiteSpace(Convert.ToString(Me.Eval("Barcode"))), "-", Me.Eval("Barcode")), CultureInfo.CurrentCulture)))
+            target.SetDataBoundString(3, HttpUtility.HtmlEncode(Convert.ToString(If(String.IsNullOrWhiteSpace(Convert.ToString(Me.Eval("BatchNo"))), "Batch: -", "Batch: " & Convert.ToString(Me.Eval("BatchNo"))), CultureInfo.CurrentCulture)))
             target.SetDataBoundString(4, Convert.ToString(If(Me.Eval("ExpiryDate") Is Nothing OrElse Me.Eval("ExpiryDate") Is DBNull.Value OrElse String.IsNullOrWhiteSpace(Convert.ToString(Me.Eval("ExpiryDate"))), "Expiry: -", "Expiry: " & String.Format(CultureInfo.InvariantCulture, "{0:MM/dd/yyyy}", Me.Eval("ExpiryDate"))), CultureInfo.CurrentCulture))
         End Sub
 
