@@ -52,6 +52,8 @@ Partial Public Class BonusCalculationPage
         Dim result = _bonusService.GetCurrentCalculation(CurrentUser, ddlPeriodType.SelectedValue, ParseDate(txtFromDate.Text), ParseDate(txtToDate.Text), ParseNullableInt(ddlSalesPerson.SelectedValue))
         If result Is Nothing Then
             lblMessage.Text = "No current calculation was found for the selected filters."
+        Else
+            lblMessage.Text = String.Empty
         End If
         BindResult(result)
         BindHistory()
