@@ -155,6 +155,7 @@ Public Class CustomerPaymentReceiptEntryPage
     Private Sub LoadReceipt()
         Dim record = _service.GetReceiptById(_currentUserService.GetCurrentUser(), CurrentReceiptId)
         If record Is Nothing Then
+            CurrentReceiptId = 0
             ShowMessage("Payment receipt was not found.", True)
             Return
         End If
@@ -249,12 +250,12 @@ Public Class CustomerPaymentReceiptEntryPage
     ''' <summary>
     ''' The invariant culture is tried first so the yyyy-MM-dd style "1234.50" written by this page
     ''' reads the same under any server culture. The current culture is the fallback. If both fail
-    ''' the result is 0. NumberStyles.Any also accepts thousands separators, as in "1,234.50" giving
-    ''' 1234.50.
+    ''' the result is 0. The invariant attempt accepts no thousands separators, so "12,50" falls to
+    ''' the current culture, which also accepts its own thousands separators.
     ''' </summary>
     Private Function ParseDecimal(value As String) As Decimal
         Dim parsedValue As Decimal
-        If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, parsedValue) Then
+        If Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, parsedValue) Then
             Return parsedValue
         End If
         Decimal.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, parsedValue)
