@@ -396,13 +396,20 @@ Partial Public Class PurchaseInvoiceEntry
     End Function
 
     ''' <summary>
-    ''' A non-blank bottom payment box overrides the top one. A blank one leaves the top value as it
+    ''' A non-blank bottom payment box that was changed since the last render overrides the top
+    ''' one; otherwise a changed top value is copied down. A blank one leaves the top value as it
     ''' is.
     ''' </summary>
     Private Sub SyncPaymentFields()
-        If Not String.IsNullOrWhiteSpace(txtPaymentBottom.Text) Then
-            txtPayment.Text = txtPaymentBottom.Text
+        Dim lastPayment As String = TryCast(ViewState("SyncedPayment"), String)
+        If Not String.IsNullOrWhiteSpace(txtPaymentBottom.Text) AndAlso Not String.Equals(txtPaymentBottom.Text, txtPayment.Text, StringComparison.Ordinal) Then
+            If String.Equals(txtPaymentBottom.Text, lastPayment, StringComparison.Ordinal) Then
+                txtPaymentBottom.Text = txtPayment.Text
+            Else
+                txtPayment.Text = txtPaymentBottom.Text
+            End If
         End If
+        ViewState("SyncedPayment") = txtPayment.Text
     End Sub
 
     Private Function ParseInteger(value As String) As Integer
