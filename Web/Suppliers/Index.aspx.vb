@@ -40,7 +40,8 @@ Partial Public Class Suppliers_Index
         txtMobile.Text = record.MobileNo
         txtEmailAddress.Text = record.EmailAddress
         txtAddress.Text = record.Address
-        ' If the category is not in the list, the current selection is left unchanged.
+        ' If the category is not in the list, the blank entry stays selected.
+        ddlSupplierCategory.SelectedIndex = 0
         SetDropDownValue(ddlSupplierCategory, record.MasterCategoryId)
         ' Invariant "0.00" matches the invariant parse on save, for example 1500 becomes
         ' "1500.00".
