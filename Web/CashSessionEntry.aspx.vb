@@ -183,6 +183,7 @@ Public Class CashSessionEntryPage
         Dim cashSession As CashSessionRecord = _service.GetSession(_currentUserService.GetCurrentUser(), CurrentSessionId)
         ' On a missing session the cleared form stays in place with all panels hidden.
         If cashSession Is Nothing Then
+            CurrentSessionId = 0
             ShowMessage("Cash session was not found.", True)
             Return
         End If
