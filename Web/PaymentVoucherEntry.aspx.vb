@@ -167,6 +167,7 @@ Partial Public Class PaymentVoucherEntryPage
     Private Sub LoadVoucher()
         Dim voucher = _service.GetVoucherById(_currentUserService.GetCurrentUser(), CurrentVoucherId)
         If voucher Is Nothing Then
+            CurrentVoucherId = 0
             ShowMessage("Payment voucher was not found.", True)
             Return
         End If
@@ -188,7 +189,7 @@ Partial Public Class PaymentVoucherEntryPage
         SetDropDownValue(ddlPaidFromCategory, voucher.PaidFromCategoryKey)
         BindPaidFrom()
         SetDropDownValue(ddlPaidFrom, voucher.PaidFromAccountId.ToString(CultureInfo.InvariantCulture))
-        txtAmount.Text = voucher.Amount.ToString("0.00", CultureInfo.InvariantCulture)
+        txtAmount.Text = voucher.Amount.ToString("0.00", CultureInfo.CurrentCulture)
         txtChequeDate.Text = If(voucher.ChequeDate.HasValue, voucher.ChequeDate.Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture), String.Empty)
         txtInstrumentNo.Text = voucher.InstrumentNo
         SetDropDownValue(ddlChequeStatus, voucher.ChequeStatus.ToString(CultureInfo.InvariantCulture))
@@ -276,14 +277,14 @@ Partial Public Class PaymentVoucherEntryPage
 
     Private Function ParseDecimal(value As String) As Decimal
         Dim resolvedValue As Decimal
-        ' The invariant culture is tried first, so "1,234.50" becomes 1234.50. The current culture
-        ' is the fallback. NumberStyles.Any also accepts currency symbols, thousands separators
-        ' and parentheses. If both attempts fail, TryParse leaves zero.
-        If Decimal.TryParse(value, System.Globalization.NumberStyles.Any, CultureInfo.InvariantCulture, resolvedValue) Then
+        ' The current culture is tried first, so the user's own decimal separator is honoured. The
+        ' invariant culture is the fallback. NumberStyles.Any also accepts currency symbols, thousands
+        ' separators and parentheses. If both attempts fail, TryParse leaves zero.
+        If Decimal.TryParse(value, System.Globalization.NumberStyles.Any, CultureInfo.CurrentCulture, resolvedValue) Then
             Return resolvedValue
         End If
 
-        Decimal.TryParse(value, System.Globalization.NumberStyles.Any, CultureInfo.CurrentCulture, resolvedValue)
+        Decimal.TryParse(value, System.Globalization.NumberStyles.Any, CultureInfo.InvariantCulture, resolvedValue)
         Return resolvedValue
     End Function
 
