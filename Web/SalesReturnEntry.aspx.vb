@@ -60,6 +60,9 @@ Partial Public Class SalesReturnEntry
         BindBranchSettings()
 
         If Not IsPostBack Then
+            Dim savedReturnLines As List(Of SalesInvoiceLineRecord) = GetDraftLines()
+            Dim savedReplacementLines As List(Of SalesInvoiceLineRecord) = GetReplacementDraftLines()
+            Dim savedSourceInvoice As SalesReturnSourceInvoiceRecord = GetLoadedSourceInvoice()
             ClearSearchResults()
             ClearForm()
             BindPaymentMethods()
@@ -68,6 +71,17 @@ Partial Public Class SalesReturnEntry
             If CurrentReturnInvoiceId > 0 Then
                 LoadExistingReturn()
             Else
+                If savedSourceInvoice IsNot Nothing Then
+                    SaveLoadedSourceInvoice(savedSourceInvoice)
+                    hidSourceInvoiceId.Value = savedSourceInvoice.InvoiceId.ToString(CultureInfo.InvariantCulture)
+                    txtSourceInvoiceNo.Text = savedSourceInvoice.SerialId.ToString(CultureInfo.InvariantCulture)
+                    lblLoadedSaleInfo.Text = BuildLoadedInvoiceText(savedSourceInvoice)
+                    lblLoadedSaleInfo.CssClass = "status-message status-success"
+                    gvSearchProducts.DataSource = savedSourceInvoice.Lines
+                    gvSearchProducts.DataBind()
+                End If
+                SaveDraftLines(savedReturnLines)
+                SaveReplacementDraftLines(savedReplacementLines)
                 BindDraft()
                 BindReplacementDraft()
             End If
@@ -341,7 +355,7 @@ Partial Public Class SalesReturnEntry
             _draftService.FinalizeDraftIntoTransaction(GetReplacementDraftId(), ReplacementDraftTxnType, currentUser.UserId, Nothing, Nothing)
             LogDraftEvent(DraftTxnType, GetDraftId(), "SaveTransaction", returnLines.Count, 0, "SavedReturnId=" & savedReturnId.ToString(CultureInfo.InvariantCulture))
             LogDraftEvent(ReplacementDraftTxnType, GetReplacementDraftId(), "SaveTransaction", replacementLines.Count, 0, "SavedSaleId=" & savedSaleId.ToString(CultureInfo.InvariantCulture))
-            ResetReturnDraft()
+            ClearDraftLines()
             ResetReplacementDraft()
             ClearLoadedSourceInvoice()
             ' Redirects to the saved return so that a browser refresh does not post the save
@@ -361,7 +375,7 @@ Partial Public Class SalesReturnEntry
         Dim savedSerialId As Integer = _service.GetInvoiceSerialId(currentUser, savedReturnId)
         _draftService.FinalizeDraftIntoTransaction(GetDraftId(), DraftTxnType, currentUser.UserId, Nothing, Nothing)
         LogDraftEvent(DraftTxnType, GetDraftId(), "SaveTransaction", returnLines.Count, 0, "SavedReturnId=" & savedReturnId.ToString(CultureInfo.InvariantCulture))
-        ResetReturnDraft()
+        ClearDraftLines()
         ResetReplacementDraft()
         ClearLoadedSourceInvoice()
         ' CurrentReturnInvoiceId is still the value from before the save, because the draft resets
@@ -701,7 +715,7 @@ Partial Public Class SalesReturnEntry
             ' Capping applies only to return drafts. Replacement drafts pass False, so their
             ' quantities are never limited here.
             If limitToReturnable Then
-                Dim currentMergedLine As SalesInvoiceLineRecord = mergedLines(mergedLines.Count - 1)
+                Dim currentMergedLine As SalesInvoiceLineRecord = If(existingLine, lineItem)
                 Dim returnableQty As Decimal = Math.Max(currentMergedLine.ReturnableQty, 0D)
                 ' A returnable quantity of zero or less leaves Qty uncapped. When the cap does
                 ' apply, any bonus quantity on that line is dropped.
@@ -767,7 +781,7 @@ Partial Public Class SalesReturnEntry
 
     Private Sub ClearForm()
         CurrentReturnInvoiceId = 0
-        ResetReturnDraft()
+        ClearDraftLines()
         ResetReplacementDraft()
         ClearLoadedSourceInvoice()
         txtRemarks.Text = String.Empty
