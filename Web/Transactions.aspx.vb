@@ -59,7 +59,7 @@ Partial Public Class TransactionsPage
 
         Dim openLink As HyperLink = TryCast(e.Row.FindControl("lnkOpen"), HyperLink)
         If openLink IsNot Nothing Then
-            openLink.NavigateUrl = ResolveClientUrl(record.OpenUrl)
+            openLink.NavigateUrl = If(record.OpenUrl Is Nothing, String.Empty, ResolveClientUrl(record.OpenUrl))
             ' The link is hidden when the record has no URL.
             openLink.Visible = Not String.IsNullOrWhiteSpace(record.OpenUrl)
             If record.InvoiceType = 4 Then
@@ -73,7 +73,7 @@ Partial Public Class TransactionsPage
 
         Dim printLink As HyperLink = TryCast(e.Row.FindControl("lnkPrint"), HyperLink)
         If printLink IsNot Nothing Then
-            printLink.NavigateUrl = ResolveClientUrl(record.PrintUrl)
+            printLink.NavigateUrl = If(record.PrintUrl Is Nothing, String.Empty, ResolveClientUrl(record.PrintUrl))
             printLink.Visible = Not String.IsNullOrWhiteSpace(record.PrintUrl)
             printLink.ToolTip = "Print transaction"
         End If
