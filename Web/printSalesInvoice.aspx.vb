@@ -149,17 +149,17 @@ Partial Public Class printSalesInvoice
 
     Private Sub ConfigureWhatsAppLink(mobileNo As String, customerName As String, serialId As String, invoiceDate As Date, totalAmount As Decimal)
         Dim digitsOnly As String = New String((If(mobileNo, String.Empty)).Where(Function(ch) Char.IsDigit(ch)).ToArray())
-        If String.IsNullOrWhiteSpace(digitsOnly) Then
-            lnkWhatsApp.Visible = False
-            Exit Sub
-        End If
-
         Dim invoiceId As Integer
         Integer.TryParse(Request.QueryString("Id"), invoiceId)
 
         lnkEmail.NavigateUrl = ResolveUrl(_emailService.BuildSendUrl("SalesInvoice", invoiceId, Request.RawUrl))
         lnkEmail.ToolTip = "Send invoice by email"
         lnkEmail.Visible = True
+
+        If String.IsNullOrWhiteSpace(digitsOnly) Then
+            lnkWhatsApp.Visible = False
+            Exit Sub
+        End If
 
         lnkSms.NavigateUrl = ResolveUrl(_smsService.BuildSendUrl("SalesInvoice", invoiceId, Request.RawUrl))
         lnkSms.ToolTip = "Send invoice by SMS"
