@@ -274,6 +274,7 @@ Public Class InventoryTransferEntry
 
     Protected Sub btnClearTransfer_Click(sender As Object, e As EventArgs) Handles btnClearTransfer.Click
         LogDraftEvent("CancelTransaction", GetDraftLines().Count, 0, "Clear draft requested")
+        ClearDraftLines()
         ClearForm()
         BindDraft()
     End Sub
