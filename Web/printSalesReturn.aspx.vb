@@ -47,8 +47,8 @@ Partial Class printSalesReturn
                         Dim custName As String = Convert.ToString(dr("CustomerName"))
                         Dim mobileNo As String = Convert.ToString(dr("MobileNo"))
                         lblInvoiceDate.Text = date1.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture)
-                        lblCustomer.Text = custName
-                        lblMobile.Text = mobileNo
+                        lblCustomer.Text = Server.HtmlEncode(custName)
+                        lblMobile.Text = Server.HtmlEncode(mobileNo)
 
                         Dim grossTotal As Decimal = Convert.ToDecimal(dr("GrossAmountTotal"))
                         Dim discountTotal As Decimal = Convert.ToDecimal(dr("ProductWiseDiscountTotal"))
@@ -95,15 +95,16 @@ Partial Class printSalesReturn
     Private Sub ConfigureWhatsAppLink(mobileNo As String, customerName As String, serialId As String, invoiceDate As DateTime, totalAmount As Decimal)
         Dim normalizedMobile = New String((If(mobileNo, String.Empty)).Where(AddressOf Char.IsDigit).ToArray())
 
-        If String.IsNullOrWhiteSpace(normalizedMobile) Then
-            lnkWhatsApp.Visible = False
-            Return
-        End If
         Dim invoiceId As Integer
         Integer.TryParse(Request.QueryString("Id"), invoiceId)
         lnkEmail.NavigateUrl = ResolveUrl(_emailService.BuildSendUrl("SalesReturn", invoiceId, Request.RawUrl))
         lnkEmail.ToolTip = "Send sales return by email"
         lnkEmail.Visible = True
+
+        If String.IsNullOrWhiteSpace(normalizedMobile) Then
+            lnkWhatsApp.Visible = False
+            Return
+        End If
 
         lnkSms.NavigateUrl = ResolveUrl(_smsService.BuildSendUrl("SalesReturn", invoiceId, Request.RawUrl))
         lnkSms.ToolTip = "Send sales return by SMS"
