@@ -60,6 +60,7 @@ Public Class SalesInvoiceEntry
     Private ReadOnly _discountPolicyService As New SalesDiscountPolicyService()
     Private ReadOnly _branchSettingsService As New BranchSettingsService()
     Private ReadOnly _draftService As New TransactionDraftService()
+    Private _gridValidationMessage As String
 
     ''' <summary>
     ''' Kept in ViewState because BindBranchSettings runs only on the first GET. A missing key reads
@@ -516,6 +517,7 @@ Public Class SalesInvoiceEntry
         Next
         Dim validationMessage As String = Nothing
         ApplyDiscountPolicy(draftLines, validationMessage)
+        _gridValidationMessage = validationMessage
         Return draftLines
     End Function
 
@@ -611,7 +613,7 @@ Public Class SalesInvoiceEntry
             Dim normalizedBatchNo = If(currentLine.BatchNo, String.Empty).Trim()
             Dim normalizedSaleUnit = If(currentLine.SaleUnitName, String.Empty).Trim()
             If String.IsNullOrWhiteSpace(normalizedSaleUnit) Then
-                normalizedSaleUnit = If(If(currentLine.BaseUnitOfMeasure, String.Empty).Trim(), "Unit")
+                normalizedSaleUnit = If(String.IsNullOrWhiteSpace(currentLine.BaseUnitOfMeasure), "Unit", currentLine.BaseUnitOfMeasure.Trim())
             End If
             Dim normalizedExpiryDate = If(currentLine.ExpiryDate.HasValue, currentLine.ExpiryDate.Value.Date, CType(Nothing, Date?))
             Dim existingLine = mergedLines.FirstOrDefault(Function(item) item.ProductId = currentLine.ProductId)
@@ -638,6 +640,7 @@ Public Class SalesInvoiceEntry
         Dim lines = SyncDraftFromGridIfPresent()
         Dim validationMessage As String = Nothing
         ApplyDiscountPolicy(lines, validationMessage)
+        If String.IsNullOrWhiteSpace(validationMessage) Then validationMessage = _gridValidationMessage
         SaveDraftLines(lines)
 
         gvInvoiceLines.DataSource = lines
