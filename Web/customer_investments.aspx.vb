@@ -185,13 +185,15 @@ Partial Public Class CustomerInvestmentsPage
     End Sub
 
     ''' <summary>
-    ''' The invariant culture is tried first, so it wins when both cultures accept the text, e.g.
-    ''' "1,234.50" gives 1234.50. Text neither culture can parse becomes 0.
+    ''' The invariant culture without group separators is tried first, then the current culture,
+    ''' then the invariant culture with group separators, e.g. "1,234.50" gives 1234.50. Text none
+    ''' of these can parse becomes 0.
     ''' </summary>
     Private Shared Function ParseDecimal(ByVal value As String) As Decimal
         Dim result As Decimal
-        If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, result) Then Return result
+        If Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, result) Then Return result
         If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, result) Then Return result
+        If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, result) Then Return result
         Return 0D
     End Function
 
