@@ -15,7 +15,7 @@ Public Class Session
     Private ReadOnly Net As NetworkStream
     Private ReadOnly Pg As NpgsqlConnection
     Private W As New TdsWriter()
-    Private PacketSize As Integer = 4096, InTx As Boolean, TxId As Long, RowCount As Long, IsRpc As Boolean, HadError As Boolean, LastSql As String
+    Private PacketSize As Integer = 4096, InTx As Boolean, BatchTx As Boolean, TxId As Long, RowCount As Long, IsRpc As Boolean, HadError As Boolean, LastSql As String
 
     Public Sub New(client As TcpClient)
         If client IsNot Nothing Then Net = client.GetStream()
@@ -154,6 +154,7 @@ Public Class Session
             RunList(Translator.Parse(sql), If(ps, New Dictionary(Of String, PValue)))
         Catch ex As Exception
             HadError = True
+            If BatchTx Then PgExec("ROLLBACK") : InTx = False : BatchTx = False
             WriteError(ex, sql)
         End Try
         If IsRpc Then
@@ -198,6 +199,16 @@ Public Class Session
                 Case "if"
                     Dim cx As XCtx = Nothing, cond = Translate(s.Toks, ps, cx)
                     If CInt(Scalar("SELECT CASE WHEN (" & cond & ") THEN 1 ELSE 0 END", cx, ps)) = 1 Then RunList(s.Body, ps) Else If s.Alt IsNot Nothing Then RunList(s.Alt, ps)
+                Case "begin" : If Not InTx Then PgExec("BEGIN") : InTx = True : BatchTx = True
+                Case "commit", "rollback" : If BatchTx Then PgExec(s.Kind.ToUpperInvariant()) : InTx = False : BatchTx = False
+                Case "declare"
+                    Dim cx As XCtx = Nothing, v = If(s.Toks Is Nothing, DBNull.Value, Scalar("SELECT " & Translate(s.Toks, ps, cx), cx, ps))
+                    ps(s.Arg) = New PValue With {.Value = v, .Type = If(TypeOf v Is Decimal, NpgsqlTypes.NpgsqlDbType.Numeric, NpgsqlTypes.NpgsqlDbType.Integer)}
+                Case "applock"
+                    ' sp_getapplock with @LockOwner='Transaction': a PostgreSQL lock held to the end of the transaction.
+                    Dim cx As XCtx = Nothing, resource = Translate(s.Toks, ps, cx)
+                    Scalar("SELECT pg_advisory_xact_lock(hashtext((" & resource & ")::text))", cx, ps)
+                    ps(s.Arg) = New PValue With {.Value = 0, .Type = NpgsqlTypes.NpgsqlDbType.Integer}
                 Case "identity" : If Not s.On Then Scalar("SELECT sync_identity('" & s.Arg.Replace("'", "") & "')", New XCtx(), ps)
             End Select
         Next

@@ -23,7 +23,9 @@ Public Class Tok
     End Function
 End Class
 
-' A statement of a batch. Kind: sql, if, block, noop, identity (SET IDENTITY_INSERT; Arg = table, On).
+' A statement of a batch. Kind: sql, if, block, noop, identity (SET IDENTITY_INSERT; Arg = table, On),
+' begin, commit, rollback (BEGIN TRAN ...), declare (Arg = variable, Toks = its value or Nothing),
+' applock (EXEC @Arg = sp_getapplock; Toks = the resource).
 Public Class Stmt
     Public Kind As String, Toks As List(Of Tok), Body As List(Of Stmt), Alt As List(Of Stmt), Arg As String, [On] As Boolean
 End Class
@@ -144,6 +146,14 @@ Public Class Translator
                 End While
                 I += 1
                 Return New Stmt With {.Kind = "identity", .Arg = name.ToLowerInvariant(), .On = Toks(I - 1).U = "ON"}
+            ElseIf (t0.IsW("BEGIN") AndAlso Cur(1).IsW("TRAN", "TRANSACTION")) OrElse t0.IsW("COMMIT", "ROLLBACK") Then
+                Until() : Return New Stmt With {.Kind = t0.U.ToLowerInvariant()}
+            ElseIf t0.IsW("DECLARE") AndAlso Cur(1).K = TK.Var Then
+                Dim toks = Until(), eq = toks.FindIndex(Function(x) x.IsOp("="))
+                Return New Stmt With {.Kind = "declare", .Arg = toks(1).T, .Toks = If(eq < 0, Nothing, toks.Skip(eq + 1).ToList())}
+            ElseIf t0.IsW("EXEC", "EXECUTE") AndAlso Cur(1).K = TK.Var AndAlso Cur(3).IsW("SP_GETAPPLOCK") Then
+                Dim toks = Until(), k = toks.FindIndex(Function(x) x.U = "@RESOURCE") + 2
+                Return New Stmt With {.Kind = "applock", .Arg = toks(1).T, .Toks = toks.Skip(k).TakeWhile(Function(x) Not x.IsOp(",")).ToList()}
             ElseIf t0.IsW("SET", "PRINT", "USE") Then
                 Until() : Return New Stmt With {.Kind = "noop"}
             End If
