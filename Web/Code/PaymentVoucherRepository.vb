@@ -103,10 +103,6 @@ Public Class PaymentVoucherRepository
         Dim useLoginFilter As Boolean = Not IsAdministrator(currentUser)
         Dim voucher As PaymentVoucherRecord = GetVoucherByIdInternal(currentUser, voucherId, useLoginFilter)
 
-        If voucher Is Nothing AndAlso Not IsAdministrator(currentUser) Then
-            voucher = GetVoucherByIdInternal(currentUser, voucherId, False)
-        End If
-
         Return voucher
     End Function
 
@@ -216,10 +212,6 @@ Public Class PaymentVoucherRepository
     Public Function GetVoucherHistory(ByVal currentUser As UserIdentity, ByVal fromDate As DateTime, ByVal toDate As DateTime, ByVal keyword As String) As List(Of PaymentVoucherHistoryRecord)
         Dim useLoginFilter As Boolean = Not IsAdministrator(currentUser)
         Dim historyRecords As List(Of PaymentVoucherHistoryRecord) = GetVoucherHistoryInternal(currentUser, fromDate, toDate, keyword, useLoginFilter)
-
-        If historyRecords.Count = 0 AndAlso Not IsAdministrator(currentUser) Then
-            historyRecords = GetVoucherHistoryInternal(currentUser, fromDate, toDate, keyword, False)
-        End If
 
         Return historyRecords
     End Function
