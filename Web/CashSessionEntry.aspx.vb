@@ -384,13 +384,14 @@ Public Class CashSessionEntryPage
 
     ''' <summary>
     ''' Invariant rules are tried first and win whenever they accept the text. The current culture
-    ''' is only tried when they reject it. NumberStyles.Any accepts currency symbols, group
+    ''' is only tried when they reject it. The invariant attempt accepts no group separators, so
+    ''' "12,50" falls to the current culture. NumberStyles.Any accepts currency symbols, group
     ''' separators and parentheses, so "(5.00)" gives -5. Text that parses under neither culture,
     ''' including an empty string, gives 0.
     ''' </summary>
     Private Function ParseDecimal(ByVal value As String) As Decimal
         Dim result As Decimal
-        If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, result) Then
+        If Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, result) Then
             Return result
         End If
 
