@@ -158,6 +158,12 @@ Public Class CashTests
         site.Get("/CashSessions.aspx")
         Assert.Contains(till.Name & " " & loginName & " 1,000.00 0.00 300.00 200.00 100.00 1,000.00 990.00", site.PlainText)
         Assert.Contains("CashSessionEntry.aspx?Id=" & Regex.Match(sessionUrl, "Id=(\d+)").Groups(1).Value & """", site.Html)
+
+        ' A link to a session that doesn't exist opens a new form, which opens the user's next session.
+        site.Get("/CashSessionEntry.aspx?Id=" & Id(Integer.MaxValue))
+        Assert.Equal("Cash session was not found.", site.Text("lblMessage"))
+        site.Post(Fields("ddlCashAccount", Id(till.AccountId), "ddlAssignedUser", site.OptionValue("ddlAssignedUser", loginName), "txtOpeningAmount", "50"), "btnSaveSession")
+        Assert.Equal("Opening cash saved successfully.", site.Text("lblMessage"))
     End Sub
 
     <Fact>
@@ -202,6 +208,12 @@ Public Class CashTests
         Assert.Null(service.GetVoucherById(Admin, voucherId))
         site.Get("/printPaymentVoucher.aspx?Id=" & Id(voucherId))
         Assert.Equal(404, site.Status)
+        ' The deleted voucher's link opens a new form, and saving it makes a new voucher.
+        site.Get("/PaymentVoucherEntry.aspx?Id=" & Id(voucherId))
+        Assert.Equal("Payment voucher was not found.", site.Text("lblVoucherMessage"))
+        site.Post(Fields("ddlPaidToCategory", "Supplier"), eventTarget:="ddlPaidToCategory")
+        site.Post(Fields("ddlPaidTo", Id(d.Supplier.AccountId), "ddlPaidFrom", Id(d.Till.AccountId), "txtAmount", "70"), "btnSaveVoucher")
+        Assert.StartsWith("Payment voucher saved successfully.", site.Text("lblVoucherMessage"))
     End Sub
 
     <Fact>
@@ -230,6 +242,12 @@ Public Class CashTests
         Assert.Equal("Delete reason is required.", message)
         Assert.True(service.DeleteReceipt(Admin, receiptId, "Bounced", message), message)
         Assert.Null(service.GetReceiptById(Admin, receiptId))
+        ' The deleted receipt's link opens a new form, and saving it makes a new receipt.
+        Dim site = SiteClient.SignedIn()
+        site.Get("/CustomerPaymentReceiptEntry.aspx?Id=" & Id(receiptId))
+        Assert.Equal("Payment receipt was not found.", site.Text("lblReceiptMessage"))
+        site.Post(Fields("ddlCustomer", Id(d.Customer.AccountId), "ddlReceiptFrom", Id(d.Till.AccountId), "txtAmount", "40"), "btnSaveReceipt")
+        Assert.StartsWith("Customer payment receipt saved successfully.", site.Text("lblReceiptMessage"))
     End Sub
 
     <Fact>
