@@ -287,6 +287,8 @@ Public Class CashTests
         Assert.Equal("Only managers can close cash sessions.", message)
         Assert.True(service.CloseSession(manager, sessionId, 0D, "", message), message)
         Assert.Null(service.GetOpenSession(cashier))
+        Assert.False(service.AddDeposit(cashier, deposit, message))
+        Assert.Equal("This cash session is already closed.", message)
         session.SessionId = sessionId
         Assert.False(service.SaveSession(manager, session, sessionId, message))
         Assert.Equal("Closed cash sessions cannot be edited.", message)
