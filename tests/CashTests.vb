@@ -395,6 +395,27 @@ Public Class CashTests
         Assert.Equal("Delete reason is required.", message)
     End Sub
 
+    <Fact>
+    Public Sub ACashierSeesOnlyTheReceiptsAndVouchersTheyEntered()
+        Dim branch = PrivateBranch()
+        Dim clerk = BranchUser(branch, Random.Next(100000, 999999), "Cashier")
+        Dim other = BranchUser(branch, clerk.UserId + 1, "Cashier")
+        Dim d = NewAccounts(clerk)
+        Dim receipts As New CustomerPaymentReceiptService()
+        Dim vouchers As New PaymentVoucherService()
+        Dim message As String = Nothing
+        Dim receiptId, voucherId As Integer
+        Assert.True(receipts.Save(clerk, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToAccountId = d.Customer.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.Till.AccountId, .Amount = 60D}, receiptId, message), message)
+        Assert.True(vouchers.Save(clerk, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToCategoryKey = "Supplier", .PaidToAccountId = d.Supplier.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.Till.AccountId, .Amount = 30D}, voucherId, message), message)
+        Assert.Equal(receiptId, receipts.GetReceiptHistory(clerk, Date.Today, Date.Today, "").Single().VoucherId)
+        Assert.Equal(voucherId, vouchers.GetVoucherById(clerk, voucherId).VoucherId)
+
+        Assert.Null(receipts.GetReceiptById(other, receiptId))
+        Assert.Empty(receipts.GetReceiptHistory(other, Date.Today, Date.Today, ""))
+        Assert.Null(vouchers.GetVoucherById(other, voucherId))
+        Assert.Empty(vouchers.GetVoucherHistory(other, Date.Today, Date.Today, ""))
+    End Sub
+
     ' ---- helpers ----
 
     Private Shared Function Suffix() As String
