@@ -416,6 +416,32 @@ Public Class CashTests
         Assert.Empty(vouchers.GetVoucherHistory(other, Date.Today, Date.Today, ""))
     End Sub
 
+    <Fact>
+    Public Sub ReceiptStoredAsTypeOneIsUpdatedAndDeleted()
+        Dim d = Data()
+        Dim service As New CustomerPaymentReceiptService()
+        Dim message As String = Nothing
+        Dim receiptId As Integer
+        Assert.True(service.Save(Admin, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToAccountId = d.Customer.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.Till.AccountId, .Amount = 20D}, receiptId, message), message)
+        ' Receipts of older data carry VoucherType 1; the receipt screens list and open them too.
+        Using connection = DatabaseFactory.CreateConnection()
+            Using command As New System.Data.SqlClient.SqlCommand("UPDATE Vouchers SET VoucherType = 1 WHERE EnterpriseId = @EnterpriseId AND BranchId = @BranchId AND Id = @Id", connection)
+                command.Parameters.AddWithValue("@EnterpriseId", Admin.EnterpriseId)
+                command.Parameters.AddWithValue("@BranchId", Admin.BranchId)
+                command.Parameters.AddWithValue("@Id", receiptId)
+                connection.Open()
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+
+        Dim receipt = service.GetReceiptById(Admin, receiptId)
+        receipt.Amount = 25D
+        Assert.True(service.Save(Admin, receipt, receiptId, message), message)
+        Assert.Equal(25D, service.GetReceiptById(Admin, receiptId).Amount)
+        Assert.True(service.DeleteReceipt(Admin, receiptId, "Entered twice", message), message)
+        Assert.Null(service.GetReceiptById(Admin, receiptId))
+    End Sub
+
     ' ---- helpers ----
 
     Private Shared Function Suffix() As String
