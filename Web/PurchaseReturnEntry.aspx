@@ -59,10 +59,10 @@
                                 <asp:TemplateField HeaderText="Return item">
                                     <ItemTemplate>
                                         <div class="entry-card entry-card-line">
-                                            <div class="entry-card-title"><span class="entry-kind-prefix"><%# If(Convert.ToBoolean(Eval("IsServiceItem")), "Service", "Product") %></span><span class="entry-kind-separator"> - </span><%# Convert.ToString(Eval("ProductName")) %></div>
+                                            <div class="entry-card-title"><span class="entry-kind-prefix"><%# If(Convert.ToBoolean(Eval("IsServiceItem")), "Service", "Product") %></span><span class="entry-kind-separator"> - </span><%#: Convert.ToString(Eval("ProductName")) %></div>
                                             <div class="entry-card-meta">
                                                 <span>Barcode: <%# If(String.IsNullOrWhiteSpace(Convert.ToString(Eval("Barcode"))), "-", Eval("Barcode")) %></span>
-                                                <span><%# If(String.IsNullOrWhiteSpace(Convert.ToString(Eval("BatchNo"))), "Batch: -", "Batch: " & Convert.ToString(Eval("BatchNo"))) %></span>
+                                                <span><%#: If(String.IsNullOrWhiteSpace(Convert.ToString(Eval("BatchNo"))), "Batch: -", "Batch: " & Convert.ToString(Eval("BatchNo"))) %></span>
                                                 <span><%# If(Eval("ExpiryDate") Is Nothing OrElse Eval("ExpiryDate") Is DBNull.Value OrElse String.IsNullOrWhiteSpace(Convert.ToString(Eval("ExpiryDate"))), "Expiry: -", "Expiry: " & String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0:MM/dd/yyyy}", Eval("ExpiryDate"))) %></span>
                                                 <span>Max qty: <%# String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0:N2}", Eval("ReturnableQty")) %></span>
                                             </div>
