@@ -320,10 +320,9 @@ Public Class PurchaseInvoiceRepository
             Return invoiceId
         End If
 
-        ' Invoice Id is max+1 across every invoice of the enterprise, whatever the branch or type.
-        ' The serial number is scoped to this branch's purchase invoices. Both are read on their
-        ' own connections before the save transaction begins.
-        invoiceId = GetNextInvoiceId(currentUser.EnterpriseId)
+        ' Invoice Id is max+1 across every invoice of the enterprise, whatever the branch or type,
+        ' read inside the save transaction. The serial number is scoped to this branch's purchase
+        ' invoices and read on its own connection before the save transaction begins.
         Dim serialId As Integer = GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId)
         SaveInvoiceInternal(currentUser, invoiceId, serialId, supplierId, supplierName, mobileNo, invoiceDate, manualInvoiceNo, remarks, payment, lines, True)
         Return invoiceId
@@ -348,7 +347,7 @@ Public Class PurchaseInvoiceRepository
         SaveInvoiceInternal(currentUser, invoiceId, serialId, supplierId, supplierName, mobileNo, invoiceDate, manualInvoiceNo, remarks, payment, lines, False)
     End Sub
 
-    Private Sub SaveInvoiceInternal(currentUser As UserIdentity, invoiceId As Integer, serialId As Integer, supplierId As Integer, supplierName As String, mobileNo As String, invoiceDate As DateTime, manualInvoiceNo As String, remarks As String, payment As Decimal, lines As List(Of SalesInvoiceLineRecord), isNew As Boolean)
+    Private Sub SaveInvoiceInternal(currentUser As UserIdentity, ByRef invoiceId As Integer, serialId As Integer, supplierId As Integer, supplierName As String, mobileNo As String, invoiceDate As DateTime, manualInvoiceNo As String, remarks As String, payment As Decimal, lines As List(Of SalesInvoiceLineRecord), isNew As Boolean)
         ' Captured once so the header and every line of this save carry the same timestamp.
         Dim nowValue As DateTime = DateTime.Now
         ' Totals are computed before the transaction. lines must not be Nothing; an empty list
@@ -366,6 +365,7 @@ Public Class PurchaseInvoiceRepository
             Using transaction = connection.BeginTransaction()
                 Try
                     If isNew Then
+                        invoiceId = GetNextInvoiceId(connection, transaction, currentUser.EnterpriseId)
                         InsertHeader(connection, transaction, currentUser, invoiceId, serialId, supplierId, supplierName, mobileNo, invoiceDate, manualInvoiceNo, remarks, payment, balance, grandTotal, discountTotal, grossTotal, nowValue)
                     Else
                         UpdateHeader(connection, transaction, currentUser, invoiceId, supplierId, supplierName, mobileNo, invoiceDate, manualInvoiceNo, remarks, payment, balance, grandTotal, discountTotal, grossTotal, nowValue)
@@ -512,13 +512,10 @@ Public Class PurchaseInvoiceRepository
     ''' <summary>
     ''' The ISNULL makes the first invoice of an enterprise get Id 1.
     ''' </summary>
-    Private Function GetNextInvoiceId(enterpriseId As Integer) As Integer
-        Using connection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM Invoice01 WHERE EnterpriseId=@EnterpriseId", connection)
-                command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
-                connection.Open()
-                Return Convert.ToInt32(command.ExecuteScalar())
-            End Using
+    Private Function GetNextInvoiceId(connection As SqlConnection, transaction As SqlTransaction, enterpriseId As Integer) As Integer
+        Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM Invoice01 WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId=@EnterpriseId", connection, transaction)
+            command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
+            Return Convert.ToInt32(command.ExecuteScalar())
         End Using
     End Function
 
