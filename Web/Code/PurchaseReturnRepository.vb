@@ -193,9 +193,9 @@ Public Class PurchaseReturnRepository
 
     Public Function SaveReturnInvoice(currentUser As UserIdentity, returnInvoiceId As Integer, sourceInvoiceId As Integer, supplierId As Integer, supplierName As String, mobileNo As String, manualInvoiceNo As String, remarks As String, lines As List(Of SalesInvoiceLineRecord)) As Integer
         ' An edit keeps the existing Id and SerialId. A new return gets the next Id across the
-        ' whole enterprise and a serial scoped to enterprise, branch and return type. Both are
-        ' read on their own connections before the transaction starts.
-        Dim invoiceId As Integer = If(returnInvoiceId > 0, returnInvoiceId, GetNextInvoiceId(currentUser.EnterpriseId))
+        ' whole enterprise, read inside the transaction, and a serial scoped to enterprise, branch
+        ' and return type, read on its own connection before the transaction starts.
+        Dim invoiceId As Integer = returnInvoiceId
         Dim serialId As Integer = If(returnInvoiceId > 0, GetSerialId(currentUser, returnInvoiceId, PurchaseReturnType), GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId, PurchaseReturnType))
         Dim invoiceDate As Date = Date.Today
         Dim nowValue As Date = Date.Now
@@ -219,6 +219,7 @@ Public Class PurchaseReturnRepository
                         ' the inserts, or the new lines would be marked deleted too.
                         MarkReturnLinesDeleted(connection, transaction, currentUser, invoiceId)
                     Else
+                        invoiceId = GetNextInvoiceId(connection, transaction, currentUser.EnterpriseId)
                         InsertHeader(connection, transaction, currentUser, invoiceId, serialId, sourceInvoiceId, supplierId, supplierName, mobileNo, manualInvoiceNo, remarks, grossTotal, discountTotal, total, nowValue)
                     End If
                     For index As Integer = 0 To lines.Count - 1
@@ -532,15 +533,12 @@ Public Class PurchaseReturnRepository
         End Using
     End Sub
 
-    Private Function GetNextInvoiceId(enterpriseId As Integer) As Integer
-        Using connection = DatabaseFactory.CreateConnection()
-            ' Ids are unique per enterprise, not per branch. The first invoice of an enterprise
-            ' gets 1.
-            Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM Invoice01 WHERE EnterpriseId=@EnterpriseId", connection)
-                command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
-                connection.Open()
-                Return Convert.ToInt32(command.ExecuteScalar(), CultureInfo.InvariantCulture)
-            End Using
+    Private Function GetNextInvoiceId(connection As SqlConnection, transaction As SqlTransaction, enterpriseId As Integer) As Integer
+        ' Ids are unique per enterprise, not per branch. The first invoice of an enterprise
+        ' gets 1.
+        Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM Invoice01 WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId=@EnterpriseId", connection, transaction)
+            command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
+            Return Convert.ToInt32(command.ExecuteScalar(), CultureInfo.InvariantCulture)
         End Using
     End Function
 
