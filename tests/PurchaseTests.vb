@@ -148,6 +148,16 @@ Public Class PurchaseTests
         Assert.Equal("Return quantity cannot be greater than the purchased quantity for one or more items.", message)
         Assert.False(New PurchaseReturnService().SavePurchaseReturn(Admin, 0, 0, 0, "", "", New List(Of SalesInvoiceLineRecord) From {line}, 0, message))
         Assert.Equal("Load a purchase invoice before saving the return.", message)
+
+        ' Two batches of one product: a return from batch B1 leaves all of batch B2 to return.
+        Dim batches = {"B1", "B2"}.Select(Function(batch) New SalesInvoiceLineRecord With {.ProductId = product.Id, .Qty = 5D, .Rate = 10D, .PurchasePrice = 10D, .BatchNo = batch}).ToList()
+        Dim sourceId As Integer
+        Assert.True(New PurchaseInvoiceService().SaveInvoice(Admin, Data.Value.SupplierId, Date.Today, manualNo & "B", "", 0D, batches, sourceId, message), message)
+        Dim returned As New SalesInvoiceLineRecord With {.ProductId = product.Id, .Qty = 2D, .ReturnableQty = 5D, .Rate = 10D, .BatchNo = "B1"}
+        Assert.True(New PurchaseReturnService().SavePurchaseReturn(Admin, 0, sourceId, Data.Value.SupplierId, "", "", New List(Of SalesInvoiceLineRecord) From {returned}, 0, message), message)
+        c.Post(Fields("txtSourceInvoiceNo", manualNo & "B"), button:="btnLoadPurchaseInvoice")
+        Assert.Contains("Purchased qty: 3.00", c.PlainText)
+        Assert.Contains("Purchased qty: 5.00", c.PlainText)
     End Sub
 
     <Fact>
