@@ -217,6 +217,8 @@ Public Class PurchaseTests
         c.Post(Fields("txtLineQty", "3", "ddlToBranch", Data.Value.BranchId.ToString(CultureInfo.InvariantCulture)), button:="btnSaveTransfer")
         Assert.Equal("Transfer quantity cannot be greater than available quantity for one or more items.", c.Text("lblMessage"))
         Assert.Equal(2D, Stock(product.Id))
+        c.Post(Nothing, button:="btnClearTransfer")
+        Assert.Contains("Add products by barcode or search to start the transfer.", c.PlainText)
     End Sub
 
     <Fact>
