@@ -264,6 +264,19 @@ Public Class PurchaseTests
     End Sub
 
     <Fact>
+    Public Sub BarcodeSheetRemovesOnlyTheRowClickedOfAProductAddedTwice()
+        Dim product = NewProduct()
+        Dim c = SiteClient.SignedIn()
+        c.Get("/Reports/BarcodePrinting.aspx")
+        c.Post(Fields("txtProductSearch", product.Barcode), button:="btnSearchProducts")
+        c.Post(Fields("ddlProduct", c.OptionValue("ddlProduct", product.Tag), "txtQty", "1"), button:="btnAdd")
+        c.Post(Fields("ddlProduct", c.OptionValue("ddlProduct", product.Tag), "txtQty", "2"), button:="btnAdd")
+        Dim removeLinks = Regex.Matches(c.Html, "__doPostBack\(&#39;([^&]*btnRemove)&#39;").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        c.Post(Nothing, eventTarget:=removeLinks(1))
+        Assert.Equal("1", c.GridRows("gvBarcodeItems").Single()(3))
+    End Sub
+
+    <Fact>
     Public Sub PrintsAnswerNotFoundForAnUnknownDocument()
         Dim c = SiteClient.SignedIn()
         For Each page In {"/printPurchaseInvoice.aspx?Id=", "/printPurchaseReturn.aspx?Id=", "/printInventoryTransfer.aspx?Id="}
