@@ -57,6 +57,20 @@ Public Class MasterDataTests
     End Sub
 
     <Fact>
+    Public Sub SupplierWithoutACategoryOpensWithNoCategoryChosen()
+        Dim site = AccountPage("Suppliers")
+        Dim name = "Supplier C " & Suffix
+        SaveAccount(site, "Supplier", name & " 1", "", "")
+        SaveAccount(site, "Supplier", name & " 2", "", "")
+        Sql("UPDATE Accounts SET MasterCategoryId = NULL WHERE Name = @p0", name & " 2")
+        site.Post(New Dictionary(Of String, String) From {{"txtSupplierSearch", name}}, eventTarget:="txtSupplierSearch")
+        site.Post(Nothing, eventTarget:=RowTarget(site, name & " 1"))
+        Assert.NotEqual("", site.Field("ddlSupplierCategory"))
+        site.Post(Nothing, eventTarget:=RowTarget(site, name & " 2"))
+        Assert.Equal("", site.Field("ddlSupplierCategory"))
+    End Sub
+
+    <Fact>
     Public Sub CustomerMobileMustBeUniqueInTheBranch()
         Dim site = AccountPage("Customers")
         Dim mobile = "0399" & Suffix
