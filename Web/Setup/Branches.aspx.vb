@@ -366,7 +366,7 @@ Public Class Setup_BranchesPage
 
     Private Function ParseDecimal(value As String) As Decimal
         Dim parsedValue As Decimal
-        If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, parsedValue) Then
+        If Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, parsedValue) Then
             Return parsedValue
         End If
 
