@@ -86,6 +86,19 @@ Public Class ServicesTests
                 Assert.Equal(text, WebUtility.UrlDecode(site.Location.Substring(site.Location.IndexOf("=") + 1)))
             End Sub)
         Assert.Single(ReceivedAll("whatsapp", "92321" & digits))
+
+        ' A name pasted with a tab in it still goes out as a readable JSON body.
+        Dim pastedDigits = RandomDigits(7)
+        Dim pasted = NewCustomer("0321 " & pastedDigits)
+        pasted.Name = "Pasted" & vbTab & "name " & pastedDigits
+        Dim sale = NewSale(pasted, Nothing, 50D)
+        WithSettings(AddressOf WhatsAppSettings,
+            Sub()
+                Dim site = SiteClient.SignedIn()
+                site.Get("/WhatsAppSend.aspx?kind=SalesInvoice&id=" & sale.Id)
+                Assert.Equal("WhatsApp message sent successfully using the enterprise API.", site.Text("lblStatus"))
+            End Sub)
+        Assert.StartsWith("Dear " & pasted.Name & ",", Received("whatsapp", "92321" & pastedDigits).Element("request").Element("text").Element("body").Value)
     End Sub
 
     <Fact>
