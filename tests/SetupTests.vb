@@ -37,6 +37,10 @@ Public Class SetupTests
             Dim other = SiteClient.SignedIn()
             other.Get("/Setup/EnterpriseInformation.aspx")
             Assert.Equal(newCity, other.Field("txtCity"))
+
+            ' Text saved with spaces around it shows as it was stored, trimmed.
+            client.Post(Fields("txtCity", "  " & newCity & "  "), "btnSave")
+            Assert.Equal(newCity, client.Field("txtCity"))
         Finally
             client.Get("/Setup/EnterpriseInformation.aspx")
             client.Post(Fields("txtCity", city), "btnSave")
