@@ -85,7 +85,14 @@ Public Class SetupTests
         browser.Get(logoUrl)
         Assert.Equal(200, browser.Status)
 
-        client.Post(Nothing, "btnDeleteLogo")
+        ' A delete whose branch save is refused keeps the logo, on the branch and on disk.
+        client.Post(Fields("txtEmailAddress", "branch@"), "btnDeleteLogo")
+        Assert.Equal("Enter a valid branch email address.", client.Text("lblMessage"))
+        Assert.Equal(logoUrl, client.Field("txtLogoUrl"))
+        browser.Get(logoUrl)
+        Assert.Equal(200, browser.Status)
+
+        client.Post(Fields("txtEmailAddress", ""), "btnDeleteLogo")
         Assert.Equal("Branch logo deleted.", client.Text("lblMessage"))
         Assert.Equal("", client.Field("txtLogoUrl"))
         browser.Get(logoUrl)
