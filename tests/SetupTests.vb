@@ -361,6 +361,17 @@ Public Class SetupTests
         ' The cash accounts page asks for no permission of its own.
         manager.Get("/MenuSetup/CashAccounts.aspx")
         Assert.EndsWith("/MenuSetup/CashAccounts.aspx", manager.Url)
+
+        ' The branch form, left open from the admin's sign-in, saves nothing when the manager sends it.
+        Dim admin = SiteClient.SignedIn()
+        admin.Get("/Setup/Branches.aspx")
+        Dim name = "Branch " & Suffix()
+        manager.Html = admin.Html
+        manager.Url = admin.Url
+        manager.Post(Fields("txtBranchName", name), "btnSave")
+        Assert.Contains("/Dashboard/Home.aspx?denied=1", manager.Url)
+        admin.Get("/Setup/Branches.aspx")
+        Assert.DoesNotContain(name, admin.PlainText)
     End Sub
 
     <Fact>
