@@ -113,11 +113,11 @@ Partial Public Class SalesHistory
     End Sub
 
     Private Sub ToggleAdminColumns()
-        Dim isFullAdmin = CanDeleteInvoice()
+        Dim canVoidInvoices = CanDeleteInvoice()
         ' These indexes must match the column order in the markup; the footer blanks the same
         ' cells.
-        gvInvoices.Columns(5).Visible = isFullAdmin
-        gvInvoices.Columns(7).Visible = isFullAdmin
+        gvInvoices.Columns(5).Visible = canVoidInvoices
+        gvInvoices.Columns(7).Visible = canVoidInvoices
     End Sub
 
     Private Function CanDeleteInvoice() As Boolean
