@@ -107,7 +107,7 @@ Public Class PaymentVoucherRepository
     End Function
 
     Private Function GetVoucherByIdInternal(ByVal currentUser As UserIdentity, ByVal voucherId As Integer, ByVal includeLoginFilter As Boolean) As PaymentVoucherRecord
-        Dim historyFilter As String = "v.EnterpriseId = @EnterpriseId AND v.BranchId = @BranchId AND v.Id = @Id AND ISNULL(v.Deleted, 0) = 0 AND v.VoucherType IN (@VoucherType, @LegacyVoucherType) AND (ISNULL(v.DrAccountCategory, '') IN ('Customer','Supplier','Employee','Investor','Expenses','MiscellaneousCategories','FixedAssets','BankAccounts') OR (ISNULL(v.DrAccountCategory, '') = '' AND (ISNULL(drAccount.Category, 0) IN (2,3,4,5) OR drExpense.Id IS NOT NULL OR drMisc.Id IS NOT NULL OR drFixed.Id IS NOT NULL OR drBank.Id IS NOT NULL)))"
+        Dim voucherFilter As String = "v.EnterpriseId = @EnterpriseId AND v.BranchId = @BranchId AND v.Id = @Id AND ISNULL(v.Deleted, 0) = 0 AND v.VoucherType IN (@VoucherType, @LegacyVoucherType) AND (ISNULL(v.DrAccountCategory, '') IN ('Customer','Supplier','Employee','Investor','Expenses','MiscellaneousCategories','FixedAssets','BankAccounts') OR (ISNULL(v.DrAccountCategory, '') = '' AND (ISNULL(drAccount.Category, 0) IN (2,3,4,5) OR drExpense.Id IS NOT NULL OR drMisc.Id IS NOT NULL OR drFixed.Id IS NOT NULL OR drBank.Id IS NOT NULL)))"
         Dim sql As String = "SELECT TOP 1 v.Id, v.SerialId, v.Date, " & _
             "CASE " & _
             " WHEN ISNULL(v.DrAccountCategory, '') <> '' THEN v.DrAccountCategory " & _
@@ -153,7 +153,7 @@ Public Class PaymentVoucherRepository
             "LEFT JOIN Logins createdLogin ON createdLogin.EnterpriseId = v.EnterpriseId AND createdLogin.BranchId = v.BranchId AND createdLogin.LoginId = v.LoginId " & _
             "LEFT JOIN Logins modifiedLogin ON modifiedLogin.EnterpriseId = v.EnterpriseId AND modifiedLogin.BranchId = v.BranchId AND modifiedLogin.LoginId = v.ModifiedBy " & _
             "LEFT JOIN Logins deletedLogin ON deletedLogin.EnterpriseId = v.EnterpriseId AND deletedLogin.BranchId = v.BranchId AND deletedLogin.LoginId = v.DeletedBy " & _
-            "WHERE " & historyFilter
+            "WHERE " & voucherFilter
 
         If includeLoginFilter Then
             sql &= " AND v.LoginId = @LoginId"
