@@ -270,14 +270,14 @@ Partial Public Class PurchaseInvoiceEntry
         Dim totalGross = lines.Sum(Function(item) item.GrossAmount)
         Dim totalDiscount = lines.Sum(Function(item) item.TotalDiscount)
         Dim grandTotal = lines.Sum(Function(item) item.Amount)
-        Dim payAmt = ParseDecimal(txtPayment.Text)
+        Dim paidAmount = ParseDecimal(txtPayment.Text)
 
         lblQtyTotal.Text = totalQty.ToString("N2", CultureInfo.InvariantCulture)
         lblGrossAmount.Text = totalGross.ToString("N2", CultureInfo.InvariantCulture)
         lblLineDiscount.Text = totalDiscount.ToString("N2", CultureInfo.InvariantCulture)
         lblGrandTotal.Text = grandTotal.ToString("N2", CultureInfo.InvariantCulture)
         ' The balance is floored at zero. A total of 100.00 with 120.00 paid shows 0.00.
-        lblBalance.Text = Math.Max(grandTotal - payAmt, 0D).ToString("N2", CultureInfo.InvariantCulture)
+        lblBalance.Text = Math.Max(grandTotal - paidAmount, 0D).ToString("N2", CultureInfo.InvariantCulture)
     End Sub
 
     ''' <summary>
