@@ -6,14 +6,14 @@ Public NotInheritable Class DatabaseFactory
     End Sub
 
     Public Shared Function CreateConnection() As SqlConnection
-        Dim ci = ConfigurationManager.ConnectionStrings("SysConnection")
+        Dim connectionSetting = ConfigurationManager.ConnectionStrings("SysConnection")
         ' A missing or blank entry fails here with a clear configuration error, not later when the
         ' connection opens.
-        If ci Is Nothing OrElse String.IsNullOrWhiteSpace(ci.ConnectionString) Then
+        If connectionSetting Is Nothing OrElse String.IsNullOrWhiteSpace(connectionSetting.ConnectionString) Then
             Throw New ConfigurationErrorsException("Missing connection string: SysConnection")
         End If
         ' Returned unopened; the caller opens and disposes it.
-        Return New SqlConnection(ci.ConnectionString)
+        Return New SqlConnection(connectionSetting.ConnectionString)
     End Function
 
 End Class
