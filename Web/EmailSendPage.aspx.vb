@@ -75,9 +75,9 @@ Public Class EmailSendPage
             Case "SALESRETURN"
                 Return GetInvoicePayload(transactionId, Enums.InvoiceType.SalesReturn, "Sales Return")
             Case "PAYMENTVOUCHER"
-                Return GetVoucherPayload(transactionId, Enums.voucherType.PaymentVoucher, "Payment Voucher")
+                Return GetVoucherPayload(transactionId, Enums.VoucherType.PaymentVoucher, "Payment Voucher")
             Case "CUSTOMERRECEIPT"
-                Return GetVoucherPayload(transactionId, Enums.voucherType.CustomerPaymentReceipt, "Customer Payment Receipt")
+                Return GetVoucherPayload(transactionId, Enums.VoucherType.CustomerPaymentReceipt, "Customer Payment Receipt")
             Case Else
                 Return Nothing
         End Select

@@ -10,7 +10,7 @@ Public NotInheritable Class Enums
         SalesReturn = 5
     End Enum
 
-    Public Enum voucherType
+    Public Enum VoucherType
         PaymentVoucher = 1
         CustomerPaymentReceipt = 2
     End Enum
