@@ -67,16 +67,16 @@ Partial Public Class SmsSendPage
     Private Function GetPayload(kind As String, transactionId As Integer) As SmsPayload
         Select Case kind.Trim().ToUpperInvariant()
             Case "SALESINVOICE"
-                Return GetInvoicePayload(transactionId, 4, "invoice")
+                Return GetInvoicePayload(transactionId, Enums.InvoiceType.SalesInvoice, "invoice")
 
             Case "SALESRETURN"
-                Return GetInvoicePayload(transactionId, 5, "sales return")
+                Return GetInvoicePayload(transactionId, Enums.InvoiceType.SalesReturn, "sales return")
 
             Case "PAYMENTVOUCHER"
-                Return GetVoucherPayload(transactionId, 1, "payment voucher")
+                Return GetVoucherPayload(transactionId, Enums.VoucherType.PaymentVoucher, "payment voucher")
 
             Case "CUSTOMERRECEIPT"
-                Return GetVoucherPayload(transactionId, 2, "payment receipt")
+                Return GetVoucherPayload(transactionId, Enums.VoucherType.CustomerPaymentReceipt, "payment receipt")
 
             Case Else
                 Return Nothing

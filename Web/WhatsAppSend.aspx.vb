@@ -88,13 +88,13 @@ Public Partial Class WhatsAppSendPage
             Case "SALESINVOICE"
                 ' The type number and the label travel together. Changing one without the other
                 ' mislabels the message.
-                Return GetInvoicePayload(transactionId, 4, "invoice")
+                Return GetInvoicePayload(transactionId, Enums.InvoiceType.SalesInvoice, "invoice")
             Case "SALESRETURN"
-                Return GetInvoicePayload(transactionId, 5, "sales return")
+                Return GetInvoicePayload(transactionId, Enums.InvoiceType.SalesReturn, "sales return")
             Case "PAYMENTVOUCHER"
-                Return GetVoucherPayload(transactionId, 1, "payment voucher")
+                Return GetVoucherPayload(transactionId, Enums.VoucherType.PaymentVoucher, "payment voucher")
             Case "CUSTOMERRECEIPT"
-                Return GetVoucherPayload(transactionId, 2, "payment receipt")
+                Return GetVoucherPayload(transactionId, Enums.VoucherType.CustomerPaymentReceipt, "payment receipt")
             Case Else
                 Return Nothing
         End Select
