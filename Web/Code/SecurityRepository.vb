@@ -703,7 +703,7 @@ Public Class SecurityRepository
         End Using
 
         Dim displayName As String = If(String.IsNullOrWhiteSpace(record.DisplayName), record.LoginName, record.DisplayName)
-        Dim isActive As Boolean = record.StatusId <> 2 AndAlso Not record.Deleted
+        Dim isActive As Boolean = record.StatusId <> LegacyLoginStatus.Blocked AndAlso Not record.Deleted
 
         If existingCount > 0 Then
             Using cmd As New SqlCommand("UPDATE AppUsers SET UserName = @UserName, DisplayName = @DisplayName, IsActive = @IsActive WHERE UserId = @UserId", connection, transaction)

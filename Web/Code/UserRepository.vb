@@ -12,7 +12,7 @@ Public Class UserRepository
             .DisplayName = "System Administrator",
             .RoleName = "Admin",
             .LegacyCategoryId = 2,
-            .StatusId = 1,
+            .StatusId = LegacyLoginStatus.Active,
             .MaxSalesDiscountPercent = 100D,
             .AllowBonusItems = True,
             .Roles = New List(Of AppRoleRecord) From {
@@ -26,7 +26,7 @@ Public Class UserRepository
             .DisplayName = "General Manager",
             .RoleName = "Manager",
             .LegacyCategoryId = 3,
-            .StatusId = 1,
+            .StatusId = LegacyLoginStatus.Active,
             .MaxSalesDiscountPercent = 10D,
             .AllowBonusItems = False,
             .Roles = New List(Of AppRoleRecord) From {
@@ -101,7 +101,7 @@ Public Class UserRepository
                     End If
 
                     Dim user As UserIdentity = MapLegacyUser(reader, 0)
-                    If user.StatusId = 2 Then
+                    If user.StatusId = LegacyLoginStatus.Blocked Then
                         Return Nothing
                     End If
 
