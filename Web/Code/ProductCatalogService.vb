@@ -43,7 +43,7 @@ Public Class ProductCatalogService
 
         Return New ProductVariantRecord() With {
             .ProductFamilyId = familyId,
-            .TaxPercent = CDec(If(latestVariant.TaxPercent, 0D)),
+            .TaxPercent = If(latestVariant.TaxPercent, 0D),
             .PurchasePrice = latestVariant.PurchasePrice,
             .SalePrice = latestVariant.SalePrice,
             .DiscountPercent = latestVariant.DiscountPercent,
