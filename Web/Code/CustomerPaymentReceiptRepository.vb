@@ -94,8 +94,7 @@ Public Class CustomerPaymentReceiptRepository
 
     Public Function GetReceiptById(currentUser As UserIdentity, voucherId As Integer) As PaymentVoucherRecord
         Dim restrictToCurrentUser As Boolean = Not IsAdministrator(currentUser)
-        Dim receipt As PaymentVoucherRecord = GetReceiptByIdInternal(currentUser, voucherId, restrictToCurrentUser)
-        Return receipt
+        Return GetReceiptByIdInternal(currentUser, voucherId, restrictToCurrentUser)
     End Function
 
     Private Function GetReceiptByIdInternal(currentUser As UserIdentity, voucherId As Integer, includeLoginFilter As Boolean) As PaymentVoucherRecord
@@ -178,8 +177,7 @@ Public Class CustomerPaymentReceiptRepository
 
     Public Function GetReceiptHistory(currentUser As UserIdentity, fromDate As DateTime, toDate As DateTime, keyword As String) As List(Of PaymentVoucherHistoryRecord)
         Dim restrictToCurrentUser As Boolean = Not IsAdministrator(currentUser)
-        Dim items As List(Of PaymentVoucherHistoryRecord) = GetReceiptHistoryInternal(currentUser, fromDate, toDate, keyword, restrictToCurrentUser)
-        Return items
+        Return GetReceiptHistoryInternal(currentUser, fromDate, toDate, keyword, restrictToCurrentUser)
     End Function
 
     Private Function GetReceiptHistoryInternal(currentUser As UserIdentity, fromDate As DateTime, toDate As DateTime, keyword As String, includeLoginFilter As Boolean) As List(Of PaymentVoucherHistoryRecord)

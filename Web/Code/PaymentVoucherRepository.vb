@@ -101,9 +101,7 @@ Public Class PaymentVoucherRepository
 
     Public Function GetVoucherById(ByVal currentUser As UserIdentity, ByVal voucherId As Integer) As PaymentVoucherRecord
         Dim useLoginFilter As Boolean = Not IsAdministrator(currentUser)
-        Dim voucher As PaymentVoucherRecord = GetVoucherByIdInternal(currentUser, voucherId, useLoginFilter)
-
-        Return voucher
+        Return GetVoucherByIdInternal(currentUser, voucherId, useLoginFilter)
     End Function
 
     Private Function GetVoucherByIdInternal(ByVal currentUser As UserIdentity, ByVal voucherId As Integer, ByVal includeLoginFilter As Boolean) As PaymentVoucherRecord
@@ -211,9 +209,7 @@ Public Class PaymentVoucherRepository
 
     Public Function GetVoucherHistory(ByVal currentUser As UserIdentity, ByVal fromDate As DateTime, ByVal toDate As DateTime, ByVal keyword As String) As List(Of PaymentVoucherHistoryRecord)
         Dim useLoginFilter As Boolean = Not IsAdministrator(currentUser)
-        Dim historyRecords As List(Of PaymentVoucherHistoryRecord) = GetVoucherHistoryInternal(currentUser, fromDate, toDate, keyword, useLoginFilter)
-
-        Return historyRecords
+        Return GetVoucherHistoryInternal(currentUser, fromDate, toDate, keyword, useLoginFilter)
     End Function
 
     Private Function GetVoucherHistoryInternal(ByVal currentUser As UserIdentity, ByVal fromDate As DateTime, ByVal toDate As DateTime, ByVal keyword As String, ByVal includeLoginFilter As Boolean) As List(Of PaymentVoucherHistoryRecord)
