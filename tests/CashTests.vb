@@ -80,8 +80,8 @@ Public Class CashTests
         Assert.Contains(salesman.Name & " 200.00 1 0.00 200.00", site.PlainText)
 
         site.Get("/BonusVoucher.aspx?period=Daily&from=" & Today & "&to=" & Today & "&salesPersonId=" & Id(salesman.Id))
-        Dim tick = Regex.Match(site.Html, "name=""([^""]*chkPost)""").Groups(1).Value
-        site.Post(Fields("ddlPaidFromAccount", Id(d.Till.AccountId), tick, "on", "txtRemarks", "Bonus " & salesman.Name), "btnPostSelected")
+        Dim postCheckBoxName = Regex.Match(site.Html, "name=""([^""]*chkPost)""").Groups(1).Value
+        site.Post(Fields("ddlPaidFromAccount", Id(d.Till.AccountId), postCheckBoxName, "on", "txtRemarks", "Bonus " & salesman.Name), "btnPostSelected")
         Assert.Equal("1 bonus voucher(s) posted successfully.", site.Text("lblMessage"))
         Assert.Contains(salesman.Name & " 10.00 0.00 10.00 10.00 0.00", site.PlainText)
 
