@@ -66,7 +66,7 @@ Public Partial Class Security_Roles
             Return
         End If
 
-        ' The index points into the list built in Init for this request, ordered by role name.
+        ' The index points into the list as rendered, which view state restores over the one built in Init.
         Dim selectedRoleId = bltRoles.Items(e.Index).Value
         hfRoleId.Value = selectedRoleId
         LoadRole(ParseInt(selectedRoleId))
