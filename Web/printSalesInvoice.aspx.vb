@@ -44,8 +44,8 @@ Partial Public Class printSalesInvoice
 
                     lblSerialId.Text = Convert.ToString(rd("SerialId"))
                     lblInvoiceDate.Text = Convert.ToDateTime(rd("Date")).ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture)
-                    lblCustomer.Text = Convert.ToString(rd("CustomerName"))
-                    lblMobile.Text = Convert.ToString(rd("MobileNo"))
+                    lblCustomer.Text = Server.HtmlEncode(Convert.ToString(rd("CustomerName")))
+                    lblMobile.Text = Server.HtmlEncode(Convert.ToString(rd("MobileNo")))
                     lblGrossTotal.Text = Convert.ToDecimal(rd("GrossAmountTotal")).ToString("N2", CultureInfo.InvariantCulture)
                     lblDiscountTotal.Text = Convert.ToDecimal(rd("ProductWiseDiscountTotal")).ToString("N2", CultureInfo.InvariantCulture)
                     Dim totalAmount As Decimal = Convert.ToDecimal(rd("Total"))
