@@ -776,7 +776,7 @@ Partial Public Class SalesReturnEntry
 
     Private Function BuildLoadedInvoiceText(ByVal sourceInvoice As SalesReturnSourceInvoiceRecord) As String
         Dim customerName As String = If(String.IsNullOrWhiteSpace(sourceInvoice.CustomerName), "Walk-in customer", sourceInvoice.CustomerName)
-        Return "Loaded sale #" & sourceInvoice.SerialId.ToString(CultureInfo.InvariantCulture) & " for " & customerName
+        Return "Loaded sale #" & sourceInvoice.SerialId.ToString(CultureInfo.InvariantCulture) & " for " & Server.HtmlEncode(customerName)
     End Function
 
     Private Sub ClearForm()
