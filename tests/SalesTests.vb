@@ -58,6 +58,10 @@ Public Class SalesTests
         site.Get("/printSalesReturn.aspx?Id=" & returnId)
         Assert.Contains(product.Name, site.Text("gvPrintLines"))
         Assert.Equal("50.00", site.Text("lblGrandTotal"))
+        ' A walk-in has no mobile number, but email needs none.
+        Assert.Contains("EmailSend.aspx?kind=SalesReturn&amp;id=" & returnId, site.Html)
+        site.Get("/printSalesInvoice.aspx?Id=" & invoiceId)
+        Assert.Contains("EmailSend.aspx?kind=SalesInvoice&amp;id=" & invoiceId, site.Html)
 
         ' The return, its source sale and its 10% tax on the day's Sales Return GST report.
         Dim today = Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
