@@ -249,6 +249,7 @@ Public Class SalesTests
         Dim floor = Math.Round((120D - 100D * (1D + margin / 100D)) / 120D * 100D, 2)
         site.Post(New Dictionary(Of String, String) From {{"txtLineDiscountPercent", "50"}}, eventTarget:="txtLineDiscountPercent")
         Assert.Equal(Math.Max(floor, 0D).ToString("0.00", CultureInfo.InvariantCulture), site.Field("txtLineDiscountPercent"))
+        Assert.Equal("Discount higher than cost.", site.Text("lblInvoiceMessage"))
 
         ' Box of 10 at 1100, 2 boxes and 1 bonus box.
         site.Post(New Dictionary(Of String, String) From {{"txtLineDiscountPercent", "0"}, {"ddlLineUnit", "ALT"}, {"txtLineQty", "2"}, {"txtLineBonusQty", "1"}}, eventTarget:="txtLineQty")
