@@ -330,8 +330,15 @@ Public Class SalesTests
         site.Post(Nothing, eventTarget:="btnAddProduct")
         site.Post(New Dictionary(Of String, String) From {{"txtLineQty", "5"}}, eventTarget:="txtLineQty")
         Assert.Equal("2.00", site.Field("txtLineQty"))
+        ' The return is the draft named in the address, so reopening it shows the line again; once
+        ' saved, that draft holds no sale to return from.
+        Dim draftUrl = site.Url
+        site.Get(draftUrl)
+        Assert.Equal("2.00", site.Field("txtLineQty"))
         site.Post(Nothing, "btnSaveInvoice")
         Assert.Contains("status=created", site.Url)
+        site.Get(draftUrl)
+        Assert.Equal("No sale invoice loaded.", site.Text("lblLoadedSaleInfo"))
         LoadSaleForReturn(site, SerialOf(invoiceId))
         Assert.Equal("This invoice is already returned.", site.Text("lblInvoiceMessage"))
 
