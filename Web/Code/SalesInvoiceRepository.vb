@@ -208,25 +208,25 @@ Public Class SalesInvoiceRepository
     End Function
 
     Public Function GetInvoiceHistory(currentUser As UserIdentity, isAdmin As Boolean, fromDate As Date?, toDate As Date?, searchText As String) As List(Of InvoiceHistoryRecord)
-        Dim branchWideResults = GetInvoiceHistoryInternal(currentUser, fromDate, toDate, searchText, Not isAdmin, SalesInvoiceType)
+        Dim results = GetInvoiceHistoryInternal(currentUser, fromDate, toDate, searchText, Not isAdmin, SalesInvoiceType)
 
         ' A non-admin first sees only invoices they entered. If that finds nothing, the same
         ' filters run again across the whole branch. Admins always get the branch-wide list.
-        If branchWideResults.Count = 0 AndAlso Not isAdmin Then
+        If results.Count = 0 AndAlso Not isAdmin Then
             Return GetInvoiceHistoryInternal(currentUser, fromDate, toDate, searchText, False, SalesInvoiceType)
         End If
 
-        Return branchWideResults
+        Return results
     End Function
 
     Public Function GetReturnInvoiceHistory(currentUser As UserIdentity, isAdmin As Boolean, fromDate As Date?, toDate As Date?, searchText As String) As List(Of InvoiceHistoryRecord)
-        Dim branchWideResults = GetInvoiceHistoryInternal(currentUser, fromDate, toDate, searchText, Not isAdmin, SalesReturnType)
+        Dim results = GetInvoiceHistoryInternal(currentUser, fromDate, toDate, searchText, Not isAdmin, SalesReturnType)
 
-        If branchWideResults.Count = 0 AndAlso Not isAdmin Then
+        If results.Count = 0 AndAlso Not isAdmin Then
             Return GetInvoiceHistoryInternal(currentUser, fromDate, toDate, searchText, False, SalesReturnType)
         End If
 
-        Return branchWideResults
+        Return results
     End Function
 
     ''' <summary>
