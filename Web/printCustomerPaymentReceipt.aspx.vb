@@ -51,10 +51,10 @@ Public Class printCustomerPaymentReceipt
         ' "1,234.50".
         lblAmount.Text = receipt.Amount.ToString("N2", CultureInfo.InvariantCulture)
 
-        ConfigureWhatsAppLink(receipt.PaidToMobileNo, voucherId)
+        ConfigureSendLinks(receipt.PaidToMobileNo, voucherId)
     End Sub
 
-    Private Sub ConfigureWhatsAppLink(ByVal mobileNo As String, ByVal voucherId As Integer)
+    Private Sub ConfigureSendLinks(ByVal mobileNo As String, ByVal voucherId As Integer)
         ' Null counts as empty, and non-digits are dropped, so "(555) 010-2" becomes "5550102".
         Dim digitsOnly As String = New String((If(mobileNo Is Nothing, String.Empty, mobileNo)).Where(Function(ch) Char.IsDigit(ch)).ToArray())
         If String.IsNullOrWhiteSpace(digitsOnly) Then

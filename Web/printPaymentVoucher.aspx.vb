@@ -45,10 +45,10 @@ Partial Class printPaymentVoucher
         ' With the invariant culture, the output does not depend on the server culture: 1234.5
         ' shows as "1,234.50".
         lblAmount.Text = voucher.Amount.ToString("N2", CultureInfo.InvariantCulture)
-        ConfigureWhatsAppLink(voucher.PaidToMobileNo, voucherId)
+        ConfigureSendLinks(voucher.PaidToMobileNo, voucherId)
     End Sub
 
-    Private Sub ConfigureWhatsAppLink(mobileNo As String, voucherId As Integer)
+    Private Sub ConfigureSendLinks(mobileNo As String, voucherId As Integer)
         ' Only digits are kept, so "+91 98-765" becomes "9198765". A null, empty or
         ' punctuation-only number hides the SMS and WhatsApp links, but the email link is always
         ' shown.

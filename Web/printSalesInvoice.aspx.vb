@@ -78,7 +78,7 @@ Partial Public Class printSalesInvoice
                     lblBranchContact.Text = Convert.ToString(rd("ContactNumber"))
                     lblSalesTerms1.Text = Convert.ToString(rd("SalesInvoiceTerms1"))
                     lblSalesTerms2.Text = Convert.ToString(rd("SalesInvoiceTerms2"))
-                    ConfigureWhatsAppLink(
+                    ConfigureSendLinks(
                         Convert.ToString(rd("MobileNo")),
                         Convert.ToString(rd("CustomerName")),
                         Convert.ToString(rd("SerialId")),
@@ -147,7 +147,7 @@ Partial Public Class printSalesInvoice
         End Using
     End Sub
 
-    Private Sub ConfigureWhatsAppLink(mobileNo As String, customerName As String, serialId As String, invoiceDate As Date, totalAmount As Decimal)
+    Private Sub ConfigureSendLinks(mobileNo As String, customerName As String, serialId As String, invoiceDate As Date, totalAmount As Decimal)
         Dim digitsOnly As String = New String((If(mobileNo, String.Empty)).Where(Function(ch) Char.IsDigit(ch)).ToArray())
         Dim invoiceId As Integer
         Integer.TryParse(Request.QueryString("Id"), invoiceId)

@@ -63,7 +63,7 @@ Partial Class printSalesReturn
                         gstRow.Visible = gstPercent > 0 AndAlso gstTotal > 0
                         lblGrandTotal.Text = grandTotal.ToString("N2", CultureInfo.InvariantCulture)
 
-                        ConfigureWhatsAppLink(mobileNo, custName, Convert.ToString(dr("SerialId")), date1, grandTotal)
+                        ConfigureSendLinks(mobileNo, custName, Convert.ToString(dr("SerialId")), date1, grandTotal)
                     End Using
                 End Using
 
@@ -92,7 +92,7 @@ Partial Class printSalesReturn
         End If
     End Sub
 
-    Private Sub ConfigureWhatsAppLink(mobileNo As String, customerName As String, serialId As String, invoiceDate As DateTime, totalAmount As Decimal)
+    Private Sub ConfigureSendLinks(mobileNo As String, customerName As String, serialId As String, invoiceDate As DateTime, totalAmount As Decimal)
         Dim normalizedMobile = New String((If(mobileNo, String.Empty)).Where(AddressOf Char.IsDigit).ToArray())
 
         Dim invoiceId As Integer
