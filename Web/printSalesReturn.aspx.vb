@@ -43,11 +43,11 @@ Partial Class printSalesReturn
                         End If
 
                         lblSerialId.Text = Convert.ToString(dr("SerialId"))
-                        Dim date1 As DateTime = Convert.ToDateTime(dr("Date"))
-                        Dim custName As String = Convert.ToString(dr("CustomerName"))
+                        Dim returnDate As DateTime = Convert.ToDateTime(dr("Date"))
+                        Dim customerName As String = Convert.ToString(dr("CustomerName"))
                         Dim mobileNo As String = Convert.ToString(dr("MobileNo"))
-                        lblInvoiceDate.Text = date1.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture)
-                        lblCustomer.Text = Server.HtmlEncode(custName)
+                        lblInvoiceDate.Text = returnDate.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture)
+                        lblCustomer.Text = Server.HtmlEncode(customerName)
                         lblMobile.Text = Server.HtmlEncode(mobileNo)
 
                         Dim grossTotal As Decimal = Convert.ToDecimal(dr("GrossAmountTotal"))
@@ -63,7 +63,7 @@ Partial Class printSalesReturn
                         gstRow.Visible = gstPercent > 0 AndAlso gstTotal > 0
                         lblGrandTotal.Text = grandTotal.ToString("N2", CultureInfo.InvariantCulture)
 
-                        ConfigureSendLinks(mobileNo, custName, Convert.ToString(dr("SerialId")), date1, grandTotal)
+                        ConfigureSendLinks(mobileNo, customerName, Convert.ToString(dr("SerialId")), returnDate, grandTotal)
                     End Using
                 End Using
 
