@@ -852,7 +852,7 @@ Public Class SalesInvoiceRepository
             ' A missing expiry is stored as 1900-01-01. Every reader in this class maps a year of
             ' 1900 or earlier back to no expiry, and the stock query sorts such batches last. All
             ' three must stay in step.
-            command.Parameters.AddWithValue("@ExpiryDate", If(Not line.ExpiryDate.HasValue, New Date(1900, 1, 1), CType(line.ExpiryDate, Date?).Value.Date))
+            command.Parameters.AddWithValue("@ExpiryDate", If(Not line.ExpiryDate.HasValue, New Date(1900, 1, 1), line.ExpiryDate.Value.Date))
             command.Parameters.AddWithValue("@Qty", line.Qty)
             command.Parameters.AddWithValue("@DisplayQty", line.InvoiceQty)
             command.Parameters.AddWithValue("@SaleUnitName", If(Not String.IsNullOrWhiteSpace(line.SaleUnitName), line.SaleUnitName.Trim(), DirectCast(DBNull.Value, Object)))
