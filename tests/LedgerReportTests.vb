@@ -163,6 +163,55 @@ Public Class LedgerReportTests
         Assert.Equal({Date.Today.ToString("MM/dd/yyyy", CultureInfo.InvariantCulture), "40.00"}, {adjustment(0), adjustment(3)})
     End Sub
 
+    <Fact>
+    Public Sub LoyaltyRedemptionTakesOnlyThePointsTheInvoiceTotalPaysFor()
+        Dim d = Data()
+        Dim loyalty As New LoyaltyService()
+        Dim rule = loyalty.GetRule(Admin)
+        Dim tiers = loyalty.GetTiers(Admin)
+        Dim message As String = Nothing
+        Dim site = SiteClient.SignedIn()
+        Try
+            ' At 5.00 a point the customer's 40 points are worth 200.00; the 100.00 invoice takes 20 of them.
+            Assert.True(loyalty.SaveRule(Admin, New LoyaltyRuleRecord() With {.RuleName = "LR redemption", .IsActive = True, .AmountPerPointStep = 10D, .RedemptionValuePerPoint = 5D}, tiers, message), message)
+            site.Get("/SalesInvoiceEntry.aspx")
+            site.Post(New Dictionary(Of String, String) From {{"txtBarcodeEntry", d.SoldBarcode}}, eventTarget:="txtBarcodeEntry")
+            site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", d.CustomerId.ToString(CultureInfo.InvariantCulture)}}, eventTarget:="ddlCustomer")
+            site.Post(New Dictionary(Of String, String) From {{"txtRedeemPoints", "40"}}, eventTarget:="txtRedeemPoints")
+            Assert.Equal("20.00", site.Field("txtRedeemPoints"))
+            Assert.Equal("100.00", site.Text("lblLoyaltyRedemptionAmount"))
+        Finally
+            Assert.True(loyalty.SaveRule(Admin, rule, tiers, message), message)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExpiredLoyaltyPointsSpentBeforeTheirExpiryTakeNoneEarnedLater()
+        Dim message As String = Nothing
+        Dim customer As New CustomerRecord() With {.Name = "LR points " & Suffix(), .BalanceSide = "Dr"}
+        Assert.True(New CustomerService().Save(Admin, customer, message, True), message)
+        Dim loyalty As New LoyaltyService()
+        Assert.True(loyalty.SaveManualAdjustment(Admin, customer.AccountId, 100D, "earned", message), message)
+        Assert.True(loyalty.SaveManualAdjustment(Admin, customer.AccountId, -100D, "spent", message), message)
+        ' The 100 points expired yesterday, after they were spent.
+        Using connection = DatabaseFactory.CreateConnection()
+            Using command As New System.Data.SqlClient.SqlCommand("UPDATE LoyaltyLedger SET ExpiryDate=@ExpiryDate WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId AND AccountId=@AccountId AND PointsDelta > 0", connection)
+                command.Parameters.AddWithValue("@ExpiryDate", Date.Today.AddDays(-1))
+                command.Parameters.AddWithValue("@EnterpriseId", Admin.EnterpriseId)
+                command.Parameters.AddWithValue("@BranchId", Admin.BranchId)
+                command.Parameters.AddWithValue("@AccountId", customer.AccountId)
+                connection.Open()
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+
+        Dim site = SiteClient.SignedIn()
+        site.Get("/LoyaltyAdjustment.aspx")
+        site.Post(New Dictionary(Of String, String) From {{"ddlCustomer", customer.AccountId.ToString(CultureInfo.InvariantCulture)}, {"txtPoints", "30"}, {"txtRemarks", "new"}}, "btnSave")
+        Assert.Equal("Loyalty adjustment saved.", site.Text("lblMessage"))
+        Assert.Equal("30.00", site.Text("lblAvailablePoints"))
+    End Sub
+
     ' ---- payroll ----
 
     <Fact>
@@ -210,16 +259,26 @@ Public Class LedgerReportTests
         Assert.Equal("No bonus calculation found for the selected filters.", site.Text("lblMessage"))
 
         LoadBonus(site, d.SalesPersonId)
+        Assert.Equal(String.Empty, site.Text("lblMessage"))
         ' 10% of the 300.00 sale.
         Assert.Matches("Net payable 30\.00 .* Paid amount 0\.00 ", site.PlainText)
         Assert.Contains("300.00", Body(site, "gvSummary").Single())
 
         site.Get("/Reports/SalesmanBonusReport.aspx")
+        LoadBonus(site, d.OtherSalesPersonId)
+        Assert.Equal("No bonus calculation found for the selected filters.", site.Text("lblMessage"))
         LoadBonus(site, d.SalesPersonId)
+        Assert.Equal(String.Empty, site.Text("lblMessage"))
         Dim line = Body(site, "gvPerformance").Single()
         Assert.Equal({d.SalesPersonName, "300.00", "1"}, line.Take(3).ToArray())
         Assert.Equal({"30.00", "0.00", "30.00"}, {line(10), line(11), line(12)})
         Assert.Contains("BonusVoucher.aspx?period=Daily", site.Html)
+
+        site.Get("/BonusCalculation.aspx")
+        LoadBonus(site, d.OtherSalesPersonId)
+        Assert.Equal("No current calculation was found for the selected filters.", site.Text("lblMessage"))
+        LoadBonus(site, d.SalesPersonId)
+        Assert.Equal(String.Empty, site.Text("lblMessage"))
     End Sub
 
     ' ---- customers, cash and audit ----
