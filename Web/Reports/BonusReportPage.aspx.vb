@@ -35,9 +35,9 @@ Partial Public Class Reports_BonusReportPage
     End Sub
 
     Protected Sub btnLoad_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnLoad.Click
-        Dim Snapshot As BonusCalculationResultRecord = Me._bonusService.GetCurrentCalculation(Me.CurrentUser, Me.ddlPeriodType.SelectedValue, ParseDate(Me.txtFromDate.Text), ParseDate(Me.txtToDate.Text), ParseNullableInt(Me.ddlSalesPerson.SelectedValue))
+        Dim snapshot As BonusCalculationResultRecord = Me._bonusService.GetCurrentCalculation(Me.CurrentUser, Me.ddlPeriodType.SelectedValue, ParseDate(Me.txtFromDate.Text), ParseDate(Me.txtToDate.Text), ParseNullableInt(Me.ddlSalesPerson.SelectedValue))
         ' Every grid and figure is reset so results from an earlier load are not left showing.
-        If Snapshot Is Nothing Then
+        If snapshot Is Nothing Then
             Me.lblMessage.Text = "No bonus calculation found for the selected filters."
             Me.gvSummary.DataSource = Nothing
             Me.gvSummary.DataBind()
@@ -53,21 +53,21 @@ Partial Public Class Reports_BonusReportPage
         End If
 
         Me.lblMessage.Text = String.Empty
-        Me.litCalculationId.Text = Snapshot.Header.CalculationId.ToString(CultureInfo.InvariantCulture)
-        Me.litCalculationMeta.Text = "Created " & If(Snapshot.Header.CreatedOn.HasValue, Snapshot.Header.CreatedOn.Value.ToString("MM/dd/yyyy HH:mm", CultureInfo.InvariantCulture), "-") & " by " & Snapshot.Header.CreatedByName
+        Me.litCalculationId.Text = snapshot.Header.CalculationId.ToString(CultureInfo.InvariantCulture)
+        Me.litCalculationMeta.Text = "Created " & If(snapshot.Header.CreatedOn.HasValue, snapshot.Header.CreatedOn.Value.ToString("MM/dd/yyyy HH:mm", CultureInfo.InvariantCulture), "-") & " by " & snapshot.Header.CreatedByName
 
         ' Both totals are summed from the summary lines, not read from the header. With no lines
         ' they show 0.00.
-        Dim NetPayable As Decimal = Snapshot.Lines.Sum(Function(line As BonusCalculationLineRecord) line.NetBonus)
-        Dim PaidAmount As Decimal = Snapshot.Lines.Sum(Function(line As BonusCalculationLineRecord) line.PaidAmount)
+        Dim netPayable As Decimal = snapshot.Lines.Sum(Function(line As BonusCalculationLineRecord) line.NetBonus)
+        Dim paidAmount As Decimal = snapshot.Lines.Sum(Function(line As BonusCalculationLineRecord) line.PaidAmount)
 
-        Me.litNetPayable.Text = NetPayable.ToString("N2", CultureInfo.InvariantCulture)
-        Me.litPaidAmount.Text = PaidAmount.ToString("N2", CultureInfo.InvariantCulture)
+        Me.litNetPayable.Text = netPayable.ToString("N2", CultureInfo.InvariantCulture)
+        Me.litPaidAmount.Text = paidAmount.ToString("N2", CultureInfo.InvariantCulture)
 
-        Me.gvSummary.DataSource = Snapshot.Lines
+        Me.gvSummary.DataSource = snapshot.Lines
         Me.gvSummary.DataBind()
 
-        Me.gvDetails.DataSource = Snapshot.Details
+        Me.gvDetails.DataSource = snapshot.Details
         Me.gvDetails.DataBind()
 
         ' Payments come from a separate call with the filters re-read from the controls, not from
@@ -87,11 +87,11 @@ Partial Public Class Reports_BonusReportPage
     End Function
 
     Private Shared Function ParseNullableInt(ByVal value As String) As Integer?
-        Dim Parsed As Integer
+        Dim parsed As Integer
         ' The "All salesmen" item has an empty value, which fails to parse and yields Nothing,
         ' meaning no salesperson filter. Zero or negative ids are treated the same way.
-        If Integer.TryParse(value, NumberStyles.Integer, CultureInfo.InvariantCulture, Parsed) AndAlso Parsed > 0 Then
-            Return Parsed
+        If Integer.TryParse(value, NumberStyles.Integer, CultureInfo.InvariantCulture, parsed) AndAlso parsed > 0 Then
+            Return parsed
         End If
         Return Nothing
     End Function
