@@ -88,7 +88,7 @@ Public Class CustomerInvestmentRepository
 
     Public Function SaveBenchmark(currentUser As UserIdentity, benchmark As CustomerInvestmentBenchmarkRecord) As Integer
         ' A new Id is taken inside the transaction below, just before the insert.
-        Dim targetId As Integer = benchmark.BenchmarkId
+        Dim benchmarkId As Integer = benchmark.BenchmarkId
         Dim nowValue As DateTime = DateTime.Now
 
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
@@ -112,17 +112,17 @@ Public Class CustomerInvestmentRepository
                 ' generated within this transaction.
                 If benchmark.BenchmarkId > 0 Then
                     Using command As New SqlCommand("UPDATE CustomerInvestmentBenchmarks SET BenchmarkName=@BenchmarkName, ExpectedSalesMultiple=@ExpectedSalesMultiple, IsDefault=@IsDefault, IsActive=@IsActive, ModifiedBy=@ModifiedBy, ModifiedTime=@ModifiedTime WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId AND Id=@Id", connection, transaction)
-                        FillBenchmarkParameters(command, currentUser, benchmark, targetId, nowValue)
+                        FillBenchmarkParameters(command, currentUser, benchmark, benchmarkId, nowValue)
                         command.ExecuteNonQuery()
                     End Using
                 Else
                     Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM CustomerInvestmentBenchmarks WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId", connection, transaction)
                         command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                         command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
-                        targetId = Convert.ToInt32(command.ExecuteScalar(), CultureInfo.InvariantCulture)
+                        benchmarkId = Convert.ToInt32(command.ExecuteScalar(), CultureInfo.InvariantCulture)
                     End Using
                     Using command As New SqlCommand("INSERT INTO CustomerInvestmentBenchmarks (EnterpriseId, BranchId, Id, BenchmarkName, ExpectedSalesMultiple, IsDefault, IsActive, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted) VALUES (@EnterpriseId, @BranchId, @Id, @BenchmarkName, @ExpectedSalesMultiple, @IsDefault, @IsActive, @LoginId, @EntryTime, @ModifiedBy, @ModifiedTime, 0)", connection, transaction)
-                        FillBenchmarkParameters(command, currentUser, benchmark, targetId, nowValue)
+                        FillBenchmarkParameters(command, currentUser, benchmark, benchmarkId, nowValue)
                         command.Parameters.AddWithValue("@LoginId", currentUser.UserId)
                         command.Parameters.AddWithValue("@EntryTime", nowValue)
                         command.ExecuteNonQuery()
@@ -133,7 +133,7 @@ Public Class CustomerInvestmentRepository
             End Using
         End Using
 
-        Return targetId
+        Return benchmarkId
     End Function
 
     Public Function GetInvestments(currentUser As UserIdentity, fromDate As DateTime?, toDate As DateTime?, accountId As Integer?, typeKey As String) As List(Of CustomerInvestmentRecord)
