@@ -258,12 +258,12 @@ Public Class SalesReportTests
         Dim site = SiteClient.SignedIn()
         Dim today = Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
         site.Get("/Analytics/View.aspx?dashboard=sales&fromDate=" & today & "&toDate=" & today)
-        Dim count0 = Metric(site, "Sales Count")
-        Dim net0 = Metric(site, "Net Sales")
+        Dim salesCountBefore = Metric(site, "Sales Count")
+        Dim netSalesBefore = Metric(site, "Net Sales")
         Dim extra = ExtraSaleAndReturn()
         Search(site, Date.Today, Date.Today, "btnApplyFilters")
-        Assert.Equal(count0 + 1D, Metric(site, "Sales Count"))
-        Assert.Equal(net0 + extra.Item1, Metric(site, "Net Sales"))
+        Assert.Equal(salesCountBefore + 1D, Metric(site, "Sales Count"))
+        Assert.Equal(netSalesBefore + extra.Item1, Metric(site, "Net Sales"))
     End Sub
 
     <Fact>
@@ -272,13 +272,13 @@ Public Class SalesReportTests
         Dim site = SiteClient.SignedIn()
         Dim today = Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
         site.Get("/Analytics/View.aspx?dashboard=slow-moving-inventory&fromDate=" & today & "&toDate=" & today)
-        Dim slow0 = Metric(site, "Slow Items")
-        Dim dead0 = Metric(site, "Dead Stock")
+        Dim slowItemsBefore = Metric(site, "Slow Items")
+        Dim deadStockBefore = Metric(site, "Dead Stock")
         Dim ignored As String = Nothing
         ReportData.Purchase(d.SupplierId, ReportData.NewProduct("SR idle item " & d.Suffix & Random.Next(1000), "SI" & d.Suffix & Random.Next(1000), d.GroupId, d.SubGroupId, d.CompanyId, ignored), Date.Today)
         Search(site, Date.Today, Date.Today, "btnApplyFilters")
-        Assert.Equal(slow0 + 1D, Metric(site, "Slow Items"))
-        Assert.Equal(dead0 + 1D, Metric(site, "Dead Stock"))
+        Assert.Equal(slowItemsBefore + 1D, Metric(site, "Slow Items"))
+        Assert.Equal(deadStockBefore + 1D, Metric(site, "Dead Stock"))
     End Sub
 
     ' ---- rules the reports rest on ----
