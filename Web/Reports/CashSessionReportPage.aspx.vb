@@ -36,6 +36,7 @@ Public Partial Class Reports_CashSessionReportPage
     End Sub
 
     Private Sub BindGrid()
+        If Not IsAdministrator(CurrentUser) Then Return
         Dim fromDate = ParseDate(txtFromDate.Text, DateTime.Today.AddDays(-30))
         Dim toDate = ParseDate(txtToDate.Text, DateTime.Today)
 
