@@ -172,9 +172,10 @@ Partial Public Class Setup_BonusRuleSetupPage
 
     Private Shared Function ParseDecimal(ByVal value As String) As Decimal
         Dim parsed As Decimal
-        ' NumberStyles.Any takes commas as group separators, so "1,234.5" gives 1234.5. Blank or
-        ' unreadable text becomes 0 rather than an error.
-        If Decimal.TryParse(value, Globalization.NumberStyles.Any, CultureInfo.InvariantCulture, parsed) Then
+        ' The invariant culture is tried without group separators, then the current culture, so
+        ' "1,234.5" gives 1234.5 and a comma decimal is read as one. Blank or unreadable text becomes
+        ' 0 rather than an error.
+        If Decimal.TryParse(value, Globalization.NumberStyles.Any And Not Globalization.NumberStyles.AllowThousands, CultureInfo.InvariantCulture, parsed) OrElse Decimal.TryParse(value, Globalization.NumberStyles.Any, CultureInfo.CurrentCulture, parsed) Then
             Return parsed
         End If
         Return 0D
