@@ -119,9 +119,10 @@ Public Class Setup_BonusTargetSetupPage
 
     Private Shared Function ParseDecimal(value As String) As Decimal
         Dim parsed As Decimal
-        ' NumberStyles.Any accepts group separators and signs, so "1,250.50" gives 1250.50. Empty
-        ' or invalid input silently becomes 0.
-        If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, parsed) Then
+        ' The invariant culture is tried without group separators, then the current culture, so
+        ' "1,250.50" gives 1250.50 and a comma decimal is read as one. Empty or invalid input
+        ' silently becomes 0.
+        If Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, parsed) OrElse Decimal.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, parsed) Then
             Return parsed
         End If
 
