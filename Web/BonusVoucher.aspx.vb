@@ -212,12 +212,13 @@ Public Class BonusVoucherPage
     End Function
 
     ''' <summary>
-    ''' NumberStyles.Any also accepts thousands separators, a leading sign and an exponent. For
-    ''' example, "1,250.50" parses to 1250.50. Text that does not parse gives 0.
+    ''' The invariant culture is tried without thousands separators, then the current culture, so
+    ''' "1,250.50" parses to 1250.50 and a comma decimal is read as one. NumberStyles.Any also
+    ''' accepts a leading sign and an exponent. Text that does not parse gives 0.
     ''' </summary>
     Private Shared Function ParseDecimal(ByVal value As String) As Decimal
         Dim parsedValue As Decimal
-        If Decimal.TryParse(value, NumberStyles.Any, CultureInfo.InvariantCulture, parsedValue) Then
+        If Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, parsedValue) OrElse Decimal.TryParse(value, NumberStyles.Any, CultureInfo.CurrentCulture, parsedValue) Then
             Return parsedValue
         End If
 
