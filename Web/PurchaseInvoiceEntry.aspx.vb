@@ -270,14 +270,14 @@ Partial Public Class PurchaseInvoiceEntry
         Dim totalGross = lines.Sum(Function(item) item.GrossAmount)
         Dim totalDiscount = lines.Sum(Function(item) item.TotalDiscount)
         Dim grandTotal = lines.Sum(Function(item) item.Amount)
-        Dim payAmt = ParseDecimal(txtPayment.Text)
+        Dim paidAmount = ParseDecimal(txtPayment.Text)
 
         lblQtyTotal.Text = totalQty.ToString("N2", CultureInfo.InvariantCulture)
         lblGrossAmount.Text = totalGross.ToString("N2", CultureInfo.InvariantCulture)
         lblLineDiscount.Text = totalDiscount.ToString("N2", CultureInfo.InvariantCulture)
         lblGrandTotal.Text = grandTotal.ToString("N2", CultureInfo.InvariantCulture)
         ' The balance is floored at zero. A total of 100.00 with 120.00 paid shows 0.00.
-        lblBalance.Text = Math.Max(grandTotal - payAmt, 0D).ToString("N2", CultureInfo.InvariantCulture)
+        lblBalance.Text = Math.Max(grandTotal - paidAmount, 0D).ToString("N2", CultureInfo.InvariantCulture)
     End Sub
 
     ''' <summary>
@@ -396,13 +396,20 @@ Partial Public Class PurchaseInvoiceEntry
     End Function
 
     ''' <summary>
-    ''' A non-blank bottom payment box overrides the top one. A blank one leaves the top value as it
+    ''' A non-blank bottom payment box that was changed since the last render overrides the top
+    ''' one; otherwise a changed top value is copied down. A blank one leaves the top value as it
     ''' is.
     ''' </summary>
     Private Sub SyncPaymentFields()
-        If Not String.IsNullOrWhiteSpace(txtPaymentBottom.Text) Then
-            txtPayment.Text = txtPaymentBottom.Text
+        Dim lastPayment As String = TryCast(ViewState("SyncedPayment"), String)
+        If Not String.IsNullOrWhiteSpace(txtPaymentBottom.Text) AndAlso Not String.Equals(txtPaymentBottom.Text, txtPayment.Text, StringComparison.Ordinal) Then
+            If String.Equals(txtPaymentBottom.Text, lastPayment, StringComparison.Ordinal) Then
+                txtPaymentBottom.Text = txtPayment.Text
+            Else
+                txtPayment.Text = txtPaymentBottom.Text
+            End If
         End If
+        ViewState("SyncedPayment") = txtPayment.Text
     End Sub
 
     Private Function ParseInteger(value As String) As Integer

@@ -44,8 +44,8 @@ Partial Public Class printSalesInvoice
 
                     lblSerialId.Text = Convert.ToString(rd("SerialId"))
                     lblInvoiceDate.Text = Convert.ToDateTime(rd("Date")).ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture)
-                    lblCustomer.Text = Convert.ToString(rd("CustomerName"))
-                    lblMobile.Text = Convert.ToString(rd("MobileNo"))
+                    lblCustomer.Text = Server.HtmlEncode(Convert.ToString(rd("CustomerName")))
+                    lblMobile.Text = Server.HtmlEncode(Convert.ToString(rd("MobileNo")))
                     lblGrossTotal.Text = Convert.ToDecimal(rd("GrossAmountTotal")).ToString("N2", CultureInfo.InvariantCulture)
                     lblDiscountTotal.Text = Convert.ToDecimal(rd("ProductWiseDiscountTotal")).ToString("N2", CultureInfo.InvariantCulture)
                     Dim totalAmount As Decimal = Convert.ToDecimal(rd("Total"))
@@ -78,7 +78,7 @@ Partial Public Class printSalesInvoice
                     lblBranchContact.Text = Convert.ToString(rd("ContactNumber"))
                     lblSalesTerms1.Text = Convert.ToString(rd("SalesInvoiceTerms1"))
                     lblSalesTerms2.Text = Convert.ToString(rd("SalesInvoiceTerms2"))
-                    ConfigureWhatsAppLink(
+                    ConfigureSendLinks(
                         Convert.ToString(rd("MobileNo")),
                         Convert.ToString(rd("CustomerName")),
                         Convert.ToString(rd("SerialId")),
@@ -147,19 +147,19 @@ Partial Public Class printSalesInvoice
         End Using
     End Sub
 
-    Private Sub ConfigureWhatsAppLink(mobileNo As String, customerName As String, serialId As String, invoiceDate As Date, totalAmount As Decimal)
+    Private Sub ConfigureSendLinks(mobileNo As String, customerName As String, serialId As String, invoiceDate As Date, totalAmount As Decimal)
         Dim digitsOnly As String = New String((If(mobileNo, String.Empty)).Where(Function(ch) Char.IsDigit(ch)).ToArray())
-        If String.IsNullOrWhiteSpace(digitsOnly) Then
-            lnkWhatsApp.Visible = False
-            Exit Sub
-        End If
-
         Dim invoiceId As Integer
         Integer.TryParse(Request.QueryString("Id"), invoiceId)
 
         lnkEmail.NavigateUrl = ResolveUrl(_emailService.BuildSendUrl("SalesInvoice", invoiceId, Request.RawUrl))
         lnkEmail.ToolTip = "Send invoice by email"
         lnkEmail.Visible = True
+
+        If String.IsNullOrWhiteSpace(digitsOnly) Then
+            lnkWhatsApp.Visible = False
+            Exit Sub
+        End If
 
         lnkSms.NavigateUrl = ResolveUrl(_smsService.BuildSendUrl("SalesInvoice", invoiceId, Request.RawUrl))
         lnkSms.ToolTip = "Send invoice by SMS"

@@ -43,12 +43,12 @@ Partial Class printSalesReturn
                         End If
 
                         lblSerialId.Text = Convert.ToString(dr("SerialId"))
-                        Dim date1 As DateTime = Convert.ToDateTime(dr("Date"))
-                        Dim custName As String = Convert.ToString(dr("CustomerName"))
+                        Dim returnDate As DateTime = Convert.ToDateTime(dr("Date"))
+                        Dim customerName As String = Convert.ToString(dr("CustomerName"))
                         Dim mobileNo As String = Convert.ToString(dr("MobileNo"))
-                        lblInvoiceDate.Text = date1.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture)
-                        lblCustomer.Text = custName
-                        lblMobile.Text = mobileNo
+                        lblInvoiceDate.Text = returnDate.ToString("dd-MMM-yyyy", CultureInfo.InvariantCulture)
+                        lblCustomer.Text = Server.HtmlEncode(customerName)
+                        lblMobile.Text = Server.HtmlEncode(mobileNo)
 
                         Dim grossTotal As Decimal = Convert.ToDecimal(dr("GrossAmountTotal"))
                         Dim discountTotal As Decimal = Convert.ToDecimal(dr("ProductWiseDiscountTotal"))
@@ -63,7 +63,7 @@ Partial Class printSalesReturn
                         gstRow.Visible = gstPercent > 0 AndAlso gstTotal > 0
                         lblGrandTotal.Text = grandTotal.ToString("N2", CultureInfo.InvariantCulture)
 
-                        ConfigureWhatsAppLink(mobileNo, custName, Convert.ToString(dr("SerialId")), date1, grandTotal)
+                        ConfigureSendLinks(mobileNo, customerName, Convert.ToString(dr("SerialId")), returnDate, grandTotal)
                     End Using
                 End Using
 
@@ -92,18 +92,19 @@ Partial Class printSalesReturn
         End If
     End Sub
 
-    Private Sub ConfigureWhatsAppLink(mobileNo As String, customerName As String, serialId As String, invoiceDate As DateTime, totalAmount As Decimal)
+    Private Sub ConfigureSendLinks(mobileNo As String, customerName As String, serialId As String, invoiceDate As DateTime, totalAmount As Decimal)
         Dim normalizedMobile = New String((If(mobileNo, String.Empty)).Where(AddressOf Char.IsDigit).ToArray())
 
-        If String.IsNullOrWhiteSpace(normalizedMobile) Then
-            lnkWhatsApp.Visible = False
-            Return
-        End If
         Dim invoiceId As Integer
         Integer.TryParse(Request.QueryString("Id"), invoiceId)
         lnkEmail.NavigateUrl = ResolveUrl(_emailService.BuildSendUrl("SalesReturn", invoiceId, Request.RawUrl))
         lnkEmail.ToolTip = "Send sales return by email"
         lnkEmail.Visible = True
+
+        If String.IsNullOrWhiteSpace(normalizedMobile) Then
+            lnkWhatsApp.Visible = False
+            Return
+        End If
 
         lnkSms.NavigateUrl = ResolveUrl(_smsService.BuildSendUrl("SalesReturn", invoiceId, Request.RawUrl))
         lnkSms.ToolTip = "Send sales return by SMS"

@@ -80,8 +80,8 @@ Public Class CashTests
         Assert.Contains(salesman.Name & " 200.00 1 0.00 200.00", site.PlainText)
 
         site.Get("/BonusVoucher.aspx?period=Daily&from=" & Today & "&to=" & Today & "&salesPersonId=" & Id(salesman.Id))
-        Dim tick = Regex.Match(site.Html, "name=""([^""]*chkPost)""").Groups(1).Value
-        site.Post(Fields("ddlPaidFromAccount", Id(d.Till.AccountId), tick, "on", "txtRemarks", "Bonus " & salesman.Name), "btnPostSelected")
+        Dim postCheckBoxName = Regex.Match(site.Html, "name=""([^""]*chkPost)""").Groups(1).Value
+        site.Post(Fields("ddlPaidFromAccount", Id(d.Till.AccountId), postCheckBoxName, "on", "txtRemarks", "Bonus " & salesman.Name), "btnPostSelected")
         Assert.Equal("1 bonus voucher(s) posted successfully.", site.Text("lblMessage"))
         Assert.Contains(salesman.Name & " 10.00 0.00 10.00 10.00 0.00", site.PlainText)
 
@@ -158,6 +158,12 @@ Public Class CashTests
         site.Get("/CashSessions.aspx")
         Assert.Contains(till.Name & " " & loginName & " 1,000.00 0.00 300.00 200.00 100.00 1,000.00 990.00", site.PlainText)
         Assert.Contains("CashSessionEntry.aspx?Id=" & Regex.Match(sessionUrl, "Id=(\d+)").Groups(1).Value & """", site.Html)
+
+        ' A link to a session that doesn't exist opens a new form, which opens the user's next session.
+        site.Get("/CashSessionEntry.aspx?Id=" & Id(Integer.MaxValue))
+        Assert.Equal("Cash session was not found.", site.Text("lblMessage"))
+        site.Post(Fields("ddlCashAccount", Id(till.AccountId), "ddlAssignedUser", site.OptionValue("ddlAssignedUser", loginName), "txtOpeningAmount", "50"), "btnSaveSession")
+        Assert.Equal("Opening cash saved successfully.", site.Text("lblMessage"))
     End Sub
 
     <Fact>
@@ -202,6 +208,12 @@ Public Class CashTests
         Assert.Null(service.GetVoucherById(Admin, voucherId))
         site.Get("/printPaymentVoucher.aspx?Id=" & Id(voucherId))
         Assert.Equal(404, site.Status)
+        ' The deleted voucher's link opens a new form, and saving it makes a new voucher.
+        site.Get("/PaymentVoucherEntry.aspx?Id=" & Id(voucherId))
+        Assert.Equal("Payment voucher was not found.", site.Text("lblVoucherMessage"))
+        site.Post(Fields("ddlPaidToCategory", "Supplier"), eventTarget:="ddlPaidToCategory")
+        site.Post(Fields("ddlPaidTo", Id(d.Supplier.AccountId), "ddlPaidFrom", Id(d.Till.AccountId), "txtAmount", "70"), "btnSaveVoucher")
+        Assert.StartsWith("Payment voucher saved successfully.", site.Text("lblVoucherMessage"))
     End Sub
 
     <Fact>
@@ -230,6 +242,12 @@ Public Class CashTests
         Assert.Equal("Delete reason is required.", message)
         Assert.True(service.DeleteReceipt(Admin, receiptId, "Bounced", message), message)
         Assert.Null(service.GetReceiptById(Admin, receiptId))
+        ' The deleted receipt's link opens a new form, and saving it makes a new receipt.
+        Dim site = SiteClient.SignedIn()
+        site.Get("/CustomerPaymentReceiptEntry.aspx?Id=" & Id(receiptId))
+        Assert.Equal("Payment receipt was not found.", site.Text("lblReceiptMessage"))
+        site.Post(Fields("ddlCustomer", Id(d.Customer.AccountId), "ddlReceiptFrom", Id(d.Till.AccountId), "txtAmount", "40"), "btnSaveReceipt")
+        Assert.StartsWith("Customer payment receipt saved successfully.", site.Text("lblReceiptMessage"))
     End Sub
 
     <Fact>
@@ -269,6 +287,8 @@ Public Class CashTests
         Assert.Equal("Only managers can close cash sessions.", message)
         Assert.True(service.CloseSession(manager, sessionId, 0D, "", message), message)
         Assert.Null(service.GetOpenSession(cashier))
+        Assert.False(service.AddDeposit(cashier, deposit, message))
+        Assert.Equal("This cash session is already closed.", message)
         session.SessionId = sessionId
         Assert.False(service.SaveSession(manager, session, sessionId, message))
         Assert.Equal("Closed cash sessions cannot be edited.", message)
@@ -373,6 +393,53 @@ Public Class CashTests
         Assert.DoesNotContain(service.GetInvestments(Admin, Date.Today, Date.Today, d.Customer.AccountId, "CASH_BONUS"), Function(i) i.InvestmentId = investmentId)
         Assert.False(service.DeleteInvestment(Admin, investmentId, " ", message))
         Assert.Equal("Delete reason is required.", message)
+    End Sub
+
+    <Fact>
+    Public Sub ACashierSeesOnlyTheReceiptsAndVouchersTheyEntered()
+        Dim branch = PrivateBranch()
+        Dim clerk = BranchUser(branch, Random.Next(100000, 999999), "Cashier")
+        Dim other = BranchUser(branch, clerk.UserId + 1, "Cashier")
+        Dim d = NewAccounts(clerk)
+        Dim receipts As New CustomerPaymentReceiptService()
+        Dim vouchers As New PaymentVoucherService()
+        Dim message As String = Nothing
+        Dim receiptId, voucherId As Integer
+        Assert.True(receipts.Save(clerk, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToAccountId = d.Customer.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.Till.AccountId, .Amount = 60D}, receiptId, message), message)
+        Assert.True(vouchers.Save(clerk, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToCategoryKey = "Supplier", .PaidToAccountId = d.Supplier.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.Till.AccountId, .Amount = 30D}, voucherId, message), message)
+        Assert.Equal(receiptId, receipts.GetReceiptHistory(clerk, Date.Today, Date.Today, "").Single().VoucherId)
+        Assert.Equal(voucherId, vouchers.GetVoucherById(clerk, voucherId).VoucherId)
+
+        Assert.Null(receipts.GetReceiptById(other, receiptId))
+        Assert.Empty(receipts.GetReceiptHistory(other, Date.Today, Date.Today, ""))
+        Assert.Null(vouchers.GetVoucherById(other, voucherId))
+        Assert.Empty(vouchers.GetVoucherHistory(other, Date.Today, Date.Today, ""))
+    End Sub
+
+    <Fact>
+    Public Sub ReceiptStoredAsTypeOneIsUpdatedAndDeleted()
+        Dim d = Data()
+        Dim service As New CustomerPaymentReceiptService()
+        Dim message As String = Nothing
+        Dim receiptId As Integer
+        Assert.True(service.Save(Admin, New PaymentVoucherRecord() With {.VoucherDate = Date.Today, .PaidToAccountId = d.Customer.AccountId, .PaidFromCategoryKey = "CashAccounts", .PaidFromAccountId = d.Till.AccountId, .Amount = 20D}, receiptId, message), message)
+        ' Receipts of older data carry VoucherType 1; the receipt screens list and open them too.
+        Using connection = DatabaseFactory.CreateConnection()
+            Using command As New System.Data.SqlClient.SqlCommand("UPDATE Vouchers SET VoucherType = 1 WHERE EnterpriseId = @EnterpriseId AND BranchId = @BranchId AND Id = @Id", connection)
+                command.Parameters.AddWithValue("@EnterpriseId", Admin.EnterpriseId)
+                command.Parameters.AddWithValue("@BranchId", Admin.BranchId)
+                command.Parameters.AddWithValue("@Id", receiptId)
+                connection.Open()
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+
+        Dim receipt = service.GetReceiptById(Admin, receiptId)
+        receipt.Amount = 25D
+        Assert.True(service.Save(Admin, receipt, receiptId, message), message)
+        Assert.Equal(25D, service.GetReceiptById(Admin, receiptId).Amount)
+        Assert.True(service.DeleteReceipt(Admin, receiptId, "Entered twice", message), message)
+        Assert.Null(service.GetReceiptById(Admin, receiptId))
     End Sub
 
     ' ---- helpers ----

@@ -148,6 +148,16 @@ Public Class PurchaseTests
         Assert.Equal("Return quantity cannot be greater than the purchased quantity for one or more items.", message)
         Assert.False(New PurchaseReturnService().SavePurchaseReturn(Admin, 0, 0, 0, "", "", New List(Of SalesInvoiceLineRecord) From {line}, 0, message))
         Assert.Equal("Load a purchase invoice before saving the return.", message)
+
+        ' Two batches of one product: a return from batch B1 leaves all of batch B2 to return.
+        Dim batches = {"B1", "B2"}.Select(Function(batch) New SalesInvoiceLineRecord With {.ProductId = product.Id, .Qty = 5D, .Rate = 10D, .PurchasePrice = 10D, .BatchNo = batch}).ToList()
+        Dim sourceId As Integer
+        Assert.True(New PurchaseInvoiceService().SaveInvoice(Admin, Data.Value.SupplierId, Date.Today, manualNo & "B", "", 0D, batches, sourceId, message), message)
+        Dim returned As New SalesInvoiceLineRecord With {.ProductId = product.Id, .Qty = 2D, .ReturnableQty = 5D, .Rate = 10D, .BatchNo = "B1"}
+        Assert.True(New PurchaseReturnService().SavePurchaseReturn(Admin, 0, sourceId, Data.Value.SupplierId, "", "", New List(Of SalesInvoiceLineRecord) From {returned}, 0, message), message)
+        c.Post(Fields("txtSourceInvoiceNo", manualNo & "B"), button:="btnLoadPurchaseInvoice")
+        Assert.Contains("Purchased qty: 3.00", c.PlainText)
+        Assert.Contains("Purchased qty: 5.00", c.PlainText)
     End Sub
 
     <Fact>
@@ -207,6 +217,8 @@ Public Class PurchaseTests
         c.Post(Fields("txtLineQty", "3", "ddlToBranch", Data.Value.BranchId.ToString(CultureInfo.InvariantCulture)), button:="btnSaveTransfer")
         Assert.Equal("Transfer quantity cannot be greater than available quantity for one or more items.", c.Text("lblMessage"))
         Assert.Equal(2D, Stock(product.Id))
+        c.Post(Nothing, button:="btnClearTransfer")
+        Assert.Contains("Add products by barcode or search to start the transfer.", c.PlainText)
     End Sub
 
     <Fact>
@@ -249,6 +261,19 @@ Public Class PurchaseTests
         Dim line As New DamageItemLineRecord With {.ProductId = product.Id, .Qty = 0D, .Rate = 10D}
         Assert.False(New DamageItemService().SaveDamage(Admin, 0, Date.Today, "", New List(Of DamageItemLineRecord) From {line}, 0, message))
         Assert.Equal("Damage quantity must be greater than zero.", message)
+    End Sub
+
+    <Fact>
+    Public Sub BarcodeSheetRemovesOnlyTheRowClickedOfAProductAddedTwice()
+        Dim product = NewProduct()
+        Dim c = SiteClient.SignedIn()
+        c.Get("/Reports/BarcodePrinting.aspx")
+        c.Post(Fields("txtProductSearch", product.Barcode), button:="btnSearchProducts")
+        c.Post(Fields("ddlProduct", c.OptionValue("ddlProduct", product.Tag), "txtQty", "1"), button:="btnAdd")
+        c.Post(Fields("ddlProduct", c.OptionValue("ddlProduct", product.Tag), "txtQty", "2"), button:="btnAdd")
+        Dim removeLinks = Regex.Matches(c.Html, "__doPostBack\(&#39;([^&]*btnRemove)&#39;").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        c.Post(Nothing, eventTarget:=removeLinks(1))
+        Assert.Equal("1", c.GridRows("gvBarcodeItems").Single()(3))
     End Sub
 
     <Fact>

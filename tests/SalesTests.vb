@@ -58,6 +58,10 @@ Public Class SalesTests
         site.Get("/printSalesReturn.aspx?Id=" & returnId)
         Assert.Contains(product.Name, site.Text("gvPrintLines"))
         Assert.Equal("50.00", site.Text("lblGrandTotal"))
+        ' A walk-in has no mobile number, but email needs none.
+        Assert.Contains("EmailSend.aspx?kind=SalesReturn&amp;id=" & returnId, site.Html)
+        site.Get("/printSalesInvoice.aspx?Id=" & invoiceId)
+        Assert.Contains("EmailSend.aspx?kind=SalesInvoice&amp;id=" & invoiceId, site.Html)
 
         ' The return, its source sale and its 10% tax on the day's Sales Return GST report.
         Dim today = Date.Today.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
@@ -245,6 +249,7 @@ Public Class SalesTests
         Dim floor = Math.Round((120D - 100D * (1D + margin / 100D)) / 120D * 100D, 2)
         site.Post(New Dictionary(Of String, String) From {{"txtLineDiscountPercent", "50"}}, eventTarget:="txtLineDiscountPercent")
         Assert.Equal(Math.Max(floor, 0D).ToString("0.00", CultureInfo.InvariantCulture), site.Field("txtLineDiscountPercent"))
+        Assert.Equal("Discount higher than cost.", site.Text("lblInvoiceMessage"))
 
         ' Box of 10 at 1100, 2 boxes and 1 bonus box.
         site.Post(New Dictionary(Of String, String) From {{"txtLineDiscountPercent", "0"}, {"ddlLineUnit", "ALT"}, {"txtLineQty", "2"}, {"txtLineBonusQty", "1"}}, eventTarget:="txtLineQty")
@@ -325,8 +330,15 @@ Public Class SalesTests
         site.Post(Nothing, eventTarget:="btnAddProduct")
         site.Post(New Dictionary(Of String, String) From {{"txtLineQty", "5"}}, eventTarget:="txtLineQty")
         Assert.Equal("2.00", site.Field("txtLineQty"))
+        ' The return is the draft named in the address, so reopening it shows the line again; once
+        ' saved, that draft holds no sale to return from.
+        Dim draftUrl = site.Url
+        site.Get(draftUrl)
+        Assert.Equal("2.00", site.Field("txtLineQty"))
         site.Post(Nothing, "btnSaveInvoice")
         Assert.Contains("status=created", site.Url)
+        site.Get(draftUrl)
+        Assert.Equal("No sale invoice loaded.", site.Text("lblLoadedSaleInfo"))
         LoadSaleForReturn(site, SerialOf(invoiceId))
         Assert.Equal("This invoice is already returned.", site.Text("lblInvoiceMessage"))
 

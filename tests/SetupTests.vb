@@ -37,6 +37,10 @@ Public Class SetupTests
             Dim other = SiteClient.SignedIn()
             other.Get("/Setup/EnterpriseInformation.aspx")
             Assert.Equal(newCity, other.Field("txtCity"))
+
+            ' Text saved with spaces around it shows as it was stored, trimmed.
+            client.Post(Fields("txtCity", "  " & newCity & "  "), "btnSave")
+            Assert.Equal(newCity, client.Field("txtCity"))
         Finally
             client.Get("/Setup/EnterpriseInformation.aspx")
             client.Post(Fields("txtCity", city), "btnSave")
@@ -81,7 +85,14 @@ Public Class SetupTests
         browser.Get(logoUrl)
         Assert.Equal(200, browser.Status)
 
-        client.Post(Nothing, "btnDeleteLogo")
+        ' A delete whose branch save is refused keeps the logo, on the branch and on disk.
+        client.Post(Fields("txtEmailAddress", "branch@"), "btnDeleteLogo")
+        Assert.Equal("Enter a valid branch email address.", client.Text("lblMessage"))
+        Assert.Equal(logoUrl, client.Field("txtLogoUrl"))
+        browser.Get(logoUrl)
+        Assert.Equal(200, browser.Status)
+
+        client.Post(Fields("txtEmailAddress", ""), "btnDeleteLogo")
         Assert.Equal("Branch logo deleted.", client.Text("lblMessage"))
         Assert.Equal("", client.Field("txtLogoUrl"))
         browser.Get(logoUrl)
@@ -350,6 +361,17 @@ Public Class SetupTests
         ' The cash accounts page asks for no permission of its own.
         manager.Get("/MenuSetup/CashAccounts.aspx")
         Assert.EndsWith("/MenuSetup/CashAccounts.aspx", manager.Url)
+
+        ' The branch form, left open from the admin's sign-in, saves nothing when the manager sends it.
+        Dim admin = SiteClient.SignedIn()
+        admin.Get("/Setup/Branches.aspx")
+        Dim name = "Branch " & Suffix()
+        manager.Html = admin.Html
+        manager.Url = admin.Url
+        manager.Post(Fields("txtBranchName", name), "btnSave")
+        Assert.Contains("/Dashboard/Home.aspx?denied=1", manager.Url)
+        admin.Get("/Setup/Branches.aspx")
+        Assert.DoesNotContain(name, admin.PlainText)
     End Sub
 
     <Fact>
