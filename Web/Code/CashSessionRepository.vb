@@ -502,17 +502,6 @@ Public Class CashSessionRepository
         Return result
     End Function
 
-    Private Function GetNextSessionId(enterpriseId As Integer, branchId As Integer) As Integer
-        Using connection As SqlConnection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM CashSessions WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId", connection)
-                command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
-                command.Parameters.AddWithValue("@BranchId", branchId)
-                connection.Open()
-                Return Convert.ToInt32(command.ExecuteScalar())
-            End Using
-        End Using
-    End Function
-
     Private Function GetNextSessionSerialId(enterpriseId As Integer, branchId As Integer) As Integer
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
             Return SequenceNumberHelper.GetNextMissingInteger(
@@ -523,17 +512,6 @@ Public Class CashSessionRepository
                     command.Parameters.AddWithValue("@BranchId", branchId)
                 End Sub,
                 1)
-        End Using
-    End Function
-
-    Private Function GetNextDepositId(enterpriseId As Integer, branchId As Integer) As Integer
-        Using connection As SqlConnection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM CashSessionDeposits WHERE EnterpriseId=@EnterpriseId AND BranchId=@BranchId", connection)
-                command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
-                command.Parameters.AddWithValue("@BranchId", branchId)
-                connection.Open()
-                Return Convert.ToInt32(command.ExecuteScalar())
-            End Using
         End Using
     End Function
 

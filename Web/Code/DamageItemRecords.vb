@@ -345,20 +345,6 @@ Public Class DamageItemRepository
     End Function
 
     ''' <summary>
-    ''' Runs on its own connection, outside the save transaction. Returns 1 for an enterprise with
-    ''' no vouchers. Soft-deleted rows stay in the table, so their ids still count toward MAX.
-    ''' </summary>
-    Private Function GetNextId(ByVal enterpriseId As Integer) As Integer
-        Using connection As SqlConnection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("SELECT ISNULL(MAX(Id),0)+1 FROM DamageItemHeaders WHERE EnterpriseId=@EnterpriseId", connection)
-                command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
-                connection.Open()
-                Return Convert.ToInt32(command.ExecuteScalar())
-            End Using
-        End Using
-    End Function
-
-    ''' <summary>
     ''' Returns 0 when no voucher with this id exists in the branch, because ExecuteScalar then
     ''' yields Nothing and Convert.ToInt32 turns that into 0.
     ''' </summary>

@@ -66,8 +66,6 @@ Public Class AuthenticatedPage
             ' Passing True ends the response at once, so no postback event handler of the page
             ' runs for a user who lacks the required permissions.
             Response.Redirect("~/Dashboard/Home.aspx?denied=1", True)
-            Context.ApplicationInstance.CompleteRequest()
-            Return
         End If
 
         ' Reached only when all checks pass, so subclass Load handlers never run for denied

@@ -417,12 +417,10 @@ Public Class SalesInvoiceRepository
         Dim nowValue As DateTime = DateTime.Now
         Dim invoiceDate As Date = nowValue.Date
         ' Serials for both documents are read on their own connections before the transaction
-        ' below begins; the return Id is read again inside it.
-        Dim returnInvoiceId As Integer = GetNextInvoiceId(currentUser.EnterpriseId)
+        ' below begins; the Ids are read inside it.
+        Dim returnInvoiceId As Integer
         Dim returnInvoiceSerialId As Integer = GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId, SalesReturnType)
-        ' The sale takes the Id right after the return, both from a single MAX(Id) read, so the
-        ' pair is always consecutive.
-        Dim saleInvoiceId As Integer = returnInvoiceId + 1
+        Dim saleInvoiceId As Integer
         Dim saleInvoiceSerialId As Integer = GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId, SalesInvoiceType)
         Dim returnGrossTotal = returnLines.Sum(Function(line) line.GrossAmount)
         Dim returnDiscountTotal = returnLines.Sum(Function(line) line.TotalDiscount)
@@ -459,6 +457,8 @@ Public Class SalesInvoiceRepository
             Using transaction = connection.BeginTransaction()
                 Try
                     returnInvoiceId = GetNextInvoiceId(connection, transaction, currentUser.EnterpriseId)
+                    ' The sale takes the Id right after the return, both from a single MAX(Id)
+                    ' read, so the pair is always consecutive.
                     saleInvoiceId = returnInvoiceId + 1
                     ' The return header stores sourceInvoiceId in InvoiceId, which
                     ' GetReturnableLines uses to count what has been returned. Its Payment is 0,
@@ -586,7 +586,8 @@ Public Class SalesInvoiceRepository
     ''' inserted. Everything, header and lines, is written in one transaction.
     ''' </summary>
     Private Function SaveDocument(currentUser As UserIdentity, documentInvoiceId As Integer, sourceInvoiceId As Integer, accountId As Integer, paymentAccountId As Integer, salesPersonId As Integer, customerName As String, mobileNo As String, manualInvoiceNo As String, remarks As String, cashReceived As Decimal, loyaltyPointsRedeemed As Decimal, loyaltyRedemptionAmount As Decimal, loyaltyPointsEarned As Decimal, lines As List(Of SalesInvoiceLineRecord), invoiceType As Integer, isReturn As Boolean) As Integer
-        Dim invoiceId As Integer = If(documentInvoiceId > 0, documentInvoiceId, GetNextInvoiceId(currentUser.EnterpriseId))
+        ' A new document's Id is read inside the transaction below.
+        Dim invoiceId As Integer = documentInvoiceId
         Dim serialId As Integer = If(documentInvoiceId > 0, GetInvoiceSerialId(currentUser.EnterpriseId, currentUser.BranchId, invoiceId), GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId, invoiceType))
         Dim nowValue As DateTime = DateTime.Now
         ' On an edit the original invoice date is reused, so the header and the replaced lines
@@ -655,16 +656,6 @@ Public Class SalesInvoiceRepository
     ''' The next Id is shared by all branches of the enterprise: MAX(Id) + 1, or 1 when no invoice
     ''' exists. Soft-deleted rows still count, so their Ids are not handed out again.
     ''' </summary>
-    Private Function GetNextInvoiceId(enterpriseId As Integer) As Integer
-        Using connection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("SELECT ISNULL(MAX(Id), 0) + 1 FROM Invoice01 WHERE EnterpriseId = @EnterpriseId", connection)
-                command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
-                connection.Open()
-                Return Convert.ToInt32(command.ExecuteScalar())
-            End Using
-        End Using
-    End Function
-
     Private Function GetNextInvoiceId(connection As SqlConnection, transaction As SqlTransaction, enterpriseId As Integer) As Integer
         Using command As New SqlCommand("SELECT ISNULL(MAX(Id), 0) + 1 FROM Invoice01 WITH (UPDLOCK, HOLDLOCK) WHERE EnterpriseId = @EnterpriseId", connection, transaction)
             command.Parameters.AddWithValue("@EnterpriseId", enterpriseId)
