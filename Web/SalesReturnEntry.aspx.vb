@@ -72,13 +72,7 @@ Partial Public Class SalesReturnEntry
                 LoadExistingReturn()
             Else
                 If savedSourceInvoice IsNot Nothing Then
-                    SaveLoadedSourceInvoice(savedSourceInvoice)
-                    hidSourceInvoiceId.Value = savedSourceInvoice.InvoiceId.ToString(CultureInfo.InvariantCulture)
-                    txtSourceInvoiceNo.Text = savedSourceInvoice.SerialId.ToString(CultureInfo.InvariantCulture)
-                    lblLoadedSaleInfo.Text = BuildLoadedInvoiceText(savedSourceInvoice)
-                    lblLoadedSaleInfo.CssClass = "status-message status-success"
-                    gvSearchProducts.DataSource = savedSourceInvoice.Lines
-                    gvSearchProducts.DataBind()
+                    ShowLoadedSourceInvoice(savedSourceInvoice)
                 End If
                 SaveDraftLines(savedReturnLines)
                 SaveReplacementDraftLines(savedReplacementLines)
@@ -118,14 +112,7 @@ Partial Public Class SalesReturnEntry
         ' carry over.
         ResetReturnDraft()
         ResetReplacementDraft()
-        SaveLoadedSourceInvoice(invoice)
-        hidSourceInvoiceId.Value = invoice.InvoiceId.ToString(CultureInfo.InvariantCulture)
-        txtSourceInvoiceNo.Text = invoice.SerialId.ToString(CultureInfo.InvariantCulture)
-        lblLoadedSaleInfo.Text = BuildLoadedInvoiceText(invoice)
-        lblLoadedSaleInfo.CssClass = "status-message status-success"
-
-        gvSearchProducts.DataSource = invoice.Lines
-        gvSearchProducts.DataBind()
+        ShowLoadedSourceInvoice(invoice)
 
         BindDraft()
         BindReplacementDraft()
@@ -760,6 +747,16 @@ Partial Public Class SalesReturnEntry
 
     Private Sub SaveLoadedSourceInvoice(ByVal sourceInvoice As SalesReturnSourceInvoiceRecord)
         _draftService.SaveDraftContext(Of SalesReturnSourceInvoiceRecord)(GetDraftId(), DraftTxnType, CurrentUser.UserId, sourceInvoice)
+    End Sub
+
+    Private Sub ShowLoadedSourceInvoice(ByVal sourceInvoice As SalesReturnSourceInvoiceRecord)
+        SaveLoadedSourceInvoice(sourceInvoice)
+        hidSourceInvoiceId.Value = sourceInvoice.InvoiceId.ToString(CultureInfo.InvariantCulture)
+        txtSourceInvoiceNo.Text = sourceInvoice.SerialId.ToString(CultureInfo.InvariantCulture)
+        lblLoadedSaleInfo.Text = BuildLoadedInvoiceText(sourceInvoice)
+        lblLoadedSaleInfo.CssClass = "status-message status-success"
+        gvSearchProducts.DataSource = sourceInvoice.Lines
+        gvSearchProducts.DataBind()
     End Sub
 
     Private Sub ClearLoadedSourceInvoice()
