@@ -121,6 +121,16 @@ Public Class ShellTests
     End Sub
 
     <Fact>
+    Public Sub BackLinkPointsToThePageOpenedJustBefore()
+        Dim client = SiteClient.SignedIn()
+        client.Get("/Help/Index.aspx")
+        client.Get("/Search.aspx?q=" & Suffix())
+        Assert.Equal("/Help/Index.aspx", BackLink(client))
+        client.Get("/Setup/Index.aspx")
+        Assert.Equal("/Search.aspx", BackLink(client))
+    End Sub
+
+    <Fact>
     Public Sub ChangePasswordChecksTheFormAndTheCurrentPassword()
         Dim client = SiteClient.SignedIn("manager")
         client.Get("/Account/ResetPassword.aspx")
@@ -186,6 +196,11 @@ Public Class ShellTests
 
     Friend Shared Function Suffix() As String
         Return Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    ' The href of the breadcrumb bar's back link.
+    Private Shared Function BackLink(client As SiteClient) As String
+        Return Regex.Match(client.Html, "<a[^>]*\sid=""[^""]*lnkBreadcrumbBack""[^>]*\shref=""([^""]*)""").Groups(1).Value
     End Function
 
     ' The figure that follows a label on the page, e.g. "Today's sales 1,000.50 1 invoices".

@@ -70,13 +70,13 @@ Public Class SiteMaster
         End If
 
         ' Order matters here. BindBreadcrumbs reads lblPageTitle, which was set above, and it
-        ' reads the breadcrumb session values as the previous request left them.
-        ' RememberBreadcrumbPage then updates those values for this request.
+        ' reads the breadcrumb session values after RememberBreadcrumbPage has updated them for
+        ' this request, so the back link points to the page opened just before this one.
         Dim enterpriseProfile = _enterpriseProfileService.GetEnterprise(currentUser)
         ApplyEnterpriseBranding(enterpriseProfile)
         BindReportPrintHeader(currentUser, enterpriseProfile)
-        BindBreadcrumbs(currentUser)
         RememberBreadcrumbPage()
+        BindBreadcrumbs(currentUser)
         ApplyAiHelpVisibility(currentUser, enterpriseProfile)
         ApplyMenuVisibility(currentUser)
         BindTopbarShortcuts(currentUser)
