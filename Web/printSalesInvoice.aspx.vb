@@ -5,7 +5,7 @@ Imports System.Globalization
 Imports System.Web.UI
 
 Partial Public Class printSalesInvoice
-    Inherits System.Web.UI.Page
+    Inherits AuthenticatedPage
     Implements System.Web.SessionState.IRequiresSessionState
 
     Private ReadOnly _emailService As New EmailEnterpriseService()
@@ -31,7 +31,9 @@ Partial Public Class printSalesInvoice
 
         Using con = DatabaseFactory.CreateConnection()
             con.Open()
-            Using cmd As New SqlCommand("SELECT TOP 1 i.SerialId, i.Date, ISNULL(NULLIF(i.CustomerName, ''), ISNULL(a.Name, 'Walk-in Customer')) AS CustomerName, ISNULL(NULLIF(i.MobileNo, ''), ISNULL(NULLIF(a.MobileNo, ''), ISNULL(a.PhoneNo, ''))) AS MobileNo, ISNULL(i.AccountId, 0) AS AccountId, i.GrossAmountTotal, i.ProductWiseDiscountTotal, i.Total, i.CashReceived, i.ChangeReturned, i.Balance, i.EnterpriseId, i.BranchId, ISNULL(v.GSTPercentage, 0) AS GSTPercentage, ISNULL(v.SalesInvoiceTerms1, '') AS SalesInvoiceTerms1, ISNULL(v.SalesInvoiceTerms2, '') AS SalesInvoiceTerms2, ISNULL(v.LogoUrl, '') AS LogoUrl, ISNULL(v.ContactNumber, '') AS ContactNumber, ISNULL(v.EmailAddress, '') AS BranchEmail, ISNULL(v.Address, '') AS BranchAddress, ISNULL(b.BranchName, '') AS BranchName, ISNULL(v.ShowBatchOnSalesInvoice, 0) AS ShowBatchOnSalesInvoice, ISNULL(v.ShowExpiryOnSalesInvoice, 0) AS ShowExpiryOnSalesInvoice FROM Invoice01 i LEFT JOIN Accounts a ON a.EnterpriseId = i.EnterpriseId AND a.BranchId = i.BranchId AND a.Id = i.AccountId LEFT JOIN Vitals v ON v.EnterpriseId = i.EnterpriseId AND v.BranchId = i.BranchId AND ISNULL(v.Deleted, 0) = 0 LEFT JOIN AppBranches b ON b.EnterpriseId = i.EnterpriseId AND b.BranchId = i.BranchId AND ISNULL(b.Deleted, 0) = 0 WHERE i.Id = @InvoiceId AND i.InvoiceType = 4", con)
+            Using cmd As New SqlCommand("SELECT TOP 1 i.SerialId, i.Date, ISNULL(NULLIF(i.CustomerName, ''), ISNULL(a.Name, 'Walk-in Customer')) AS CustomerName, ISNULL(NULLIF(i.MobileNo, ''), ISNULL(NULLIF(a.MobileNo, ''), ISNULL(a.PhoneNo, ''))) AS MobileNo, ISNULL(i.AccountId, 0) AS AccountId, i.GrossAmountTotal, i.ProductWiseDiscountTotal, i.Total, i.CashReceived, i.ChangeReturned, i.Balance, i.EnterpriseId, i.BranchId, ISNULL(v.GSTPercentage, 0) AS GSTPercentage, ISNULL(v.SalesInvoiceTerms1, '') AS SalesInvoiceTerms1, ISNULL(v.SalesInvoiceTerms2, '') AS SalesInvoiceTerms2, ISNULL(v.LogoUrl, '') AS LogoUrl, ISNULL(v.ContactNumber, '') AS ContactNumber, ISNULL(v.EmailAddress, '') AS BranchEmail, ISNULL(v.Address, '') AS BranchAddress, ISNULL(b.BranchName, '') AS BranchName, ISNULL(v.ShowBatchOnSalesInvoice, 0) AS ShowBatchOnSalesInvoice, ISNULL(v.ShowExpiryOnSalesInvoice, 0) AS ShowExpiryOnSalesInvoice FROM Invoice01 i LEFT JOIN Accounts a ON a.EnterpriseId = i.EnterpriseId AND a.BranchId = i.BranchId AND a.Id = i.AccountId LEFT JOIN Vitals v ON v.EnterpriseId = i.EnterpriseId AND v.BranchId = i.BranchId AND ISNULL(v.Deleted, 0) = 0 LEFT JOIN AppBranches b ON b.EnterpriseId = i.EnterpriseId AND b.BranchId = i.BranchId AND ISNULL(b.Deleted, 0) = 0 WHERE i.EnterpriseId = @EnterpriseId AND i.BranchId = @BranchId AND i.Id = @InvoiceId AND i.InvoiceType = 4", con)
+                cmd.Parameters.AddWithValue("@EnterpriseId", CurrentUser.EnterpriseId)
+                cmd.Parameters.AddWithValue("@BranchId", CurrentUser.BranchId)
                 cmd.Parameters.AddWithValue("@InvoiceId", invoiceId)
 
                 Using rd = cmd.ExecuteReader()
@@ -103,7 +105,9 @@ Partial Public Class printSalesInvoice
                 End Using
             End Using
 
-            Using lineCmd As New SqlCommand("SELECT p.Name AS ProductName, p.Barcode, ISNULL(i.BatchNo, '') AS BatchNo, i.ExpiryDate, i.Qty, ISNULL(i.BonusQty, 0) AS BonusQty, ISNULL(NULLIF(i.DisplayQty, 0), i.Qty) AS DisplayQty, ISNULL(NULLIF(i.SaleUnitName, ''), ISNULL(p.UnitOfMeasure, 'Unit')) AS SaleUnitName, ISNULL(NULLIF(i.SaleUnitFactor, 0), 1) AS SaleUnitFactor, i.Rate, i.DiscountPerUnit, i.Amount FROM Invoice11 i INNER JOIN Products p ON p.EnterpriseId = i.EnterpriseId AND p.Id = i.ProductId WHERE i.Id = @InvoiceId AND i.Deleted = 0 ORDER BY i.SrNo", con)
+            Using lineCmd As New SqlCommand("SELECT p.Name AS ProductName, p.Barcode, ISNULL(i.BatchNo, '') AS BatchNo, i.ExpiryDate, i.Qty, ISNULL(i.BonusQty, 0) AS BonusQty, ISNULL(NULLIF(i.DisplayQty, 0), i.Qty) AS DisplayQty, ISNULL(NULLIF(i.SaleUnitName, ''), ISNULL(p.UnitOfMeasure, 'Unit')) AS SaleUnitName, ISNULL(NULLIF(i.SaleUnitFactor, 0), 1) AS SaleUnitFactor, i.Rate, i.DiscountPerUnit, i.Amount FROM Invoice11 i INNER JOIN Products p ON p.EnterpriseId = i.EnterpriseId AND p.Id = i.ProductId WHERE i.EnterpriseId = @EnterpriseId AND i.BranchId = @BranchId AND i.Id = @InvoiceId AND i.Deleted = 0 ORDER BY i.SrNo", con)
+                lineCmd.Parameters.AddWithValue("@EnterpriseId", CurrentUser.EnterpriseId)
+                lineCmd.Parameters.AddWithValue("@BranchId", CurrentUser.BranchId)
                 lineCmd.Parameters.AddWithValue("@InvoiceId", invoiceId)
 
                 Dim lines As New List(Of PrintLine)()

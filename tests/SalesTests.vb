@@ -147,6 +147,36 @@ Public Class SalesTests
     End Sub
 
     <Fact>
+    Public Sub PrintsNeedASignInAndShowOnlyTheUsersBranch()
+        Dim product = NewProduct(price:=30D, cost:=10D, stock:=5D)
+        Dim site = SiteClient.SignedIn()
+        Dim invoiceId = SellOnSite(site, product, 2D, 0, 60D)
+        Dim returnId = ReturnOnSite(site, SerialOf(invoiceId), 1D)
+        Dim signedOut As New SiteClient()
+        For Each page In {"/printSalesInvoice.aspx?Id=" & invoiceId}
+            signedOut.Get(page)
+            Assert.Contains("/Account/Login.aspx", signedOut.Url)
+            Assert.DoesNotContain(product.Name, signedOut.Html)
+        Next
+
+        ' A sale made in another branch is not printed in the admin's branch 0.
+        Dim message As String = Nothing
+        Dim branch As New BranchSettingsRecord() With {.BranchName = "Print branch " & Suffix()}
+        Assert.True(New BranchSettingsService().SaveBranch(Admin, branch, message), message)
+        Dim clerk As New UserIdentity With {.UserId = Admin.UserId, .EnterpriseId = 0, .BranchId = branch.BranchId, .RoleName = Admin.RoleName, .Roles = Admin.Roles, .PermissionKeys = Admin.PermissionKeys}
+        Dim sales As New SalesInvoiceService()
+        Dim lines As New List(Of SalesInvoiceLineRecord)()
+        sales.AddOrIncrementLine(lines, sales.GetProduct(clerk, product.Id))
+        Dim saleId As Integer
+        Assert.True(sales.SaveInvoice(clerk, 0, 0, SalesPersonId(), String.Empty, String.Empty, 30D, 0D, lines, saleId, message), message)
+        For Each page In {"/printSalesInvoice.aspx?Id=" & saleId}
+            site.Get(page)
+            Assert.Equal(404, site.Status)
+            Assert.DoesNotContain(product.Name, site.Html)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub LoyaltyPointsAreEarnedOnSaleReversedOnReturnAndShownInInquiryAndLedger()
         SetLoyaltyRule()
         Dim product = NewProduct(price:=100D, cost:=50D, stock:=5D)
