@@ -3,7 +3,7 @@ Imports System.Globalization
 Imports System.Web.UI
 
 Partial Class printSalesReturn
-    Inherits System.Web.UI.Page
+    Inherits AuthenticatedPage
 
     Private NotInheritable Class PrintLine
         Public Property ProductName As String
@@ -31,7 +31,9 @@ Partial Class printSalesReturn
             Using cn As SqlConnection = DatabaseFactory.CreateConnection()
                 cn.Open()
 
-                Using cmd As New SqlCommand("SELECT TOP 1 i.SerialId, i.Date, ISNULL(NULLIF(i.CustomerName, ''), ISNULL(a.Name, 'Walk-in Customer')) AS CustomerName, ISNULL(NULLIF(i.MobileNo, ''), ISNULL(NULLIF(a.MobileNo, ''), ISNULL(a.PhoneNo, ''))) AS MobileNo, i.GrossAmountTotal, i.ProductWiseDiscountTotal, i.Total, ISNULL(v.GSTPercentage, 0) AS GSTPercentage, ISNULL(v.IncludeGstOnSalesReturnAmount, 0) AS IncludeGstOnSalesReturnAmount FROM Invoice01 i LEFT JOIN Accounts a ON a.EnterpriseId = i.EnterpriseId AND a.BranchId = i.BranchId AND a.Id = i.AccountId LEFT JOIN Vitals v ON v.EnterpriseId = i.EnterpriseId AND v.BranchId = i.BranchId AND ISNULL(v.Deleted, 0) = 0 WHERE i.Id = @InvoiceId AND i.InvoiceType = 5", cn)
+                Using cmd As New SqlCommand("SELECT TOP 1 i.SerialId, i.Date, ISNULL(NULLIF(i.CustomerName, ''), ISNULL(a.Name, 'Walk-in Customer')) AS CustomerName, ISNULL(NULLIF(i.MobileNo, ''), ISNULL(NULLIF(a.MobileNo, ''), ISNULL(a.PhoneNo, ''))) AS MobileNo, i.GrossAmountTotal, i.ProductWiseDiscountTotal, i.Total, ISNULL(v.GSTPercentage, 0) AS GSTPercentage, ISNULL(v.IncludeGstOnSalesReturnAmount, 0) AS IncludeGstOnSalesReturnAmount FROM Invoice01 i LEFT JOIN Accounts a ON a.EnterpriseId = i.EnterpriseId AND a.BranchId = i.BranchId AND a.Id = i.AccountId LEFT JOIN Vitals v ON v.EnterpriseId = i.EnterpriseId AND v.BranchId = i.BranchId AND ISNULL(v.Deleted, 0) = 0 WHERE i.EnterpriseId = @EnterpriseId AND i.BranchId = @BranchId AND i.Id = @InvoiceId AND i.InvoiceType = 5", cn)
+                    cmd.Parameters.AddWithValue("@EnterpriseId", CurrentUser.EnterpriseId)
+                    cmd.Parameters.AddWithValue("@BranchId", CurrentUser.BranchId)
                     cmd.Parameters.AddWithValue("@InvoiceId", invoiceId)
 
                     Using dr As SqlDataReader = cmd.ExecuteReader()
@@ -67,7 +69,9 @@ Partial Class printSalesReturn
                     End Using
                 End Using
 
-                Using cmd As New SqlCommand("SELECT p.Name AS ProductName, p.Barcode, i.Qty, i.Rate, i.DiscountPerUnit, i.Amount FROM Invoice11 i INNER JOIN Products p ON p.EnterpriseId = i.EnterpriseId AND p.Id = i.ProductId WHERE i.Id = @InvoiceId AND i.InvoiceType = 5 AND i.Deleted = 0 ORDER BY i.SrNo", cn)
+                Using cmd As New SqlCommand("SELECT p.Name AS ProductName, p.Barcode, i.Qty, i.Rate, i.DiscountPerUnit, i.Amount FROM Invoice11 i INNER JOIN Products p ON p.EnterpriseId = i.EnterpriseId AND p.Id = i.ProductId WHERE i.EnterpriseId = @EnterpriseId AND i.BranchId = @BranchId AND i.Id = @InvoiceId AND i.InvoiceType = 5 AND i.Deleted = 0 ORDER BY i.SrNo", cn)
+                    cmd.Parameters.AddWithValue("@EnterpriseId", CurrentUser.EnterpriseId)
+                    cmd.Parameters.AddWithValue("@BranchId", CurrentUser.BranchId)
                     cmd.Parameters.AddWithValue("@InvoiceId", invoiceId)
 
                     Dim items As New List(Of PrintLine)()
