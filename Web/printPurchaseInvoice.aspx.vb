@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 
 Public Class printPurchaseInvoice
-    Inherits System.Web.UI.Page
+    Inherits AuthenticatedPage
 
     Protected WithEvents lblSerialId As System.Web.UI.WebControls.Label
     Protected WithEvents lblInvoiceDate As System.Web.UI.WebControls.Label
@@ -40,7 +40,9 @@ Public Class printPurchaseInvoice
         Using conn As SqlConnection = DatabaseFactory.CreateConnection()
             conn.Open()
 
-            Using cmdInvoice As New SqlCommand("SELECT TOP 1 SerialId, Date, CustomerName, MobileNo, GrossAmountTotal, ProductWiseDiscountTotal, Total, Payment, Balance FROM Invoice01 WHERE Id = @InvoiceId AND InvoiceType = 2", conn)
+            Using cmdInvoice As New SqlCommand("SELECT TOP 1 SerialId, Date, CustomerName, MobileNo, GrossAmountTotal, ProductWiseDiscountTotal, Total, Payment, Balance FROM Invoice01 WHERE EnterpriseId = @EnterpriseId AND BranchId = @BranchId AND Id = @InvoiceId AND InvoiceType = 2", conn)
+                cmdInvoice.Parameters.AddWithValue("@EnterpriseId", CurrentUser.EnterpriseId)
+                cmdInvoice.Parameters.AddWithValue("@BranchId", CurrentUser.BranchId)
                 cmdInvoice.Parameters.AddWithValue("@InvoiceId", invoiceId)
                 Using r As SqlDataReader = cmdInvoice.ExecuteReader()
                     If Not r.Read() Then
@@ -62,7 +64,9 @@ Public Class printPurchaseInvoice
                 End Using
             End Using
 
-            Using cmdLines As New SqlCommand("SELECT p.Name AS ProductName, p.Barcode, i.Qty, i.Rate, i.DiscountPerUnit, i.Amount FROM Invoice11 i INNER JOIN Products p ON p.EnterpriseId = i.EnterpriseId AND p.Id = i.ProductId WHERE i.Id = @InvoiceId AND i.InvoiceType = 2 AND i.Deleted = 0 ORDER BY i.SrNo", conn)
+            Using cmdLines As New SqlCommand("SELECT p.Name AS ProductName, p.Barcode, i.Qty, i.Rate, i.DiscountPerUnit, i.Amount FROM Invoice11 i INNER JOIN Products p ON p.EnterpriseId = i.EnterpriseId AND p.Id = i.ProductId WHERE i.EnterpriseId = @EnterpriseId AND i.BranchId = @BranchId AND i.Id = @InvoiceId AND i.InvoiceType = 2 AND i.Deleted = 0 ORDER BY i.SrNo", conn)
+                cmdLines.Parameters.AddWithValue("@EnterpriseId", CurrentUser.EnterpriseId)
+                cmdLines.Parameters.AddWithValue("@BranchId", CurrentUser.BranchId)
                 cmdLines.Parameters.AddWithValue("@InvoiceId", invoiceId)
                 Dim lines As New List(Of PrintLine)()
                 Using r As SqlDataReader = cmdLines.ExecuteReader()

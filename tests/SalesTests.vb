@@ -159,17 +159,22 @@ Public Class SalesTests
             Assert.DoesNotContain(product.Name, signedOut.Html)
         Next
 
-        ' A sale made in another branch is not printed in the admin's branch 0.
+        ' A purchase and a sale made in another branch are not printed in the admin's branch 0.
         Dim message As String = Nothing
         Dim branch As New BranchSettingsRecord() With {.BranchName = "Print branch " & Suffix()}
         Assert.True(New BranchSettingsService().SaveBranch(Admin, branch, message), message)
         Dim clerk As New UserIdentity With {.UserId = Admin.UserId, .EnterpriseId = 0, .BranchId = branch.BranchId, .RoleName = Admin.RoleName, .Roles = Admin.Roles, .PermissionKeys = Admin.PermissionKeys}
+        Dim purchases As New PurchaseInvoiceService()
+        Dim bought As New List(Of SalesInvoiceLineRecord)()
+        purchases.AddOrIncrementLine(bought, purchases.GetProduct(clerk, product.Id), String.Empty, Nothing)
+        Dim purchaseId As Integer
+        Assert.True(purchases.SaveInvoice(clerk, 0, Date.Today, String.Empty, String.Empty, 0D, bought, purchaseId, message), message)
         Dim sales As New SalesInvoiceService()
         Dim lines As New List(Of SalesInvoiceLineRecord)()
         sales.AddOrIncrementLine(lines, sales.GetProduct(clerk, product.Id))
         Dim saleId As Integer
         Assert.True(sales.SaveInvoice(clerk, 0, 0, SalesPersonId(), String.Empty, String.Empty, 30D, 0D, lines, saleId, message), message)
-        For Each page In {"/printSalesInvoice.aspx?Id=" & saleId}
+        For Each page In {"/printPurchaseInvoice.aspx?Id=" & purchaseId, "/printSalesInvoice.aspx?Id=" & saleId}
             site.Get(page)
             Assert.Equal(404, site.Status)
             Assert.DoesNotContain(product.Name, site.Html)
