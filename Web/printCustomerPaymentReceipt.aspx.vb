@@ -10,7 +10,7 @@ Imports System.Web.UI
 ''' WhatsApp only when the mobile number has digits.
 ''' </summary>
 Public Class printCustomerPaymentReceipt
-    Inherits System.Web.UI.Page
+    Inherits AuthenticatedPage
     Implements System.Web.SessionState.IRequiresSessionState
 
     Private ReadOnly _emailService As New EmailEnterpriseService()

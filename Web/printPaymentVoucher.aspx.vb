@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.Web.UI
 
 Partial Class printPaymentVoucher
-    Inherits Page
+    Inherits AuthenticatedPage
 
     Private ReadOnly _emailService As New EmailEnterpriseService()
     Private ReadOnly _service As New PaymentVoucherService()

@@ -153,7 +153,7 @@ Public Class SalesTests
         Dim invoiceId = SellOnSite(site, product, 2D, 0, 60D)
         Dim returnId = ReturnOnSite(site, SerialOf(invoiceId), 1D)
         Dim signedOut As New SiteClient()
-        For Each page In {"/printSalesInvoice.aspx?Id=" & invoiceId, "/printSalesReturn.aspx?Id=" & returnId}
+        For Each page In {"/printSalesInvoice.aspx?Id=" & invoiceId, "/printSalesReturn.aspx?Id=" & returnId, "/printPaymentVoucher.aspx?Id=1", "/printCustomerPaymentReceipt.aspx?Id=1"}
             signedOut.Get(page)
             Assert.Contains("/Account/Login.aspx", signedOut.Url)
             Assert.DoesNotContain(product.Name, signedOut.Html)
