@@ -203,6 +203,11 @@ Public Class SetupTests
             Assert.Equal("2.5", client.Field("txtExpectedMultiple"))
             client.Post(Fields("txtExpectedMultiple", "4"), "btnSave")
             Assert.Contains("4.00x", RowText(client, first))
+            ' A multiple with more than two decimals shows as stored when opened again.
+            client.Post(Nothing, eventTarget:=RowTarget(client, first, "btnEditBenchmark"))
+            client.Post(Fields("txtExpectedMultiple", "1.125"), "btnSave")
+            client.Post(Nothing, eventTarget:=RowTarget(client, first, "btnEditBenchmark"))
+            Assert.Equal("1.125", client.Field("txtExpectedMultiple"))
         Finally
             If formerDefault IsNot Nothing Then
                 client.Get("/Setup/CustomerInvestmentBenchmark.aspx")
@@ -217,11 +222,15 @@ Public Class SetupTests
         Dim client = SiteClient.SignedIn()
         client.Get("/Setup/LoyaltyRuleSetup.aspx")
         Dim ruleName = client.Field("txtRuleName")
+        Dim pointsPerAmount = client.Field("txtPointsPerAmount")
+        Dim redemptionValue = client.Field("txtRedemptionValuePerPoint")
+        Dim earnMultiplier = client.Field("txtEarnMultiplier")
         Dim tiers = Regex.Matches(client.Html, "\$txtTierName""").Count
         Assert.True(tiers > 0)
         Try
             Dim newName = "Loyalty " & Suffix()
-            client.Post(Fields("txtRuleName", newName), "btnSave")
+            ' Four-decimal values are kept through the form, not rounded to two by the next save.
+            client.Post(Fields("txtRuleName", newName, "txtPointsPerAmount", "0.0125", "txtRedemptionValuePerPoint", "0.005", "txtEarnMultiplier", "1.125"), "btnSave")
             Assert.Equal("Loyalty setup saved successfully.", client.Text("lblMessage"))
             client.Post(Nothing, "btnSave")
             Assert.Equal("Loyalty setup saved successfully.", client.Text("lblMessage"))
@@ -229,10 +238,13 @@ Public Class SetupTests
             Dim other = SiteClient.SignedIn()
             other.Get("/Setup/LoyaltyRuleSetup.aspx")
             Assert.Equal(newName, other.Field("txtRuleName"))
+            Assert.Equal("0.0125", other.Field("txtPointsPerAmount"))
+            Assert.Equal("0.005", other.Field("txtRedemptionValuePerPoint"))
+            Assert.Equal("1.125", other.Field("txtEarnMultiplier"))
             Assert.Equal(tiers, Regex.Matches(other.Html, "\$txtTierName""").Count)
         Finally
             client.Get("/Setup/LoyaltyRuleSetup.aspx")
-            client.Post(Fields("txtRuleName", ruleName), "btnSave")
+            client.Post(Fields("txtRuleName", ruleName, "txtPointsPerAmount", pointsPerAmount, "txtRedemptionValuePerPoint", redemptionValue, "txtEarnMultiplier", earnMultiplier), "btnSave")
         End Try
     End Sub
 

@@ -66,9 +66,9 @@ Partial Public Class Setup_CustomerInvestmentBenchmarkPage
 
         hfBenchmarkId.Value = record.BenchmarkId.ToString(CultureInfo.InvariantCulture)
         txtBenchmarkName.Text = record.BenchmarkName
-        ' Invariant "0.##" keeps at most two decimals and drops trailing zeros, so 2.50 shows as
-        ' "2.5" and 2.00 as "2".
-        txtExpectedMultiple.Text = record.ExpectedSalesMultiple.ToString("0.##", CultureInfo.InvariantCulture)
+        ' Invariant "0.####" keeps the four decimals stored and drops trailing zeros, so 2.50 shows
+        ' as "2.5", 2.00 as "2" and 1.125 as "1.125".
+        txtExpectedMultiple.Text = record.ExpectedSalesMultiple.ToString("0.####", CultureInfo.InvariantCulture)
         chkIsDefault.Checked = record.IsDefault
         chkIsActive.Checked = record.IsActive
     End Sub
@@ -91,7 +91,7 @@ Partial Public Class Setup_CustomerInvestmentBenchmarkPage
 
     Private Shared Function ParseDecimal(ByVal value As String) As Decimal
         Dim result As Decimal
-        ' The invariant culture, without thousands separators, is tried first so the "0.##" text
+        ' The invariant culture, without thousands separators, is tried first so the "0.####" text
         ' written on edit always reads back, e.g. "2.5" gives 2.5; only then is the user's culture
         ' tried. Input neither accepts becomes 0 and is still passed to the service.
         If Decimal.TryParse(value, NumberStyles.Any And Not NumberStyles.AllowThousands, CultureInfo.InvariantCulture, result) Then

@@ -48,12 +48,12 @@
                     </asp:TemplateField>
                     <asp:TemplateField HeaderText="Earn x">
                         <ItemTemplate>
-                            <asp:TextBox ID="txtEarnMultiplier" CssClass="text-input" runat="server" Text='<%# Eval("EarnMultiplier", "{0:0.##}") %>'></asp:TextBox>
+                            <asp:TextBox ID="txtEarnMultiplier" CssClass="text-input" runat="server" Text='<%# Eval("EarnMultiplier", "{0:0.####}") %>'></asp:TextBox>
                         </ItemTemplate>
                     </asp:TemplateField>
                     <asp:TemplateField HeaderText="Redeem x">
                         <ItemTemplate>
-                            <asp:TextBox ID="txtRedeemMultiplier" CssClass="text-input" runat="server" Text='<%# Eval("RedemptionMultiplier", "{0:0.##}") %>'></asp:TextBox>
+                            <asp:TextBox ID="txtRedeemMultiplier" CssClass="text-input" runat="server" Text='<%# Eval("RedemptionMultiplier", "{0:0.####}") %>'></asp:TextBox>
                         </ItemTemplate>
                     </asp:TemplateField>
                     <asp:TemplateField HeaderText="Active">

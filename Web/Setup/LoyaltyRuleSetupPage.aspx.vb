@@ -56,14 +56,14 @@ Partial Public Class Setup_LoyaltyRuleSetupPage
         Dim rule = _service.GetRule(CurrentUser)
         txtRuleName.Text = rule.RuleName
         chkIsActive.Checked = rule.IsActive
-        ' The "0.##" format rounds the displayed value to two decimals, so a stored 1.256 shows as
-        ' "1.26" and is saved as 1.26 on the next save.
-        txtPointsPerAmount.Text = rule.PointsPerAmount.ToString("0.##", System.Globalization.CultureInfo.InvariantCulture)
+        ' Values stored with four decimals are shown with up to four, so a stored 0.005 shows as
+        ' "0.005" and is saved unchanged on the next save; the others keep their two.
+        txtPointsPerAmount.Text = rule.PointsPerAmount.ToString("0.####", System.Globalization.CultureInfo.InvariantCulture)
         txtAmountPerPointStep.Text = rule.AmountPerPointStep.ToString("0.##", System.Globalization.CultureInfo.InvariantCulture)
         txtFixedPointsPerInvoice.Text = rule.FixedPointsPerInvoice.ToString("0.##", System.Globalization.CultureInfo.InvariantCulture)
         txtMinimumInvoiceAmount.Text = rule.MinimumInvoiceAmount.ToString("0.##", System.Globalization.CultureInfo.InvariantCulture)
         txtPointsExpiryDays.Text = rule.PointsExpiryDays.ToString(System.Globalization.CultureInfo.InvariantCulture)
-        txtRedemptionValuePerPoint.Text = rule.RedemptionValuePerPoint.ToString("0.##", System.Globalization.CultureInfo.InvariantCulture)
+        txtRedemptionValuePerPoint.Text = rule.RedemptionValuePerPoint.ToString("0.####", System.Globalization.CultureInfo.InvariantCulture)
         txtMinimumRedemptionPoints.Text = rule.MinimumRedemptionPoints.ToString("0.##", System.Globalization.CultureInfo.InvariantCulture)
         txtMaximumRedemptionAmountPerInvoice.Text = rule.MaximumRedemptionAmountPerInvoice.ToString("0.##", System.Globalization.CultureInfo.InvariantCulture)
         chkEnableTierBenefits.Checked = rule.EnableTierBenefits
