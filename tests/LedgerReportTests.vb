@@ -32,6 +32,10 @@ Public Class LedgerReportTests
         Assert.Equal({"Subtotal", "320.00", "150.00", "270.00"}, Footer(site, "gvLedger"))
         Assert.Contains("https://wa.me/" & d.CustomerMobile & "?text=", WebUtility.HtmlDecode(site.Html))
         Assert.Equal(1, Regex.Matches(site.Html, "wa\.me/").Count)
+
+        ' A range after every entry opens and closes on the balance they carried forward.
+        Search(site, Date.Today.AddDays(1), Date.Today.AddDays(1), "btnSearch", "ddlCustomer", d.CustomerId)
+        Assert.Equal({"270.00", "270.00"}, {site.Text("lblOpeningBalance"), site.Text("lblClosingBalance")})
     End Sub
 
     <Fact>
@@ -45,6 +49,13 @@ Public Class LedgerReportTests
         Assert.Equal("600.00", site.Text("lblClosingBalance"))
         Assert.Equal({"Purchase Invoice", "Payment Voucher"}, Body(site, "gvLedger").Select(Function(r) r(1)).ToArray())
         Assert.Equal({"Subtotal", "100.00", "700.00", "600.00"}, Footer(site, "gvLedger"))
+
+        ' From the day after the purchase, it opens the range and the payment runs on from it.
+        Search(site, d.PurchaseDate.AddDays(1), Date.Today, "btnSearch", "ddlSupplier", d.SupplierId)
+        Assert.Equal({"700.00", "600.00"}, {site.Text("lblOpeningBalance"), site.Text("lblClosingBalance")})
+        Assert.Equal("600.00", Body(site, "gvLedger").Single()(7))
+        Search(site, d.PurchaseDate.AddDays(1), Date.Today.AddDays(-1), "btnSearch", "ddlSupplier", d.SupplierId)
+        Assert.Equal({"700.00", "700.00"}, {site.Text("lblOpeningBalance"), site.Text("lblClosingBalance")})
     End Sub
 
     ' ---- stock ----
@@ -370,10 +381,11 @@ Public Class LedgerReportTests
         Dim reports As New ReportingService()
         Assert.Equal(4, reports.GetCustomerLedger(Admin, d.CustomerId, Date.Today, Date.Today).Count)
         Assert.Empty(reports.GetCustomerLedger(Admin, d.CustomerId, d.PurchaseDate, Date.Today.AddDays(-1)))
-        Assert.Equal(100D, reports.GetCustomerOpeningBalance(Admin, d.CustomerId))
-        ' Supplier balances run credit minus debit, each range from the account's opening balance.
+        Assert.Equal(100D, reports.GetCustomerOpeningBalance(Admin, d.CustomerId, Date.Today))
+        ' Supplier balances run credit minus debit, each range from the account's opening balance
+        ' and the entries before the range.
         Assert.Equal(700D, reports.GetSupplierLedger(Admin, d.SupplierId, d.PurchaseDate, d.PurchaseDate).Single().RunningBalance)
-        Assert.Equal(-100D, reports.GetSupplierLedger(Admin, d.SupplierId, d.PurchaseDate.AddDays(1), Date.Today).Single().RunningBalance)
+        Assert.Equal(600D, reports.GetSupplierLedger(Admin, d.SupplierId, d.PurchaseDate.AddDays(1), Date.Today).Single().RunningBalance)
     End Sub
 
     <Fact>

@@ -1471,7 +1471,8 @@ Public Class ReportingRepository
                 command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                 command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
                 command.Parameters.AddWithValue("@AccountId", accountId)
-                AppendDateFilters(sql, command, fromDate, toDate, "ledger.EntryDate")
+                ' Entries before the from date are read too, to carry the balance forward.
+                AppendDateFilters(sql, command, Nothing, toDate, "ledger.EntryDate")
                 ' DocumentNo is text, so entries sharing an EntryDate sort as strings, with "10"
                 ' before "9".
                 sql &= " ORDER BY ledger.EntryDate, ledger.DocumentNo"
@@ -1480,7 +1481,8 @@ Public Class ReportingRepository
                 sqlConnection.Open()
                 Using reader = command.ExecuteReader()
                     ' The opening balance is read on a separate connection while this reader stays
-                    ' open. Entries then accumulate on top of it in the order returned.
+                    ' open. Entries then accumulate on top of it in the order returned; those before
+                    ' the from date are added to the balance but not listed.
                     Dim runningBalance = GetLedgerOpeningBalance(currentUser, accountId)
                     While reader.Read()
                         Dim debitAmount = Convert.ToDecimal(reader("DebitAmount"))
@@ -1489,6 +1491,7 @@ Public Class ReportingRepository
                         ' minus debit. Example: a customer with opening 100, a 500 invoice and a
                         ' 200 payment ends at 400.
                         runningBalance += If(debitMinusCredit, debitAmount - creditAmount, creditAmount - debitAmount)
+                        If fromDate.HasValue AndAlso Convert.ToDateTime(reader("EntryDate")) < fromDate.Value.Date Then Continue While
 
                         entries.Add(New LedgerEntryRecord() With {
                             .EntryDate = Convert.ToDateTime(reader("EntryDate")),

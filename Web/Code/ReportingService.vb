@@ -4,8 +4,8 @@ Imports System.Web
 
 ''' <summary>
 ''' Facade over the reporting and investor repositories. Every method passes its arguments straight
-''' through, except the investor share report and the barcode lookup, which add their own logic
-''' here.
+''' through, except the investor share report, the ledger opening balances and the barcode lookup,
+''' which add their own logic here.
 ''' </summary>
 Public Class ReportingService
     Private ReadOnly _repository As ReportingRepository
@@ -157,15 +157,18 @@ Public Class ReportingService
     End Function
 
     ''' <summary>
-    ''' Customer and supplier opening balances go through the same repository call, keyed by account
-    ''' id alone. Nothing here checks that the account is of the matching type.
+    ''' Customer and supplier opening balances on the from date: the ledger's running balance after
+    ''' its last entry before that date, else the account's own opening balance, keyed by account id
+    ''' alone. Nothing here checks that the account is of the matching type.
     ''' </summary>
-    Public Function GetCustomerOpeningBalance(currentUser As UserIdentity, accountId As Integer) As Decimal
-        Return _repository.GetLedgerOpeningBalance(currentUser, accountId)
+    Public Function GetCustomerOpeningBalance(currentUser As UserIdentity, accountId As Integer, fromDate As Date?) As Decimal
+        Dim earlier = _repository.GetCustomerLedger(currentUser, accountId, Nothing, Nothing).Where(Function(item) fromDate.HasValue AndAlso item.EntryDate < fromDate.Value.Date).ToList()
+        Return If(earlier.Any(), earlier.Last().RunningBalance, _repository.GetLedgerOpeningBalance(currentUser, accountId))
     End Function
 
-    Public Function GetSupplierOpeningBalance(currentUser As UserIdentity, accountId As Integer) As Decimal
-        Return _repository.GetLedgerOpeningBalance(currentUser, accountId)
+    Public Function GetSupplierOpeningBalance(currentUser As UserIdentity, accountId As Integer, fromDate As Date?) As Decimal
+        Dim earlier = _repository.GetSupplierLedger(currentUser, accountId, Nothing, Nothing).Where(Function(item) fromDate.HasValue AndAlso item.EntryDate < fromDate.Value.Date).ToList()
+        Return If(earlier.Any(), earlier.Last().RunningBalance, _repository.GetLedgerOpeningBalance(currentUser, accountId))
     End Function
 
     Public Function GetCustomerLedger(currentUser As UserIdentity, accountId As Integer, fromDate As Date?, toDate As Date?) As List(Of LedgerEntryRecord)

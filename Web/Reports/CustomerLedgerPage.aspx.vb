@@ -60,7 +60,7 @@ Partial Public Class Reports_CustomerLedgerPage
             Return
         End If
 
-        Dim openingBalance = _service.GetCustomerOpeningBalance(CurrentUser, customerId)
+        Dim openingBalance = _service.GetCustomerOpeningBalance(CurrentUser, customerId, ParseDate(txtFromDate.Text))
         Dim rows = _service.GetCustomerLedger(CurrentUser, customerId, ParseDate(txtFromDate.Text), ParseDate(txtToDate.Text))
         gvLedger.DataSource = rows
         gvLedger.DataBind()

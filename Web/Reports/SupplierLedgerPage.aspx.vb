@@ -58,7 +58,7 @@ Partial Class Reports_SupplierLedgerPage
             Return
         End If
 
-        Dim openingBalance = _service.GetSupplierOpeningBalance(CurrentUser, supplierId)
+        Dim openingBalance = _service.GetSupplierOpeningBalance(CurrentUser, supplierId, ParseDate(txtFromDate.Text))
         Dim rows = _service.GetSupplierLedger(CurrentUser, supplierId, ParseDate(txtFromDate.Text), ParseDate(txtToDate.Text))
         gvLedger.DataSource = rows
         gvLedger.DataBind()
