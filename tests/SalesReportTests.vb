@@ -410,6 +410,29 @@ Public Class SalesReportTests
         Assert.Contains("/Reports/SalesGstReport.aspx", manager.Url)
     End Sub
 
+    <Fact>
+    Public Sub SlowMovingStockReportSumsOnlyEachProductsOwnLineAmounts()
+        Dim d = Data()
+        Dim message As String = Nothing
+        Dim group As New MasterDataRecord() With {.Name = "SR pair " & d.Suffix, .Abbreviation = "P" & d.Suffix}
+        Assert.True(New MasterDataService().Save(Admin, "ProductGroups", group, message), message)
+        Dim ignored As String = Nothing
+        Dim ids = {ReportData.NewProduct("SR pair one " & d.Suffix, "SP1" & d.Suffix, group.Id, d.SubGroupId, d.CompanyId, ignored),
+                   ReportData.NewProduct("SR pair two " & d.Suffix, "SP2" & d.Suffix, group.Id, d.SubGroupId, d.CompanyId, ignored)}
+        ' One invoice of 1 unit of the first product and 2 of the second, at 100.00 with 10% tax.
+        Dim sales As New SalesInvoiceService()
+        Dim lines As New List(Of SalesInvoiceLineRecord)()
+        For Each id In ids
+            sales.AddOrIncrementLine(lines, sales.GetProduct(Admin, id))
+        Next
+        lines(1).Qty = 2D
+        lines(1).DisplayQty = 2D
+        Dim saleId As Integer
+        Assert.True(sales.SaveInvoice(Admin, 0, 0, d.OtherSalesPersonId, String.Empty, String.Empty, 1000D, 0D, lines, saleId, message), message)
+        Dim rows = New ReportingRepository().GetSlowMovingStockReport(Admin, 30, "SR pair " & d.Suffix)
+        Assert.Equal({110D, 220D}, ids.Select(Function(id) rows.Single(Function(r) r.ProductId = id).TotalSalesAmount).ToArray())
+    End Sub
+
     ' ---- helpers ----
 
     Private Shared Function Data() As ReportData

@@ -1780,7 +1780,7 @@ Public Class ReportingRepository
             "    ) AS OnHandQty, " &
             "    ISNULL((SELECT SUM(l.Qty) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0), 0) AS TotalSoldQty, " &
             "    ISNULL((SELECT SUM(l.Qty) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0 AND i.[Date] >= @RecentFromDate), 0) AS RecentSoldQty, " &
-            "    ISNULL((SELECT SUM(i.Total) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0), 0) AS TotalSalesAmount, " &
+            "    ISNULL((SELECT SUM(ISNULL(l.Amount, 0)) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0), 0) AS TotalSalesAmount, " &
             "    ISNULL(p.PurchasePrice, 0) AS PurchasePrice, " &
             "    ISNULL(p.SalePrice, 0) AS SalePrice " &
             "FROM Products p " &
