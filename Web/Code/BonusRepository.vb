@@ -353,13 +353,16 @@ Public Class BonusRepository
     End Function
 
     ''' <summary>
-    ''' Returns the bonus stored for one invoice in the newest calculation that holds an Invoice
-    ''' detail for it, whether or not that run is current. When entry times are equal, the larger
-    ''' bonus wins. Returns 0 when there is no such detail or its amount is NULL.
+    ''' Returns the bonus stored for one invoice of the user's branch in the newest calculation of
+    ''' that branch that holds an Invoice detail for it, whether or not that run is current. When
+    ''' entry times are equal, the larger bonus wins. Returns 0 when there is no such detail or its
+    ''' amount is NULL.
     ''' </summary>
-    Public Function GetStoredInvoiceBonus(sourceInvoiceId As Integer, salesPersonId As Integer) As Decimal
+    Public Function GetStoredInvoiceBonus(currentUser As UserIdentity, sourceInvoiceId As Integer, salesPersonId As Integer) As Decimal
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("SELECT TOP 1 ISNULL(d.BonusAmount, 0) FROM BonusCalculationDetails d INNER JOIN BonusCalculationHeaders h ON h.EnterpriseId = d.EnterpriseId AND h.BranchId = d.BranchId AND h.Id = d.CalculationId WHERE d.SourceInvoiceId = @SourceInvoiceId AND d.SalesPersonId = @SalesPersonId AND d.EntryType = 'Invoice' ORDER BY h.EntryTime DESC, d.BonusAmount DESC", connection)
+            Using command As New SqlCommand("SELECT TOP 1 ISNULL(d.BonusAmount, 0) FROM BonusCalculationDetails d INNER JOIN BonusCalculationHeaders h ON h.EnterpriseId = d.EnterpriseId AND h.BranchId = d.BranchId AND h.Id = d.CalculationId WHERE d.EnterpriseId = @EnterpriseId AND d.BranchId = @BranchId AND d.SourceInvoiceId = @SourceInvoiceId AND d.SalesPersonId = @SalesPersonId AND d.EntryType = 'Invoice' ORDER BY h.EntryTime DESC, d.BonusAmount DESC", connection)
+                command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
+                command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
                 command.Parameters.AddWithValue("@SourceInvoiceId", sourceInvoiceId)
                 command.Parameters.AddWithValue("@SalesPersonId", salesPersonId)
                 connection.Open()

@@ -235,7 +235,7 @@ Public Class BonusService
                 ' An invoice bonus from this run is used when the invoice is in the period;
                 ' otherwise the stored bonus is used, so a return on an earlier period's invoice
                 ' still deducts.
-                Dim effectiveInvoiceBonus As Decimal = If(invoiceBonusMap.ContainsKey(row.SourceInvoiceId), invoiceBonusMap(row.SourceInvoiceId), _repository.GetStoredInvoiceBonus(row.SourceInvoiceId, currentSalespersonId))
+                Dim effectiveInvoiceBonus As Decimal = If(invoiceBonusMap.ContainsKey(row.SourceInvoiceId), invoiceBonusMap(row.SourceInvoiceId), _repository.GetStoredInvoiceBonus(currentUser, row.SourceInvoiceId, currentSalespersonId))
                 Dim returnFactor As Decimal = 0D
                 ' A source amount of zero or less leaves the factor at 0, so no deduction and no
                 ' division by zero. The cap keeps a return larger than its invoice from deducting
