@@ -442,6 +442,37 @@ Public Class CashTests
         Assert.Null(service.GetReceiptById(Admin, receiptId))
     End Sub
 
+    <Fact>
+    Public Sub PaymentVoucherStoredAsTypeTwoIsUpdatedAndDeletedOnThePage()
+        Dim d = Data()
+        Dim remarks = "Legacy " & Suffix()
+        Dim site = SiteClient.SignedIn()
+        site.Get("/PaymentVoucherEntry.aspx")
+        site.Post(Fields("ddlPaidToCategory", "Supplier"), eventTarget:="ddlPaidToCategory")
+        site.Post(Fields("ddlPaidTo", Id(d.Supplier.AccountId), "ddlPaidFrom", Id(d.Till.AccountId), "txtAmount", "40", "txtRemarks", remarks), "btnSaveVoucher")
+        Dim voucherId = Regex.Match(site.Url, "Id=(\d+)").Groups(1).Value
+        ' Payment vouchers of older data carry VoucherType 2; the voucher screens list and open them too.
+        Using connection = DatabaseFactory.CreateConnection()
+            Using command As New System.Data.SqlClient.SqlCommand("UPDATE Vouchers SET VoucherType = 2 WHERE EnterpriseId = @EnterpriseId AND BranchId = @BranchId AND Id = @Id", connection)
+                command.Parameters.AddWithValue("@EnterpriseId", Admin.EnterpriseId)
+                command.Parameters.AddWithValue("@BranchId", Admin.BranchId)
+                command.Parameters.AddWithValue("@Id", Integer.Parse(voucherId, CultureInfo.InvariantCulture))
+                connection.Open()
+                command.ExecuteNonQuery()
+            End Using
+        End Using
+
+        site.Get("/PaymentVoucherEntry.aspx?Id=" & voucherId)
+        site.Post(Fields("txtAmount", "45"), "btnSaveVoucher")
+        Assert.StartsWith("Payment voucher updated successfully.", site.Text("lblVoucherMessage"))
+        Assert.Equal("45.00", site.Field("txtAmount"))
+        site.Post(Fields("txtDeleteReason", "Entered twice"), "btnDeleteVoucher")
+        site.Post(Fields("txtKeyword", remarks), "btnSearch")
+        Assert.DoesNotContain(remarks, site.PlainText)
+        site.Get("/PaymentVoucherEntry.aspx?Id=" & voucherId)
+        Assert.Equal("Payment voucher was not found.", site.Text("lblVoucherMessage"))
+    End Sub
+
     ' ---- helpers ----
 
     Private Shared Function Suffix() As String
