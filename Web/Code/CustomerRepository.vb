@@ -156,6 +156,12 @@ Public Class CustomerRepository
             connection.Open()
             Using transaction As SqlTransaction = connection.BeginTransaction()
                 Try
+                    ' A new customer, with AccountId 0, takes its id here under the lock that every
+                    ' new account takes, so two saves at once never share an id.
+                    If customer.AccountId = 0 Then
+                        SequenceNumberHelper.LockSequence(connection, transaction, "Accounts:" & customer.EnterpriseId)
+                        customer.AccountId = GetNextAccountId(customer.EnterpriseId)
+                    End If
                     ' AccountExists ignores Deleted, so saving the id of a soft-deleted account
                     ' goes to UpdateAccount. That update sets Deleted back to 0.
                     If AccountExists(connection, transaction, customer.EnterpriseId, customer.AccountId) Then

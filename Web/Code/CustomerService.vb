@@ -83,11 +83,7 @@ Public Class CustomerService
             Return False
         End If
 
-        ' New records, with AccountId 0, get their id from the repository just before saving.
-        If customer.AccountId = 0 Then
-            customer.AccountId = _repository.GetNextAccountId(currentUser.EnterpriseId)
-        End If
-
+        ' New records, with AccountId 0, get their id from the repository as it saves them.
         _repository.Save(customer)
         validationMessage = Nothing
         Return True

@@ -84,4 +84,18 @@ Public NotInheritable Class SequenceNumberHelper
         Return expectedValue
     End Function
 
+    ''' <summary>
+    ''' Takes an exclusive lock on resource until the transaction ends, so a next number read while
+    ''' it is held is not handed out twice. Every insert that numbers the same rows takes the same
+    ''' resource.
+    ''' </summary>
+    Public Shared Sub LockSequence(connection As SqlConnection, transaction As SqlTransaction, resource As String)
+        Using command As New SqlCommand("DECLARE @Result int; EXEC @Result = sp_getapplock @Resource=@Resource, @LockMode='Exclusive', @LockOwner='Transaction'; SELECT @Result", connection, transaction)
+            command.Parameters.AddWithValue("@Resource", resource)
+            If Convert.ToInt32(command.ExecuteScalar()) < 0 Then
+                Throw New InvalidOperationException("The next number could not be reserved.")
+            End If
+        End Using
+    End Sub
+
 End Class
