@@ -121,6 +121,12 @@ Public Class EmployeeRepository
             ' The existence check and the write share one transaction, so both commit together. If
             ' either throws, disposing the transaction without Commit rolls it back.
             Using transaction As SqlTransaction = connection.BeginTransaction()
+                ' A new employee, with an AccountId of 0 or less, takes its id here under the lock that
+                ' every new account takes, so two saves at once never share an id.
+                If record.AccountId <= 0 Then
+                    SequenceNumberHelper.LockSequence(connection, transaction, "Accounts:" & record.EnterpriseId)
+                    record.AccountId = GetNextAccountId(record.EnterpriseId)
+                End If
                 ' AccountExists ignores Deleted, so a soft-deleted id is updated and revived
                 ' instead of inserted a second time under the same id.
                 If AccountExists(connection, transaction, record.EnterpriseId, record.AccountId) Then

@@ -40,12 +40,8 @@ Public Class EmployeeService
         employee.BranchId = currentUser.BranchId
         employee.CreatedByLoginId = currentUser.UserId
         employee.EntryTime = DateTime.Now
-        ' A new employee gets its id before the duplicate check, so NameExists can exclude the
-        ' employee's own id.
-        If employee.AccountId <= 0 Then
-            employee.AccountId = _repository.GetNextAccountId(currentUser.EnterpriseId)
-        End If
-
+        ' A new employee, with an AccountId of 0 or less, gets its id from the repository as it is
+        ' saved, so the duplicate check below excludes no account for it.
         ' The duplicate check uses the trimmed name and takes no branch. The name must therefore
         ' be unique across the whole enterprise.
         If _repository.NameExists(currentUser.EnterpriseId, employee.Name.Trim(), employee.AccountId) Then
