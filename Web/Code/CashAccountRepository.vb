@@ -129,6 +129,12 @@ Public Class CashAccountRepository
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
             connection.Open()
             Using transaction As SqlTransaction = connection.BeginTransaction()
+                ' A new cash account, with AccountId 0, takes its id here under the lock that every
+                ' new account takes, so two saves at once never share an id.
+                If record.AccountId = 0 Then
+                    SequenceNumberHelper.LockSequence(connection, transaction, "Accounts:" & record.EnterpriseId)
+                    record.AccountId = GetNextAccountId(record.EnterpriseId)
+                End If
                 ' The existence test ignores Category and Deleted. An id already used by any row
                 ' of the enterprise is therefore updated, not inserted, and that update also
                 ' clears Deleted.

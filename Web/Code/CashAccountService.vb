@@ -43,10 +43,7 @@ Public Class CashAccountService
         account.CreatedByLoginId = currentUser.UserId
         ' Creator and entry time are reset on every save, edits included, using server local time.
         account.EntryTime = DateTime.Now
-        ' Only an AccountId of exactly 0 gets a new id.
-        If account.AccountId = 0 Then
-            account.AccountId = _repository.GetNextAccountId(currentUser.EnterpriseId)
-        End If
+        ' Only an AccountId of exactly 0 gets a new id, from the repository as it saves.
         _repository.Save(account)
         validationMessage = Nothing
         Return True

@@ -127,6 +127,12 @@ Public Class InvestorRepository
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
             connection.Open()
             Using transaction As SqlTransaction = connection.BeginTransaction()
+                ' A new investor, with an AccountId of 0 or less, takes its id here under the lock
+                ' that every new account takes, so two saves at once never share an id.
+                If record.AccountId <= 0 Then
+                    SequenceNumberHelper.LockSequence(connection, transaction, "Accounts:" & record.EnterpriseId)
+                    record.AccountId = GetNextAccountId(record.EnterpriseId)
+                End If
                 If AccountExists(connection, transaction, record.EnterpriseId, record.BranchId, record.AccountId) Then
                     UpdateAccount(connection, transaction, record, investmentAmount)
                 Else

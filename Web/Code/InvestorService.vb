@@ -53,11 +53,7 @@ Public Class InvestorService
         record.CreatedByLoginId = currentUser.UserId
         record.EntryTime = Date.Now
 
-        ' An id of 0 or less marks a new investor, which gets the next id before saving.
-        If record.AccountId <= 0 Then
-            record.AccountId = _repository.GetNextAccountId(currentUser.EnterpriseId)
-        End If
-
+        ' An id of 0 or less marks a new investor, which gets the next id as it is saved.
         _repository.Save(record)
         validationMessage = Nothing
         Return True

@@ -96,6 +96,12 @@ Public Class SupplierRepository
             ' The existence check and the write share one transaction. If either throws, disposing
             ' the uncommitted transaction rolls it back.
             Using transaction = connection.BeginTransaction()
+                ' A new supplier, with an AccountId of 0 or less, takes its id here under the lock
+                ' that every new account takes, so two saves at once never share an id.
+                If record.AccountId <= 0 Then
+                    SequenceNumberHelper.LockSequence(connection, transaction, "Accounts:" & record.EnterpriseId)
+                    record.AccountId = GetNextAccountId(record.EnterpriseId)
+                End If
                 ' The existence check ignores Category, Deleted and BranchId. An existing Id of
                 ' any kind is updated, becomes a supplier, moves to record.BranchId and is
                 ' undeleted.

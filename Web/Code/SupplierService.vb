@@ -36,11 +36,8 @@ Public Class SupplierService
         supplier.CreatedByLoginId = currentUser.UserId
         supplier.EntryTime = DateTime.Now
 
-        ' Zero or below means new; the id is set before the name check, which receives it.
-        If supplier.AccountId <= 0 Then
-            supplier.AccountId = _repository.GetNextAccountId(currentUser.EnterpriseId)
-        End If
-
+        ' Zero or below means new; the repository sets the id as it saves, so the name check
+        ' excludes no account for a new supplier.
         ' Duplicate names are checked per enterprise, not per branch, using the trimmed name.
         If _repository.NameExists(currentUser.EnterpriseId, supplier.Name.Trim(), supplier.AccountId) Then
             validationMessage = "Another account with this name already exists."
