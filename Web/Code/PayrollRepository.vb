@@ -142,17 +142,25 @@ Public Class PayrollRepository
             Return record.VoucherId
         End If
 
-        ' Id and serial are read on their own connections before the insert opens its connection.
-        Dim nextId As Integer = GetNextId(currentUser)
-        Dim nextSerial As Integer = GetNextSerial(currentUser)
+        Dim nextId As Integer
+        Dim nextSerial As Integer
 
         Using connection = DatabaseFactory.CreateConnection()
-            ' Fixed values on insert are SrNo 1, OB and CB 0, and DrAccountCategory 'Employee'.
-            ' Confirmation fields are 0 or NULL.
-            Using command As New SqlCommand("INSERT INTO Vouchers (EnterpriseId, BranchId, Id, SerialId, [Date], StaffShiftId, PayrollMonth, VoucherType, SrNo, BasicSalary, FuelAllowance, MobileAllowance, Bonus, AccountAdjusted, Amount, OB, CB, DrAccountId, CrAccountId, InstrumentNo, ChequeDate, ChequeStatus, ChequeStatusDate, Remarks, ConfirmationStatus, ConfirmationByLoginId, ConfirmationTime, ConfirmationRemarks, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted, DeletedBy, DeletedTime, DeletedReason, Restricted, DrAccountCategory, CrAccountCategory) VALUES (@EnterpriseId, @BranchId, @Id, @SerialId, @Date, 0, @PayrollMonth, @VoucherType, 1, @BasicSalary, @FuelAllowance, @MobileAllowance, @Bonus, @AccountAdjusted, @Amount, 0, 0, @DrAccountId, @CrAccountId, @InstrumentNo, @ChequeDate, @ChequeStatus, @ChequeStatusDate, @Remarks, 0, 0, NULL, NULL, @LoginId, @EntryTime, @ModifiedBy, @ModifiedTime, 0, 0, NULL, NULL, 0, 'Employee', @CrAccountCategory)", connection)
-                FillCommand(command, currentUser, record, nextId, nextSerial, True)
-                connection.Open()
-                command.ExecuteNonQuery()
+            connection.Open()
+            Using transaction = connection.BeginTransaction()
+                ' Id and serial are read on their own connections while this transaction holds the
+                ' lock that every new voucher of the branch takes, so two saves never share them.
+                SequenceNumberHelper.LockSequence(connection, transaction, "Vouchers:" & currentUser.EnterpriseId & ":" & currentUser.BranchId)
+                nextId = GetNextId(currentUser)
+                nextSerial = GetNextSerial(currentUser)
+
+                ' Fixed values on insert are SrNo 1, OB and CB 0, and DrAccountCategory 'Employee'.
+                ' Confirmation fields are 0 or NULL.
+                Using command As New SqlCommand("INSERT INTO Vouchers (EnterpriseId, BranchId, Id, SerialId, [Date], StaffShiftId, PayrollMonth, VoucherType, SrNo, BasicSalary, FuelAllowance, MobileAllowance, Bonus, AccountAdjusted, Amount, OB, CB, DrAccountId, CrAccountId, InstrumentNo, ChequeDate, ChequeStatus, ChequeStatusDate, Remarks, ConfirmationStatus, ConfirmationByLoginId, ConfirmationTime, ConfirmationRemarks, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted, DeletedBy, DeletedTime, DeletedReason, Restricted, DrAccountCategory, CrAccountCategory) VALUES (@EnterpriseId, @BranchId, @Id, @SerialId, @Date, 0, @PayrollMonth, @VoucherType, 1, @BasicSalary, @FuelAllowance, @MobileAllowance, @Bonus, @AccountAdjusted, @Amount, 0, 0, @DrAccountId, @CrAccountId, @InstrumentNo, @ChequeDate, @ChequeStatus, @ChequeStatusDate, @Remarks, 0, 0, NULL, NULL, @LoginId, @EntryTime, @ModifiedBy, @ModifiedTime, 0, 0, NULL, NULL, 0, 'Employee', @CrAccountCategory)", connection, transaction)
+                    FillCommand(command, currentUser, record, nextId, nextSerial, True)
+                    command.ExecuteNonQuery()
+                End Using
+                transaction.Commit()
             End Using
         End Using
 
