@@ -45,12 +45,18 @@ Public Class PaymentVoucherRepository
             Return voucher.VoucherId
         End If
 
-        Dim nextVoucherId As Integer = GetNextVoucherId(currentUser.EnterpriseId, currentUser.BranchId)
-        Dim nextSerialId As Integer = GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId, PaymentVoucherType)
+        Dim nextVoucherId As Integer
+        Dim nextSerialId As Integer
         Dim nowTime As DateTime = DateTime.Now
 
         Using connection As SqlConnection = DatabaseFactory.CreateConnection()
-            Using command As New SqlCommand("INSERT INTO Vouchers (EnterpriseId, BranchId, Id, SerialId, Date, StaffShiftId, PayrollMonth, VoucherType, SrNo, BasicSalary, FuelAllowance, MobileAllowance, Bonus, AccountAdjusted, Amount, OB, CB, DrAccountId, CrAccountId, InstrumentNo, ChequeDate, ChequeStatus, ChequeStatusDate, Remarks, ConfirmationStatus, ConfirmationByLoginId, ConfirmationTime, ConfirmationRemarks, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted, DeletedBy, DeletedTime, DeletedReason, Restricted, DrAccountCategory, CrAccountCategory) VALUES (@EnterpriseId, @BranchId, @Id, @SerialId, @Date, @StaffShiftId, @PayrollMonth, @VoucherType, @SrNo, @BasicSalary, @FuelAllowance, @MobileAllowance, @Bonus, @AccountAdjusted, @Amount, @OB, @CB, @DrAccountId, @CrAccountId, @InstrumentNo, @ChequeDate, @ChequeStatus, @ChequeStatusDate, @Remarks, @ConfirmationStatus, @ConfirmationByLoginId, @ConfirmationTime, @ConfirmationRemarks, @LoginId, @EntryTime, @ModifiedBy, @ModifiedTime, @Deleted, @DeletedBy, @DeletedTime, @DeletedReason, @Restricted, @DrAccountCategory, @CrAccountCategory)", connection)
+            connection.Open()
+            Using transaction As SqlTransaction = connection.BeginTransaction(), command As New SqlCommand("INSERT INTO Vouchers (EnterpriseId, BranchId, Id, SerialId, Date, StaffShiftId, PayrollMonth, VoucherType, SrNo, BasicSalary, FuelAllowance, MobileAllowance, Bonus, AccountAdjusted, Amount, OB, CB, DrAccountId, CrAccountId, InstrumentNo, ChequeDate, ChequeStatus, ChequeStatusDate, Remarks, ConfirmationStatus, ConfirmationByLoginId, ConfirmationTime, ConfirmationRemarks, LoginId, EntryTime, ModifiedBy, ModifiedTime, Deleted, DeletedBy, DeletedTime, DeletedReason, Restricted, DrAccountCategory, CrAccountCategory) VALUES (@EnterpriseId, @BranchId, @Id, @SerialId, @Date, @StaffShiftId, @PayrollMonth, @VoucherType, @SrNo, @BasicSalary, @FuelAllowance, @MobileAllowance, @Bonus, @AccountAdjusted, @Amount, @OB, @CB, @DrAccountId, @CrAccountId, @InstrumentNo, @ChequeDate, @ChequeStatus, @ChequeStatusDate, @Remarks, @ConfirmationStatus, @ConfirmationByLoginId, @ConfirmationTime, @ConfirmationRemarks, @LoginId, @EntryTime, @ModifiedBy, @ModifiedTime, @Deleted, @DeletedBy, @DeletedTime, @DeletedReason, @Restricted, @DrAccountCategory, @CrAccountCategory)", connection, transaction)
+                ' Id and serial are read on their own connections while this transaction holds the lock
+                ' that every new voucher of the branch takes, so two saves never share them.
+                SequenceNumberHelper.LockSequence(connection, transaction, "Vouchers:" & currentUser.EnterpriseId & ":" & currentUser.BranchId)
+                nextVoucherId = GetNextVoucherId(currentUser.EnterpriseId, currentUser.BranchId)
+                nextSerialId = GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId, PaymentVoucherType)
                 command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                 command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
                 command.Parameters.AddWithValue("@Id", nextVoucherId)
@@ -91,8 +97,8 @@ Public Class PaymentVoucherRepository
                 command.Parameters.AddWithValue("@DrAccountCategory", voucher.PaidToCategoryKey)
                 command.Parameters.AddWithValue("@CrAccountCategory", voucher.PaidFromCategoryKey)
 
-                connection.Open()
                 command.ExecuteNonQuery()
+                transaction.Commit()
             End Using
         End Using
 
