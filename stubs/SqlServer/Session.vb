@@ -25,7 +25,7 @@ Public Class Session
     Public Sub Run()
         Try
             Do
-                Dim type As Integer, status As Integer, msg = ReadMessage(type, status)
+                Dim type As Integer, status As Integer = 0, msg = ReadMessage(type, status)
                 If msg Is Nothing Then Exit Do
                 If (status And &H18) <> 0 AndAlso InTx Then PgExec("ROLLBACK") : InTx = False
                 Dim r As New TdsReader(msg)
