@@ -56,6 +56,21 @@ Public Class LedgerReportTests
         Assert.Equal("600.00", Body(site, "gvLedger").Single()(7))
         Search(site, d.PurchaseDate.AddDays(1), Date.Today.AddDays(-1), "btnSearch", "ddlSupplier", d.SupplierId)
         Assert.Equal({"700.00", "700.00"}, {site.Text("lblOpeningBalance"), site.Text("lblClosingBalance")})
+
+        ' An opening balance owed to the supplier (Cr) opens its ledger as owed.
+        Dim suppliers As New SupplierService()
+        Dim supplier = suppliers.GetSupplier(Admin, d.SupplierId)
+        Dim message As String = Nothing
+        supplier.OpeningBalance = 50D
+        supplier.BalanceSide = "Cr"
+        Assert.True(suppliers.Save(Admin, supplier, message), message)
+        Try
+            Search(site, d.PurchaseDate, Date.Today, "btnSearch", "ddlSupplier", d.SupplierId)
+            Assert.Equal({"50.00", "650.00"}, {site.Text("lblOpeningBalance"), site.Text("lblClosingBalance")})
+        Finally
+            supplier.OpeningBalance = 0D
+            suppliers.Save(Admin, supplier, message)
+        End Try
     End Sub
 
     ' ---- stock ----

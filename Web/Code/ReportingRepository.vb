@@ -1481,9 +1481,10 @@ Public Class ReportingRepository
                 sqlConnection.Open()
                 Using reader = command.ExecuteReader()
                     ' The opening balance is read on a separate connection while this reader stays
-                    ' open. Entries then accumulate on top of it in the order returned; those before
-                    ' the from date are added to the balance but not listed.
-                    Dim runningBalance = GetLedgerOpeningBalance(currentUser, accountId)
+                    ' open, debit-positive as stored, so a supplier's is turned to credit-positive.
+                    ' Entries then accumulate on top of it in the order returned; those before the
+                    ' from date are added to the balance but not listed.
+                    Dim runningBalance = If(debitMinusCredit, 1D, -1D) * GetLedgerOpeningBalance(currentUser, accountId)
                     While reader.Read()
                         Dim debitAmount = Convert.ToDecimal(reader("DebitAmount"))
                         Dim creditAmount = Convert.ToDecimal(reader("CreditAmount"))

@@ -158,8 +158,9 @@ Public Class ReportingService
 
     ''' <summary>
     ''' Customer and supplier opening balances on the from date: the ledger's running balance after
-    ''' its last entry before that date, else the account's own opening balance, keyed by account id
-    ''' alone. Nothing here checks that the account is of the matching type.
+    ''' its last entry before that date, else the account's own opening balance (a supplier's turned
+    ''' credit-positive, as its ledger runs), keyed by account id alone. Nothing here checks that the
+    ''' account is of the matching type.
     ''' </summary>
     Public Function GetCustomerOpeningBalance(currentUser As UserIdentity, accountId As Integer, fromDate As Date?) As Decimal
         Dim earlier = _repository.GetCustomerLedger(currentUser, accountId, Nothing, Nothing).Where(Function(item) fromDate.HasValue AndAlso item.EntryDate < fromDate.Value.Date).ToList()
@@ -168,7 +169,7 @@ Public Class ReportingService
 
     Public Function GetSupplierOpeningBalance(currentUser As UserIdentity, accountId As Integer, fromDate As Date?) As Decimal
         Dim earlier = _repository.GetSupplierLedger(currentUser, accountId, Nothing, Nothing).Where(Function(item) fromDate.HasValue AndAlso item.EntryDate < fromDate.Value.Date).ToList()
-        Return If(earlier.Any(), earlier.Last().RunningBalance, _repository.GetLedgerOpeningBalance(currentUser, accountId))
+        Return If(earlier.Any(), earlier.Last().RunningBalance, -_repository.GetLedgerOpeningBalance(currentUser, accountId))
     End Function
 
     Public Function GetCustomerLedger(currentUser As UserIdentity, accountId As Integer, fromDate As Date?, toDate As Date?) As List(Of LedgerEntryRecord)
