@@ -1471,7 +1471,8 @@ Public Class ReportingRepository
                 command.Parameters.AddWithValue("@EnterpriseId", currentUser.EnterpriseId)
                 command.Parameters.AddWithValue("@BranchId", currentUser.BranchId)
                 command.Parameters.AddWithValue("@AccountId", accountId)
-                AppendDateFilters(sql, command, fromDate, toDate, "ledger.EntryDate")
+                ' Entries before the from date are read too, to carry the balance forward.
+                AppendDateFilters(sql, command, Nothing, toDate, "ledger.EntryDate")
                 ' DocumentNo is text, so entries sharing an EntryDate sort as strings, with "10"
                 ' before "9".
                 sql &= " ORDER BY ledger.EntryDate, ledger.DocumentNo"
@@ -1480,8 +1481,10 @@ Public Class ReportingRepository
                 sqlConnection.Open()
                 Using reader = command.ExecuteReader()
                     ' The opening balance is read on a separate connection while this reader stays
-                    ' open. Entries then accumulate on top of it in the order returned.
-                    Dim runningBalance = GetLedgerOpeningBalance(currentUser, accountId)
+                    ' open, debit-positive as stored, so a supplier's is turned to credit-positive.
+                    ' Entries then accumulate on top of it in the order returned; those before the
+                    ' from date are added to the balance but not listed.
+                    Dim runningBalance = If(debitMinusCredit, 1D, -1D) * GetLedgerOpeningBalance(currentUser, accountId)
                     While reader.Read()
                         Dim debitAmount = Convert.ToDecimal(reader("DebitAmount"))
                         Dim creditAmount = Convert.ToDecimal(reader("CreditAmount"))
@@ -1489,6 +1492,7 @@ Public Class ReportingRepository
                         ' minus debit. Example: a customer with opening 100, a 500 invoice and a
                         ' 200 payment ends at 400.
                         runningBalance += If(debitMinusCredit, debitAmount - creditAmount, creditAmount - debitAmount)
+                        If fromDate.HasValue AndAlso Convert.ToDateTime(reader("EntryDate")) < fromDate.Value.Date Then Continue While
 
                         entries.Add(New LedgerEntryRecord() With {
                             .EntryDate = Convert.ToDateTime(reader("EntryDate")),
@@ -1777,7 +1781,7 @@ Public Class ReportingRepository
             "    ) AS OnHandQty, " &
             "    ISNULL((SELECT SUM(l.Qty) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0), 0) AS TotalSoldQty, " &
             "    ISNULL((SELECT SUM(l.Qty) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0 AND i.[Date] >= @RecentFromDate), 0) AS RecentSoldQty, " &
-            "    ISNULL((SELECT SUM(i.Total) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0), 0) AS TotalSalesAmount, " &
+            "    ISNULL((SELECT SUM(ISNULL(l.Amount, 0)) FROM Invoice11 l INNER JOIN Invoice01 i ON i.EnterpriseId=l.EnterpriseId AND i.BranchId=l.BranchId AND i.Id=l.Id WHERE l.ProductId=p.Id AND i.BranchId=@BranchId AND i.InvoiceType=4 AND ISNULL(l.Deleted,0)=0 AND ISNULL(i.Deleted,0)=0), 0) AS TotalSalesAmount, " &
             "    ISNULL(p.PurchasePrice, 0) AS PurchasePrice, " &
             "    ISNULL(p.SalePrice, 0) AS SalePrice " &
             "FROM Products p " &
