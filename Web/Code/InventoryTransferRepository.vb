@@ -321,12 +321,7 @@ Public Class InventoryTransferRepository
                             command.ExecuteNonQuery()
                         End Using
                     Else
-                        Using command As New SqlCommand("DECLARE @Result int; EXEC @Result = sp_getapplock @Resource=@Resource, @LockMode='Exclusive', @LockOwner='Transaction'; SELECT @Result", connection, transaction)
-                            command.Parameters.AddWithValue("@Resource", String.Format(CultureInfo.InvariantCulture, "InventoryTransferHeaders:{0}:{1}", currentUser.EnterpriseId, currentUser.BranchId))
-                            If Convert.ToInt32(command.ExecuteScalar(), CultureInfo.InvariantCulture) < 0 Then
-                                Throw New InvalidOperationException("The next transfer number could not be reserved.")
-                            End If
-                        End Using
+                        SequenceNumberHelper.LockSequence(connection, transaction, String.Format(CultureInfo.InvariantCulture, "InventoryTransferHeaders:{0}:{1}", currentUser.EnterpriseId, currentUser.BranchId))
 
                         finalTransferId = GetNextTransferId(currentUser.EnterpriseId, currentUser.BranchId)
                         serialId = GetNextSerialId(currentUser.EnterpriseId, currentUser.BranchId)
